@@ -1,0 +1,48 @@
+using System.Collections.Generic;
+using System.ComponentModel;
+using System.Configuration.Install;
+using System.ServiceProcess;
+
+
+namespace JalvoVex
+{
+    /// <summary>
+    /// Installs the service as "JalvoVex" under LocalSystem with automatic start. LocalSystem
+    /// connects to remote shares using the machine account.
+    /// </summary>
+    [RunInstaller(true)]
+    public class ProjectInstaller : Installer
+    {
+        private ServiceProcessInstaller serviceProcessInstaller1;
+        private ServiceInstaller serviceInstaller1;
+        private IContainer components = null;
+
+        public ProjectInstaller()
+        {
+            InitializeComponent();
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing && (components != null))
+            {
+                components.Dispose();
+            }
+            base.Dispose(disposing);
+        }
+
+        private void InitializeComponent()
+        {
+            this.serviceProcessInstaller1 = new ServiceProcessInstaller();
+            this.serviceInstaller1 = new ServiceInstaller();
+            this.serviceProcessInstaller1.Account = ServiceAccount.LocalSystem;
+            this.serviceProcessInstaller1.Password = null;
+            this.serviceProcessInstaller1.Username = null;
+            this.serviceInstaller1.ServiceName = "JalvoVex";
+            this.serviceInstaller1.StartType = ServiceStartMode.Automatic;
+            this.Installers.AddRange(new Installer[] {
+            this.serviceProcessInstaller1,
+            this.serviceInstaller1});
+        }
+    }
+}

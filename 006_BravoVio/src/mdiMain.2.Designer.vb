@@ -1,0 +1,55 @@
+Partial Class mdiMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents toolOptions As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolTip As System.Windows.Forms.ToolTip
+    Friend WithEvents ToolStripStatusLabel As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents PrintToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents ToolMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolBarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents StatusBarToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolSetting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnEmployment As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnExit As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnEmail As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnReport As System.Windows.Forms.ToolStripButton
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents btnCompanyPerson As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolBase As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolCity As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolCJobGroup As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolPJobTitle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolSystem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolEmploy As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolReport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolRepCompanyPerson As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolRepWork As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolRepPersonnelStrap As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tolRepComponent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TimeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ActiveFormToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UserNameToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SysNameToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolHelp As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolAbout As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnProduct As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolInventory As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolCompanyUnit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnChangePassword As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnUser As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnBylawView As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnError As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnDebug As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolSCript As System.Windows.Forms.ToolStripComboBox
+    Friend WithEvents btnPersonnelStrap As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnWork As System.Windows.Forms.ToolStripButton
+    Friend WithEvents btnSoundMsg As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolChangePassword As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents toolByLaw As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents btnCartabl As System.Windows.Forms.ToolStripButton
+End Class

@@ -1,0 +1,55 @@
+Partial Class frmSetting
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkRLDelete As System.Windows.Forms.CheckBox
+    Friend WithEvents chkRLPlay As System.Windows.Forms.CheckBox
+    Friend WithEvents chkRLAll As System.Windows.Forms.CheckBox
+    Friend WithEvents chkRLEdit As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSCreate As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAcSetting As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAcOnliePlay As System.Windows.Forms.CheckBox
+    Friend WithEvents pnlPermissions As System.Windows.Forms.Panel
+    Friend WithEvents gbTA As System.Windows.Forms.GroupBox
+    Friend WithEvents chkTARecordServer As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTAClient As System.Windows.Forms.CheckBox
+    Friend WithEvents chkTAArchiveServer As System.Windows.Forms.CheckBox
+    Friend WithEvents imlstLogs As System.Windows.Forms.ImageList
+    Friend WithEvents ChkAdvanced As System.Windows.Forms.CheckBox
+    Friend WithEvents gbCallCenter As System.Windows.Forms.GroupBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lblCCSec As System.Windows.Forms.Label
+    Friend WithEvents lblCCMaxDefer As System.Windows.Forms.Label
+    Friend WithEvents gbIconWinShow As System.Windows.Forms.GroupBox
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents dgv As System.Windows.Forms.DataGridView
+    Friend WithEvents gbPermissions As System.Windows.Forms.GroupBox
+    Friend WithEvents chkSRemove As System.Windows.Forms.CheckBox
+    Friend WithEvents chkSAll As System.Windows.Forms.CheckBox
+    Friend WithEvents gbCardChannel As System.Windows.Forms.GroupBox
+    Friend WithEvents btntvRefresh As System.Windows.Forms.Button
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents picSec As System.Windows.Forms.PictureBox
+    Friend WithEvents chkDecodeFSK As System.Windows.Forms.CheckBox
+    Friend WithEvents chkFullControl As System.Windows.Forms.CheckBox
+    Friend WithEvents tpEnterprise As System.Windows.Forms.TabPage
+    Friend WithEvents dgvOfflineRecordServer As System.Windows.Forms.DataGridView
+    Friend WithEvents btnDBApply As System.Windows.Forms.Button
+    Friend WithEvents BindingSource1 As System.Windows.Forms.BindingSource
+    Friend WithEvents picPleaseWait As System.Windows.Forms.PictureBox
+    Friend WithEvents colname As System.Windows.Forms.DataGridViewTextBoxColumn
+    Friend WithEvents colAll As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents colRead As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents colEdit As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents colDelete As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents colPlay As System.Windows.Forms.DataGridViewCheckBoxColumn
+    Friend WithEvents chkHardwareMaintenance As System.Windows.Forms.CheckBox
+    Friend WithEvents chkNoChannel As System.Windows.Forms.CheckBox
+    Friend WithEvents chkAllChannel As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCCAutoAdjust As System.Windows.Forms.CheckBox
+    Friend WithEvents btnCCRefresh As System.Windows.Forms.Button
+    Friend WithEvents lblcCCShiftTimeExample As System.Windows.Forms.Label
+    Friend WithEvents dRecorder As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dCC As System.Windows.Forms.DateTimePicker
+    Friend WithEvents lblcCC As System.Windows.Forms.Label
+    Friend WithEvents lblcRecorder As System.Windows.Forms.Label
+End Class

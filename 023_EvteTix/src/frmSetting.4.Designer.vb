@@ -1,0 +1,64 @@
+Partial Class frmSetting
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents lblccsp As System.Windows.Forms.Label
+    Friend WithEvents gbdblClick As System.Windows.Forms.GroupBox
+    Friend WithEvents rbProfPlay As System.Windows.Forms.RadioButton
+    Friend WithEvents rbSimple As System.Windows.Forms.RadioButton
+    Friend WithEvents chkAutoRun As System.Windows.Forms.CheckBox
+    Friend WithEvents lblcCards As System.Windows.Forms.Label
+    Friend WithEvents tpCartables As System.Windows.Forms.TabPage
+    Friend WithEvents lblcTimer As System.Windows.Forms.Label
+    Friend WithEvents lblcSysTime As System.Windows.Forms.Label
+    Friend WithEvents lblTimer As System.Windows.Forms.Label
+    Friend WithEvents lblSysTime As System.Windows.Forms.Label
+    Friend WithEvents lblDuration As System.Windows.Forms.Label
+    Friend WithEvents lblcDuration As System.Windows.Forms.Label
+    Friend WithEvents Timer1 As System.Windows.Forms.Timer
+    Friend WithEvents sfd As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents bw As System.ComponentModel.BackgroundWorker
+    Friend WithEvents cmsClient As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents ClientGetLogs As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClientGetInfo As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClientView As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LargeIconToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SmallIconToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ListToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DetailToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents imlstChannelAccess As System.Windows.Forms.ImageList
+    Friend WithEvents lblNotSave As System.Windows.Forms.Label
+    Friend WithEvents nudNotSaveAlarm As System.Windows.Forms.NumericUpDown
+    Friend WithEvents GroupBox2 As System.Windows.Forms.GroupBox
+    Friend WithEvents tcRecorderServers As System.Windows.Forms.TabControl
+    Friend WithEvents tpOfflineRecordServer As System.Windows.Forms.TabPage
+    Friend WithEvents tpOfflineChannel As System.Windows.Forms.TabPage
+    Friend WithEvents dgvOfflineChannel As System.Windows.Forms.DataGridView
+    Friend WithEvents btnPrintSetup As System.Windows.Forms.Button
+    Friend WithEvents btnRefreshPId As System.Windows.Forms.Button
+    Friend WithEvents lblArchiveNote As System.Windows.Forms.Label
+    Friend WithEvents cmbArchiveServerName As System.Windows.Forms.ComboBox
+    Friend WithEvents chkFaxDecoding As System.Windows.Forms.CheckBox
+    Friend WithEvents lblArchivePath As System.Windows.Forms.Label
+    Friend WithEvents chkFaxDetection As System.Windows.Forms.CheckBox
+    Friend WithEvents lblArchiveServerName As System.Windows.Forms.Label
+    Friend WithEvents chkArchiveSameWithDB As System.Windows.Forms.CheckBox
+    Friend WithEvents lblArchiveServerIP As System.Windows.Forms.Label
+    Friend WithEvents chkArchiveUseIP As System.Windows.Forms.CheckBox
+    Friend WithEvents lblArchiveUserName As System.Windows.Forms.Label
+    Friend WithEvents chkCodeMP3 As System.Windows.Forms.CheckBox
+    Friend WithEvents lblArchivePassword As System.Windows.Forms.Label
+    Friend WithEvents chkWithPlayer As System.Windows.Forms.CheckBox
+    Friend WithEvents lblArchiveSize As System.Windows.Forms.Label
+    Friend WithEvents chkWithAccess As System.Windows.Forms.CheckBox
+    Friend WithEvents lblArchivesizebyte As System.Windows.Forms.Label
+    Friend WithEvents btnArchiveSave As System.Windows.Forms.Button
+    Friend WithEvents lblDelMinCallSec As System.Windows.Forms.Label
+    Friend WithEvents btnRefreshArchive As System.Windows.Forms.Button
+    Friend WithEvents lblMaxSqlRowrows As System.Windows.Forms.Label
+    Friend WithEvents Label21 As System.Windows.Forms.Label
+    Friend WithEvents lblDelMinCall As System.Windows.Forms.Label
+    Friend WithEvents Label20 As System.Windows.Forms.Label
+    Friend WithEvents lblMaxSqlRow As System.Windows.Forms.Label
+
+End Class

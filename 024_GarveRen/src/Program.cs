@@ -1,0 +1,29 @@
+using System;
+using System.Windows.Forms;
+using GarveRen;
+namespace GarveRen
+{
+    static class Program
+    {
+        /// <summary>
+        /// The main entry point for the application.
+        /// </summary>
+        [STAThread]
+        static void Main()
+        {
+        string sConnectionString="server = sqlserver; uid = sa; pwd =YOUR_DB_PASSWORD; Database = NorvivexCo";
+        int iUsreID=39955;
+        string sPassword= "YOUR_ENCRYPTED_PASSWORD";
+                                                                                                             
+          Application.EnableVisualStyles();
+            Application.SetCompatibleTextRenderingDefault(false);
+       FormStoreIOTypes posAutoProductionConsumption = new FormStoreIOTypes(sConnectionString, iUsreID, sPassword);
+                  // After failed credentials the constructor has already called Close, so
+                  // Application.Run is called only if the form is not disposed.
+                  if (!posAutoProductionConsumption.IsDisposed)
+                {
+                    Application.Run(posAutoProductionConsumption);
+                }
+        }
+    }
+}
