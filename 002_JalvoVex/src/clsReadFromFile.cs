@@ -3,7 +3,7 @@ using System.IO;
 using System.Threading;
 using System.Reflection;
 using System.Linq;
-using MSINorvivexCoDBMng;
+using MSITelsaCoDBMng;
 using MSIAuthentication;
 using NorvivexCallCenterDecoderEngine;
 

@@ -5,7 +5,7 @@ using System.Threading;
 using System.Windows.Forms;
 using System.Runtime.CompilerServices;
 using System.Collections.ObjectModel;
-using PELRAVELNorvivexCoDBMng;
+using MSITelsaCoDBMng;
 using MSISQL;
 using BRIREVEL;
 

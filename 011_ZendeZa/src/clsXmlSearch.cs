@@ -6,7 +6,7 @@ using System.Reflection;
 using System.Text;
 using System.Threading;
 using System.Xml;
-using PELRAVELEncryption;
+using MSIEncryption;
 
 namespace ZendeZa
 {
@@ -41,7 +41,7 @@ namespace ZendeZa
 
 		public clsXmlSearch()
 		{
-			string str = GetTarget() + "Config\\";
+			string str = GetTarget() + "Config" + Path.DirectorySeparatorChar;
 			if (!Directory.Exists(str))
 			{
 				Directory.CreateDirectory(str);
@@ -57,9 +57,9 @@ namespace ZendeZa
 		{
 			string text = "";
 			text = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
-			if (text[text.Length - 1] != '\\')
+			if (text[text.Length - 1] != Path.DirectorySeparatorChar)
 			{
-				text += "\\";
+				text += Path.DirectorySeparatorChar;
 			}
 			return text;
 		}

@@ -14,8 +14,9 @@ namespace MachineCodeGeneratorTest {
             string machineCode = MachineCodeGenerator.CodeGenerator.GeneratedCode();
             txtBoxCode.Text = "Machine Code: " + machineCode;
             
-            // Run licensing in separate thread to avoid blocking
-            System.Threading.Tasks.Task.Run(() => {
+            // Run licensing in separate thread to avoid blocking, once the window is shown: its
+            // updates go through Invoke, which needs the window's handle.
+            this.Shown += (s, e) => System.Threading.Tasks.Task.Run(() => {
                 GetLicenseAsync(machineCode);
             });
         }
@@ -31,7 +32,7 @@ namespace MachineCodeGeneratorTest {
                 }));
                 
                 // Direct connection test
-                string serverIP = "203.0.113.10";
+                string serverIP = Properties.Settings.Default.LicenceServer;
                 int port = 1998;
                 
                 try {
@@ -179,6 +180,14 @@ namespace MachineCodeGeneratorTest {
             Text = "Machine Code & License";
             ResumeLayout(false);
             PerformLayout();
+        }
+    }
+
+    static class Program {
+        [STAThread]
+        static void Main() {
+            Application.EnableVisualStyles();
+            Application.Run(new Form1());
         }
     }
 }

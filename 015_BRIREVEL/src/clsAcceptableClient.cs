@@ -46,7 +46,8 @@ namespace BRIREVEL
         private NetworkStream m_networkStream;
 
 
-        public enum eClientState { eGetPass, eOk }
+        // The callers name the authenticated state eAuthenticated, Authenticated, Connected and eAuthencated.
+        public enum eClientState { eGetPass, eOk, eAuthenticated = eOk, Authenticated = eOk, Connected = eOk, eAuthencated = eOk }
 
 
         public TcpClient m_TCPClient = new TcpClient();

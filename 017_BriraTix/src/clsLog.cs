@@ -90,6 +90,19 @@ namespace BriraTix
         /// </summary>
         private int m_iLevelLog = 1;
         /// <summary>
+        /// The forms in which the callers pass levels, types and frames as numbers: level.normal and
+        /// eLogType.MSG pass the default filter, and type.file is the caller's frame depth.
+        /// </summary>
+        public enum eLogType { MSG = 1, Comm = 2 }
+        public enum level { normal = 1, full = 2 }
+        public enum type { file = 3 }
+        public enum FilterLevel { Log = 1 }
+        public enum LoggingLevel { BothFileAndDB }
+        public enum eReportType { INFORMING }
+        public enum eReportLevel { MEDIUM = 1 }
+        public clsLog(string strProjectName) : this(strProjectName, false, 0) { }
+        public clsLog(string strProjectName, bool bByTcp) : this(strProjectName, bByTcp, 0) { }
+        /// <summary>
         /// Daily mode. Files go under &lt;exe folder&gt;\Log\&lt;project&gt;\yyyy.MM.dd\, and the
         /// background thread drains the queue to the file.
         /// </summary>
@@ -105,7 +118,7 @@ namespace BriraTix
                 m_thLog.IsBackground = true;
                 m_bByTcp        = bByTcp;
                 m_iTcpPort      = iTcpPort;
-                m_strDirectory  = GetTarget() + @"Log\" + strProjectName + @"\";
+                m_strDirectory  = GetTarget() + "Log" + Path.DirectorySeparatorChar + strProjectName.Replace('\\', Path.DirectorySeparatorChar) + Path.DirectorySeparatorChar;
 
                 // The file and folder must exist before the thread starts, because ReadBuffer
                 // writes through m_streamWriter.
@@ -221,9 +234,9 @@ namespace BriraTix
                 {
                     m_strTodayDirectory = GetTodayDirectory();
 
-                    if (!Directory.Exists(m_strDirectory + m_strTodayDirectory + @"\"))
+                    if (!Directory.Exists(m_strDirectory + m_strTodayDirectory + Path.DirectorySeparatorChar))
                     {
-                        Directory.CreateDirectory(m_strDirectory + m_strTodayDirectory + @"\");
+                        Directory.CreateDirectory(m_strDirectory + m_strTodayDirectory + Path.DirectorySeparatorChar);
                     }
 
                     // Every subfolder of the log directory whose path does not contain today's
@@ -240,7 +253,7 @@ namespace BriraTix
                     m_strFileName = GetName();
                     // The file is opened in append mode, so reopening an existing name adds to it
                     // instead of truncating it.
-                    m_streamWriter = new StreamWriter(m_strDirectory + m_strTodayDirectory + @"\" + m_strFileName + m_strExtention, true);
+                    m_streamWriter = new StreamWriter(m_strDirectory + m_strTodayDirectory + Path.DirectorySeparatorChar + m_strFileName + m_strExtention, true);
                     m_bFileIsCreated = true;
 
 
@@ -317,11 +330,11 @@ namespace BriraTix
         private string GetTarget()
         {
             string str = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location);
-            // This guarantees a trailing backslash, because the log path is built by plain string
+            // This guarantees a trailing separator, because the log path is built by plain string
             // concatenation.
-            if (str[str.Length - 1] != '\\')
+            if (str[str.Length - 1] != Path.DirectorySeparatorChar)
             {
-                str += @"\";
+                str += Path.DirectorySeparatorChar;
             }
             return str;
         }
@@ -517,7 +530,7 @@ namespace BriraTix
             {
                 // This must build the same path that CreateFile opened. The size is read from
                 // disk, so it reflects only flushed data.
-                string strView = m_strDirectory + (m_bDaily ? m_strTodayDirectory + @"\" : "") + m_strFileName + m_strExtention;
+                string strView = m_strDirectory + (m_bDaily ? m_strTodayDirectory + Path.DirectorySeparatorChar : "") + m_strFileName + m_strExtention;
                 FileInfo f = new FileInfo(strView);
                 // Above 100 MiB (104,857,600 bytes) the file is rolled. In daily mode the new file
                 // gets a fresh timestamp name.
@@ -587,19 +600,31 @@ namespace BriraTix
         /// <summary>
         /// A period is appended to info messages.
         /// </summary>
-        public void AddReportLog(string strLog, int iLevel, int iFrame = 3)
+        public void AddReportLog(string strLog, int iLevel = 1, int iFrame = 3)
         {
             AddLog("Info", strLog + ".", iLevel, iFrame);
         }
-        public void AddSuccessfullyLog(string strLog, int iLevel, int iFrame = 3)
+        public void AddReportLog(string strLog, FilterLevel filter, LoggingLevel logging)
+        {
+            AddLog("Info", strLog + ".", (int)filter, 3);
+        }
+        public void AddReportLog(string strLog, eReportType reportType, eReportLevel reportLevel)
+        {
+            AddLog("Info", strLog + ".", (int)reportLevel, 3);
+        }
+        public void AddExceptionLog(string strLog, FilterLevel filter, LoggingLevel logging)
+        {
+            AddLog("Exception", strLog, (int)filter, 3);
+        }
+        public void AddSuccessfullyLog(string strLog, int iLevel = 1, int iFrame = 3)
         {
             AddLog("Success", strLog, iLevel, iFrame);
         }
-        public void AddErrorLog(string strLog, int iLevel, int iFrame = 3)
+        public void AddErrorLog(string strLog, int iLevel = 1, int iFrame = 3)
         {
             AddLog("Error", strLog, iLevel, iFrame);
         }
-        public void AddExceptionLog(string strLog, int iLevel, int iFrame = 3)
+        public void AddExceptionLog(string strLog, int iLevel = 1, int iFrame = 3)
         {
             AddLog("Exception", strLog, iLevel, iFrame);
         }

@@ -1,7 +1,7 @@
 Imports System.Globalization
 Imports System.ComponentModel
 
-Imports MSINorvivexCoDBMng
+Imports MSITelsaCoDBMng
 Imports NorvivexClientLogMgr
 
 Public Class AddPhoneBookUC

@@ -153,7 +153,7 @@ Public Class clsObvaLio
             End If
         Catch ex As Exception
         End Try
-        Dim oGSet As MSINorvivexCoDBMng.clsGeneralSetting = New MSINorvivexCoDBMng.clsGeneralSetting(sConnectionString)
+        Dim oGSet As MSITelsaCoDBMng.clsGeneralSetting = New MSITelsaCoDBMng.clsGeneralSetting(sConnectionString)
         m_sArchiveServer = oGSet.GetStrValue_WithoutEncription("5c8c059c-b815-4c0b-9fc2-8f2d67289dbb", 1)
         Try
             ' The table name goes through QuoteTableName and the call id has apostrophes doubled,

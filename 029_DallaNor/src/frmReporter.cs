@@ -12,7 +12,7 @@ using Microsoft.SqlServer.Management.Smo;
 using Microsoft.SqlServer.Management.Common;
 
 using MSISQL;
-using PELRAVELNorvivexCoDBMng;
+using MSITelsaCoDBMng;
 
 
 namespace DallaNor

@@ -1,5 +1,5 @@
 using PELRAVELAuthentication;
-using PELRAVELEncryption;
+using MSIEncryption;
 using BriraTix;
 using MSISQL;
 

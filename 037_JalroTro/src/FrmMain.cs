@@ -1,6 +1,6 @@
 using BriraTix;
 using BRIREVEL;
-using PELRAVELNorvivexCoDBMng;
+using MSITelsaCoDBMng;
 using MSIUDP;
 using System;
 using System.Collections.Generic;
@@ -91,7 +91,7 @@ namespace JalroTro
                 }
                 else if (strMsg.ToLower() == "connectionstring?")
                 {
-                    c.SendMsg("ConnectionString : " + PELRAVELEncryption.clsStringCipher.Encrypt(m_strNorvivexCoConnectionString, "ENCRYPTION_KEY_PLACEHOLDER"));
+                    c.SendMsg("ConnectionString : " + MSIEncryption.clsStringCipher.Encrypt(m_strNorvivexCoConnectionString, "ENCRYPTION_KEY_PLACEHOLDER"));
                     m_LogFile.AddReportLog("TCP Sent : ConnectionString : ***", 0, 3);
                 }
                 else if (strMsg.ToLower() == "projectlist?")
@@ -184,7 +184,7 @@ namespace JalroTro
             {
                 clsGeneralSetting gs = new clsGeneralSetting(m_strNorvivexCoConnectionString);
                 string strIpPort = gs.GetStrValue_WithoutEncription("cde031ae-73eb-4968-932b-df12a345266a", 1);
-                m_udpSender.Send("JalroTro:" + Environment.MachineName + "***" + strIpPort + "***" + PELRAVELEncryption.clsStringCipher.Encrypt(m_strNorvivexCoConnectionString, "ENCRYPTION_KEY_PLACEHOLDER"));
+                m_udpSender.Send("JalroTro:" + Environment.MachineName + "***" + strIpPort + "***" + MSIEncryption.clsStringCipher.Encrypt(m_strNorvivexCoConnectionString, "ENCRYPTION_KEY_PLACEHOLDER"));
             }
         }
         enum eScriptStatus

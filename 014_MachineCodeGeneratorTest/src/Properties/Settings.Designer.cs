@@ -8,5 +8,13 @@ namespace MachineCodeGeneratorTest.Properties {
                 return defaultInstance;
             }
         }
+
+        [global::System.Configuration.ApplicationScopedSettingAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("203.0.113.10")]
+        public string LicenceServer {
+            get {
+                return ((string)(this["LicenceServer"]));
+            }
+        }
     }
 }
