@@ -17,15 +17,18 @@ namespace TorbeTor
          * -3 : Exception
          */
       
-        private const int c_StaticPort = 1999;
-        private const string c_StaticIp = "203.0.113.10";
+        // The licence server and the host pinged for the internet check: appSettings "LicenceServer",
+        // "LicenceServerPort" and "InternetCheckHost" of the host's exe.config, defaults as written.
+        private static int c_StaticPort = Convert.ToInt32(System.Configuration.ConfigurationManager.AppSettings["LicenceServerPort"] ?? "1999");
+        private static string c_StaticIp = System.Configuration.ConfigurationManager.AppSettings["LicenceServer"] ?? "203.0.113.10";
+        private static string c_InternetCheckHost = System.Configuration.ConfigurationManager.AppSettings["InternetCheckHost"] ?? "8.8.8.8";
 
         public static bool CheckInternet()
         {
             try
             {
                 var ping = new System.Net.NetworkInformation.Ping();
-                string host = "8.8.8.8"; // Google Public DNS
+                string host = c_InternetCheckHost; // default: Google Public DNS
                 byte[] buffer = new byte[32];
                 int timeout = 1000; // 1 second
                 System.Net.NetworkInformation.PingOptions pingOptions = new System.Net.NetworkInformation.PingOptions();

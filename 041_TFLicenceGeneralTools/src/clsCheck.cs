@@ -50,6 +50,12 @@ namespace TFLicenceGeneralTools
             }
         }
         //--------------------------------------------------
+        static System.ServiceProcess.ServiceController[] GetServices()
+        {
+            try { return System.ServiceProcess.ServiceController.GetServices(); }
+            catch (NotImplementedException) { return new System.ServiceProcess.ServiceController[0]; } // Mono has no service manager
+        }
+        //--------------------------------------------------
         public static int GetNumber(string strConnectionString, string strModuleId, ref string strLog)
         {
             string strLicenceCode = GetLicenceCode(strConnectionString);
@@ -151,7 +157,7 @@ namespace TFLicenceGeneralTools
                             {
                                 // Store in DB for remote machines
                                 clsGeneralSetting.UpdateStrValue_WithoutEncription("da4824c3-96e3-4889-984a-8a8110f46dc1",
-                                    strMachineCode + "|" + BriraTix.clsDateTime.ConvertGorgianDateToString(DateTime.Now), strCommandTimeOut: 1);
+                                    strMachineCode + "|" + clsDateTime.ConvertGorgianDateToString(DateTime.Now), strCommandTimeOut: 1);
                                 m_logger.AddReportLog(
                                     "Updated MachineCode in settings",
                                     BriraTix.clsLog.FilterLevel.Log,
@@ -198,7 +204,7 @@ namespace TFLicenceGeneralTools
                         if (strMachineCode == "" || strMachineCode == "BadFormat")
                         {
                             // Check JalroTro service
-                            var telsaService = System.ServiceProcess.ServiceController.GetServices()
+                            var telsaService = GetServices()
                                 .FirstOrDefault(s => s.ServiceName == "JalroTro");
                             bool bServiceExists = telsaService != null;
                             bool bServiceRunning = telsaService?.Status == System.ServiceProcess.ServiceControllerStatus.Running;
@@ -233,7 +239,7 @@ namespace TFLicenceGeneralTools
                                             BriraTix.clsLog.FilterLevel.Log,
                                             BriraTix.clsLog.LoggingLevel.BothFileAndDB);
                                         clsGeneralSetting.UpdateStrValue_WithoutEncription("da4824c3-96e3-4889-984a-8a8110f46dc1",
-                                            strMachineCode + "|" + BriraTix.clsDateTime.ConvertGorgianDateToString(DateTime.Now), strCommandTimeOut: 1);
+                                            strMachineCode + "|" + clsDateTime.ConvertGorgianDateToString(DateTime.Now), strCommandTimeOut: 1);
                                         m_logger.AddReportLog(
                                             "MachineCode in settings is updated",
                                             BriraTix.clsLog.FilterLevel.Log,
@@ -394,6 +400,8 @@ namespace TFLicenceGeneralTools
             if (strLicenceCode.Length > 0)
             {
                 LicenceDS = TFLicenceDecoder.clsDecoder.Decode(strLicenceCode, ref strLog);
+                if (LicenceDS == null)
+                    return RetutnValue.Error;
 
                 m_logger.AddReportLog(string.Format("Decoded licence: MachineCode={0}, Modules={1}", LicenceDS.m_strMachineCode, LicenceDS.m_arrModule.Count, strLog),
                     BriraTix.clsLog.FilterLevel.Log, BriraTix.clsLog.LoggingLevel.BothFileAndDB);
@@ -587,7 +595,7 @@ namespace TFLicenceGeneralTools
                     {
                         m_logger.AddReportLog("Requesting trial licence", BriraTix.clsLog.FilterLevel.Log, BriraTix.clsLog.LoggingLevel.BothFileAndDB);
                         string strTrialRet = "", strLicenceCode = "";
-                        clsTcp.clsClient.GetTrialLicence(strConnectionString, strMachineCode, ref strTrialRet);
+                        BRIREVEL.clsTcp.clsClient.GetTrialLicence(strConnectionString, strMachineCode, ref strTrialRet);
                         m_logger.AddReportLog(string.Format("GetTrialLicence result: {0}", strTrialRet), BriraTix.clsLog.FilterLevel.Log, BriraTix.clsLog.LoggingLevel.BothFileAndDB);
 
                         string[] strs = strTrialRet.Split(':');

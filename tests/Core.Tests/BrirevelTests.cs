@@ -9,7 +9,7 @@ public class BrirevelTests
     public void ServerAndClientExchangeLinesAfterPasswordLogin()
     {
         int port = TestUtil.FreePort();
-        var server = new clsTcpServer(port, "Prog", "secret");
+        var server = TestUtil.Listening(new clsTcpServer(port, "Prog", "secret"), port);
         var atServer = new ConcurrentQueue<string>();
         var atClient = new ConcurrentQueue<string>();
         server.m_eventReceived += (c, msg) => atServer.Enqueue(msg);
@@ -30,7 +30,7 @@ public class BrirevelTests
     public void WrongPasswordStaysUnauthenticatedAndGetsNoBroadcast()
     {
         int port = TestUtil.FreePort();
-        var server = new clsTcpServer(port, "Prog", "secret");
+        var server = TestUtil.Listening(new clsTcpServer(port, "Prog", "secret"), port);
         var atServer = new ConcurrentQueue<string>();
         var atClient = new ConcurrentQueue<string>();
         server.m_eventReceived += (c, msg) => atServer.Enqueue(msg);
@@ -52,7 +52,7 @@ public class BrirevelTests
     public void TcpDisplayShowsTheLinesOfAProgramsConsole()
     {
         int port = TestUtil.FreePort();
-        var server = new clsTcpServer(port, "Prog", "secret");
+        var server = TestUtil.Listening(new clsTcpServer(port, "Prog", "secret"), port);
         try
         {
             using (var form = new frmTcpDisplay("127.0.0.1", port, ucTcpDisplay.eType.eLive, "Prog", "secret"))

@@ -39,7 +39,7 @@ public class ClsLogTests
     public void TcpConsoleSetsTheLevelAndPassesOtherCommandsOn()
     {
         int port = TestUtil.FreePort();
-        var log = new clsLog("Tests_Tcp", true, port);
+        var log = TestUtil.Listening(new clsLog("Tests_Tcp", true, port), port);
         var commands = new ConcurrentQueue<string>();
         log.m_eventTcpReceived += (c, msg) => commands.Enqueue(msg);
         var atClient = new ConcurrentQueue<string>();

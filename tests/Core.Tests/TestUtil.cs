@@ -20,6 +20,13 @@ static class TestUtil
         return port;
     }
 
+    /// <summary>A server listens from its own thread: clients may connect once the port is open.</summary>
+    public static T Listening<T>(T server, int port)
+    {
+        WaitFor(() => System.Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveTcpListeners().Any(e => e.Port == port));
+        return server;
+    }
+
     /// <summary>Waits for a condition, pumping window messages meanwhile.</summary>
     public static bool WaitFor(Func<bool> condition, int timeoutMs = 10000)
     {

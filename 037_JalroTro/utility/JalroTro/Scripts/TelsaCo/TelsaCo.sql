@@ -93,9 +93,9 @@ CREATE TABLE [dbo].[TF_Licence] (
 	[TF_Id] uniqueidentifier NOT NULL DEFAULT (newid()),
 	[MachineCode] nvarchar(255) NULL,
 	[LicenceCode] nvarchar(max) NULL,
-	[Block] bit NULL,
-	[Lock] bit NULL,
-	[Acceptance] int NULL,
+	[Block] int NOT NULL DEFAULT ((0)),
+	[Lock] int NOT NULL DEFAULT ((0)),
+	[Acceptance] int NOT NULL DEFAULT ((0)),
 	[Description] nvarchar(max) NULL,
 	[CompanyPersonPointer] nvarchar(50) NULL,
 	[FactorPointer] nvarchar(50) NULL,
@@ -1893,6 +1893,7 @@ GO
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblSTORE_SellFacture')
 CREATE TABLE [dbo].[tblSTORE_SellFacture] (
 	[FormID] decimal(18, 0) IDENTITY(1,1) NOT NULL,
+	[TF_Id] uniqueidentifier NULL DEFAULT (newid()),
 	[FactureNO] decimal(18, 0) NULL,
 	[FormDate] datetime NULL,
 	[Title] nvarchar(255) NULL,
