@@ -121,7 +121,7 @@ namespace LanriLio
 
             public CConfigFile()
             {
-                m_strXmlFilePath = CGeneral.GetTarget() + "Config\\THW64\\";
+                m_strXmlFilePath = Path.Combine(CGeneral.GetTarget(), "Config", "THW64") + Path.DirectorySeparatorChar;
                 m_strXmlFileName = "THW64MessageConfig.xml";
             }
             public bool ExistConfigFile()
@@ -284,6 +284,9 @@ namespace LanriLio
     		private bool m_bDisposed = false;
             public CConfigSql()
             {
+                // The first read is made here, so the constructor of CConfig can restore from SQL.
+                m_strConnectionString = ReadConnectionString();
+                m_bIsReaded = m_strConnectionString.Length > 0;
                 m_threadReader = new Thread(new ThreadStart(Thread_ReadConnectionString));
                 m_threadReader.IsBackground = true;
                 m_threadReader.Start();
@@ -685,9 +688,8 @@ namespace LanriLio
 
 			if (m_File.EmptyConfigFile())
 			{
-                // This runs right after the SQL reader thread starts. It restores anything only if
-                // that thread has already read a connection string; otherwise it returns false and
-                // m_Xml may stay null.
+                // CConfigSql has read the connection string in its constructor; without one this
+                // returns false and m_Xml may stay null.
                 LoadSql2Xml();
 			}
             else
@@ -1057,7 +1059,7 @@ namespace LanriLio
         public bool LoadXml2Sql()
         {
             m_logConfig.AddReportLog("LoadXml2Sql()", 1, 3);
-            if (m_bDisposed)
+            if (m_Sql == null)
                 return false;
 
             bool bResult = true;

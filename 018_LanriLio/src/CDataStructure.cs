@@ -16,7 +16,13 @@ namespace LanriLio
         /// This defaults to an empty list, so callers can enumerate it without a null check.
         /// </summary>
         public List<CDataStructure> m_listBitField = new List<CDataStructure>();
-        public CDataStructure(string strName, string strValue, string strValueName, List<CDataStructure> listBitField = null)
+        public CDataStructure()
+        {
+            m_strName = "";
+            m_strValue = "";
+            m_strValueName = "";
+        }
+        public CDataStructure(string strName, string strValue, string strValueName = "", List<CDataStructure> listBitField = null)
         {
             m_strName = strName;
             m_strValue = strValue;

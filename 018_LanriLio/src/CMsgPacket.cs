@@ -17,7 +17,8 @@ namespace LanriLio
     /// </summary>
     public class CMsgPacket
     {
-        public enum eTypeProject { eNotImportant, eCard, eServer, eClient };
+        public enum eTypeProject { eNotImportant, eCard, eServer, eClient,
+            None = eNotImportant, Client = eClient, Card2Service, Service2Card, Self, TelsaRecorder, Crystal, TsHW, CenterOne, MSITelsaTelephoneC };
         
         private static readonly object _lock = new object();
         public CXmlStructure.GroupModel m_Group = new CXmlStructure.GroupModel();

@@ -18,7 +18,7 @@ namespace LanriLio
         {
             // The file is read from the "Xml" folder under CGeneral.GetTarget(). The root element
             // name must equal strFileName, for example <THW64Message>.
-            string path = CGeneral.GetTarget() + @"Xml\" + strFileName + ".xml";
+            string path = Path.Combine(CGeneral.GetTarget(), "Xml", strFileName + ".xml");
             if (File.Exists(path))
             {
                 XmlSerializer xmlSerializer;
@@ -33,6 +33,8 @@ namespace LanriLio
                 {
                     foreach (CXmlStructure.GroupModel g in Groubs.GroupList)
                     {
+                        if (g.Name == CTFConst.m_GroupName_TelsaRecorder)
+                            CTFConst.m_GroupCode_TelsaRecorder = g.Code.Value;
                         foreach (CXmlStructure.SubjectModel s in g.SubjectList)
                         {
                             foreach (CXmlStructure.DataModel data in s.DataList)

@@ -34,6 +34,8 @@ namespace LanriLio
             eTelsaEncryption,
             eTelsaRecycle,
             eTelsaIVRServer,
+            JalroTro = eJalroTro,
+            JalvoVex = eJalvoVex,
         };
 
         public enum eProjectStatus
@@ -41,6 +43,10 @@ namespace LanriLio
             Start = 1,
             Stop = 0,
             Update = 2,
+            On = Start,
+            Active = Start,
+            Off = Stop,
+            NotActive = Stop,
         };
 
         /// <summary>
@@ -156,8 +162,7 @@ namespace LanriLio
                 false,
                 list);
 
-            // AddLog returns false and drops the packet while the connection string is still being
-            // read, so a Start logged right after construction may never be stored.
+            // AddLog returns false and drops the packet when no connection string is configured.
             m_sqlLog.AddLog(CSqlLog.EMainObject.None, CSqlLog.EMainObject.None, p);
             if (status == eProjectStatus.Start)
             {

@@ -38,7 +38,7 @@ namespace LanriLio
         {
             while (m_bContinue)
             {
-                Beep(2000, 400);
+                System.Console.Beep(2000, 400);
                 System.Threading.Thread.Sleep(1000);
             }
         }

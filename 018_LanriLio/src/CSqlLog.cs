@@ -79,6 +79,9 @@ namespace LanriLio
         {
             if (!m_bIsReaded)
             {
+                // The first read is made here, so a packet logged right after construction is kept.
+                m_strConnectionString = ReadConnectionString();
+                m_bIsReaded = m_strConnectionString.Length > 0;
                 m_threadReader = new Thread(Thread_ReadConnectionString);
                 m_threadReader.IsBackground = true;
                 m_threadReader.Start();

@@ -11,11 +11,17 @@ namespace LanriLio
     public class CTFConst
     {
         /// <summary>
-        /// The only mutable member. It is a static field shared by the whole process and holds 0
-        /// until something assigns it. Because it is not const, it is read at run time, unlike the
-        /// rest.
+        /// The only mutable member. It is a static field shared by the whole process: CMsgXmlReader.Read
+        /// sets it to the code of the catalogue's recorder group. Because it is not const, it is read
+        /// at run time, unlike the rest.
         /// </summary>
         public static int m_GroupCode_TelsaRecorder;
+        public const string m_GroupName_TelsaRecorder = "TelsaRecorder";
+        public static int m_GroupCode_NorvivexRecorder
+        {
+            get { return m_GroupCode_TelsaRecorder; }
+            set { m_GroupCode_TelsaRecorder = value; }
+        }
 
         // subject 屬性定義
         public class CSubjectCost

@@ -99,7 +99,7 @@ namespace LanriLio
         {
             // GetTarget() is joined with no separator, so its result must end in one for the path
             // to fall inside it.
-            string XMLFile = CGeneral.GetTarget() + "utility" + "\\TelsaHWClientTester\\Shortcuts\\THW64Shortcuts.xml";
+            string XMLFile = Path.Combine(CGeneral.GetTarget(), "utility", "TelsaHWClientTester", "Shortcuts", "THW64Shortcuts.xml");
 
             if (File.Exists(XMLFile) == true)
             {
@@ -123,7 +123,7 @@ namespace LanriLio
         }
         public static bool Write(ref string strLog, ShortcutXmlDoc shortcuts)
         {
-            string XMLFile = CGeneral.GetTarget() + "utility" + "\\TelsaHWClientTester\\Shortcuts\\THW64Shortcuts.xml";
+            string XMLFile = Path.Combine(CGeneral.GetTarget(), "utility", "TelsaHWClientTester", "Shortcuts", "THW64Shortcuts.xml");
 
             if (File.Exists(XMLFile) == true)
             {

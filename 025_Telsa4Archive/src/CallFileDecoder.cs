@@ -5,7 +5,6 @@ using System.IO;
 using BriraTix;
 using MSITelsaCoDBMng;
 using LanriLio;
-using WinSCPnet;
 
 namespace Telsa4Archive
 {

@@ -2,7 +2,6 @@ using System;
 using BriraTix;
 using MSITelsaCoDBMng;
 using LanriLio;
-using WinSCPnet;
 
 namespace Telsa4Archive
 {
