@@ -162,11 +162,13 @@ namespace ClientApp
             // "D:\Arch\" gives \\srv\D$\Arch\AI_7.
             strFolder_A = @"\\" + setting.GetArchiveServerName() + @"\" + setting.GetArchivePath() + @"AI_" + strCustomerId;
             if (strFolder_A.Contains(":")) strFolder_A = strFolder_A.Replace(":", "$");
+            strFolder_A = clsAuthentication.GetLocalPath(strFolder_A);
             m_logger.AddReportLog("strFolder_A: " + strFolder_A, 1, 3);
 
 
             strFolder_D = @"\\" + setting.GetArchiveServerName() + @"\" + setting.GetArchivePath() + @"AI_LLM";
             if (strFolder_D.Contains(":")) strFolder_D = strFolder_D.Replace(":", "$");
+            strFolder_D = clsAuthentication.GetLocalPath(strFolder_D);
             m_logger.AddReportLog("strFolder_D: "+ strFolder_D, 1, 3);
 
 

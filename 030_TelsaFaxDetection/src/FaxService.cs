@@ -94,7 +94,7 @@ namespace TelsaFaxDetection
         }
 
         /// <summary>
-        /// Folder of the running assembly, with a trailing backslash so file names can be appended
+        /// Folder of the running assembly, with a trailing separator so file names can be appended
         /// directly. This keeps file lookups independent of the service's working directory.
         /// </summary>
         private string GetTarget()
@@ -103,8 +103,8 @@ namespace TelsaFaxDetection
             Assembly currentAssem = Assembly.GetExecutingAssembly();
             strTarget = Path.GetDirectoryName(currentAssem.Location);
             if (strTarget.Length > 0)
-                if (!strTarget.EndsWith(@"\"))
-                    strTarget += @"\";
+                if (!strTarget.EndsWith(Path.DirectorySeparatorChar.ToString()))
+                    strTarget += Path.DirectorySeparatorChar;
 
             return strTarget;
         }
@@ -194,6 +194,12 @@ namespace TelsaFaxDetection
                 Thread.Sleep(1000);
             }
 
+            ClassifyCalls(strServerName);
+        }
+
+        private void ClassifyCalls(string strServerName)
+        {
+            string strLog = "";
             // Each pass takes every call with IsFax null. A handled row gets a non-null IsFax and
             // leaves the queue, while rows that throw or fail to update stay null and come back on
             // the next pass. Sleeping happens only when nothing was found.
@@ -237,6 +243,7 @@ namespace TelsaFaxDetection
                                     strPath = strMachinePath + @"\" + strPath.Replace(":", "$");
                                 }
                             }
+                            strPath = MSIAuthentication.clsAuthentication.GetLocalPath(strPath);
 
                             if (m_Sql.GetFaxDetectionSetting(iChannelID, ref strLog))
                             {

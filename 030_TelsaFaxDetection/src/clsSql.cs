@@ -100,9 +100,8 @@ namespace TelsaFaxDetection
         }
 
         /// <summary>
-        /// Returns false when the query fails, the channel is missing or FaxDetection is false;
-        /// only the first case fills strLog. A null FaxDetection gives an empty string, which
-        /// Convert.ToBoolean rejects by throwing.
+        /// Returns false when the query fails, the channel is missing or FaxDetection is false or
+        /// null; only the first case fills strLog.
         /// </summary>
         public bool GetFaxDetectionSetting(int iChannelId, ref string strLog)
         {
@@ -113,7 +112,7 @@ namespace TelsaFaxDetection
                 if (tbl.Rows.Count == 0)
                     return false;
                 else
-                    return Convert.ToBoolean(tbl.Rows[0]["FaxDetection"].ToString());
+                    return tbl.Rows[0]["FaxDetection"] != DBNull.Value && Convert.ToBoolean(tbl.Rows[0]["FaxDetection"].ToString());
             }
             else
                 return false;

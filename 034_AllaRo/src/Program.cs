@@ -218,9 +218,7 @@ namespace AllaRo
                             if (resultData1.ContainsKey("gpu_time"))
                                 resultData["gpu_time"] = resultData1["gpu_time"];
 
-                            // Replace acts on every ".ai" in the full path, including directory
-                            // names, not only the extension.
-                            string json10 = file.Replace(".ai", ".json");
+                            string json10 = Path.ChangeExtension(file, ".json");
                             File.WriteAllText(json10, JsonConvert.SerializeObject(resultData));
                             // The source is deleted only after the .json is written. If the write
                             // fails, the .ai stays and is retried on the next pass.
@@ -259,8 +257,8 @@ namespace AllaRo
 
                             Directory.CreateDirectory(Path.GetDirectoryName(improvedDir));
                             // The successful output is renamed from .json to .ai, which marks it
-                            // as processed. Replace also hits ".json" inside folder names.
-                            improvedDir = improvedDir.Replace(".json", ".ai");
+                            // as processed.
+                            improvedDir = Path.ChangeExtension(improvedDir, ".ai");
 
                             // File.Move on .NET Framework throws if the target exists, so an
                             // earlier result is removed first.

@@ -363,7 +363,7 @@ CREATE TABLE [dbo].[OfflineFax] (
 )
 GO
 
--- OfflineCallInfo: Calls (030, 026, 027, 023 read this table).
+-- OfflineCallInfo: Calls (030, 026, 027, 023 read this table). IsFax holds the verdict of 030: NULL unchecked, 0 no fax, 1 fax, 2 error, -1 detection off for the channel.
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'OfflineCallInfo')
 CREATE TABLE [dbo].[OfflineCallInfo] (
 	[TF_Id] uniqueidentifier NOT NULL DEFAULT (newid()),
@@ -397,7 +397,7 @@ CREATE TABLE [dbo].[OfflineCallInfo] (
 	[PlayLock] bit NULL,
 	[CartablID] int NULL,
 	[FaxID] uniqueidentifier NULL,
-	[IsFax] bit NULL,
+	[IsFax] int NULL,
 	[IsDeleted] bit NULL,
 	[IsProcessed] bit NULL,
 	[IsArchived] bit NULL,
