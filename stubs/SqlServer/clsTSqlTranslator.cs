@@ -257,7 +257,7 @@ namespace SqlServer
         static readonly HashSet<string> s_Operand = new HashSet<string>(StringComparer.OrdinalIgnoreCase) {
             "SELECT", "FROM", "WHERE", "AND", "OR", "NOT", "ON", "AS", "THEN", "ELSE", "WHEN", "LIKE", "IN", "IS", "SET", "BY", "VALUES", "CASE", "END", "HAVING", "JOIN", "RETURN", "BETWEEN", "EXISTS", "TOP", "DISTINCT", "NULL" };
 
-        /// <summary>Marks the '+' that join strings: next to a string literal, or next to a '+' so marked.</summary>
+        /// <summary>Marks the '+' that join strings: next to a string literal or a CASE of strings, or next to a '+' so marked.</summary>
         static HashSet<int> StringPlus(List<clsToken> t, int iFrom, int iTo)
         {
             HashSet<int> set = new HashSet<int>();
@@ -272,11 +272,19 @@ namespace SqlServer
                     if (set.Contains(p)) continue;
                     int l = OperandStart(t, p - 1, iFrom), r = OperandEnd(t, p + 1, iTo);
                     bool bStr = (p - 1 >= iFrom && t[p - 1].m_eKind == eTok.Str) || (p + 1 < iTo && t[p + 1].m_eKind == eTok.Str)
-                        || (l - 1 >= iFrom && set.Contains(l - 1)) || (r < iTo && set.Contains(r));
+                        || (l - 1 >= iFrom && set.Contains(l - 1)) || (r < iTo && set.Contains(r)) || StringCase(t, l, p) || StringCase(t, p + 1, r);
                     if (bStr) { set.Add(p); bChanged = true; }
                 }
             }
             return set;
+        }
+
+        /// <summary>A CASE .. END from i that gives strings.</summary>
+        static bool StringCase(List<clsToken> t, int i, int iEnd)
+        {
+            for (int k = i; i >= 0 && k + 1 < iEnd && t[i].Is("CASE"); k++)
+                if (t[k].Is("THEN") && t[k + 1].m_eKind == eTok.Str) return true;
+            return false;
         }
 
         static int OperandStart(List<clsToken> t, int i, int iFrom)
