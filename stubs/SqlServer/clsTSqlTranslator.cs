@@ -282,7 +282,8 @@ namespace SqlServer
         /// <summary>A CASE .. END from i that gives strings.</summary>
         static bool StringCase(List<clsToken> t, int i, int iEnd)
         {
-            for (int k = i; i >= 0 && k + 1 < iEnd && t[i].Is("CASE"); k++)
+            if (i < 0 || i >= iEnd || !t[i].Is("CASE")) return false;
+            for (int k = i; k + 1 < iEnd; k++)
                 if (t[k].Is("THEN") && t[k + 1].m_eKind == eTok.Str) return true;
             return false;
         }

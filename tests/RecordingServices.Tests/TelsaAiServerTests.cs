@@ -40,6 +40,8 @@ public class TelsaAiServerTests : IClassFixture<clsSqlServerFixture>, IDisposabl
 
     public void Dispose()
     {
+        // The program's log also serves itself on a TCP port; later tests log into the closed one.
+        ((BriraTix.clsLog)Get(m_Program, "m_logger")).Close();
         m_Ssh.Dispose();
         Process.Start("rm", "-rf " + m_strRoot).WaitForExit();
     }
