@@ -35,7 +35,8 @@ namespace Telsa4Centralizer
         private static void Main(string[] args)
         {
             // The first command-line argument is the connection string; running without arguments
-            // throws here.
+            // throws here. Ctrl+C (or SIGINT) stops the program through OnStop.
+            Console.CancelKeyPress += (s, e) => OnStop();
             OnStart(args[0], 0, "", 0);
         }
 
@@ -87,7 +88,7 @@ namespace Telsa4Centralizer
         /// <summary>
         /// قطع کردن ارتباط با بانک در زمان بسته شدن برنامه
         /// </summary>
-        public void OnStop()
+        public static void OnStop()
         {
             try
             {
@@ -230,12 +231,10 @@ namespace Telsa4Centralizer
         {
             m_timerGetNumber.Interval = 1000;
             m_timerGetNumber.Elapsed += M_timerGetNumber_Elapsed;
-            // Every minute a subject 100 packet is sent to the recorder; this timer starts in the
-            // constructor, before m_TcpClient exists, so an elapsed tick with no client throws
-            // inside the timer thread.
+            // Every minute a subject 100 packet is sent to the recorder; the timer starts with the
+            // first client (SetActivationState).
             m_timerCallWindowStatus.Interval = 60000;
             m_timerCallWindowStatus.Elapsed += M_timerCallWindowStatus_Elapsed;
-            m_timerCallWindowStatus.Start();
         }
 
         private void M_timerCallWindowStatus_Elapsed(object sender, System.Timers.ElapsedEventArgs e)
@@ -360,6 +359,7 @@ namespace Telsa4Centralizer
             {
                 m_TcpClient = new clsTcpClient(m_strServerName, 2001, "CLIENT_PASSWORD_PLACEHOLDER", false);
                 m_TcpClient.m_eventReceived += m_Client_Rec;
+                m_timerCallWindowStatus.Start();
             }
             else if (m_bPreStateActivation == true && m_bCurStateActivation == false)
             {

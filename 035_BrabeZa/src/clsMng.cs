@@ -647,9 +647,9 @@ namespace BrabeZa
                                         if (m_listWindows.Contains(w))
                                         {
                                             // Close raises m_evtCloseWin, which removes and
-                                            // disposes the window. It then goes on to receive
-                                            // SetCallType and SetColor below.
+                                            // disposes the window: nothing more is set on it.
                                             w.Close();
+                                            return true;
                                         }
                                         else
                                         {
@@ -789,8 +789,7 @@ namespace BrabeZa
 
                                 
                                 // The window closes only when the call is neither ringing, talking
-                                // nor held. The number and phonebook updates below still run on
-                                // the closed window.
+                                // nor held; the number and phonebook updates below are then skipped.
                                 if (strConversation == "No" && strHold == "No" && strRing == "No")
                                 {
                                     // **CRITICAL: Check if window is still in list before attempting to close**
@@ -801,6 +800,7 @@ namespace BrabeZa
                                             w.Close();
                                         }
                                     }
+                                    return true;
                                 }
                                 if (strCallerId.Length != 0)
                                 {
@@ -883,8 +883,14 @@ namespace BrabeZa
             m_PopupLog.AddReportLog("Start connecting to Telsa4Centralizer on " + strTelsServerName + ":" + iPort.ToString(), 1, 3);
             m_MainJobDelegate = new MainJobDelegate(OnMainJobDelegate);
             
-            while (true)
+            while (m_bContinue)
             {
+                // The client of the last connection is let go before a new one is made.
+                if (m_TcpClient != null)
+                {
+                    m_TcpClient.m_eventReceived -= new clsTcpClient.RecHandler(m_Client_Rec);
+                    m_TcpClient.Dispose();
+                }
                 m_TcpClient = new clsTcpClient(strTelsServerName, iPort, "telsa");
                 bool Connected_ = false;
                 while (!Connected_)
@@ -898,6 +904,7 @@ namespace BrabeZa
                     {
                         m_PopupLog.AddReportLog("Disconnected from " + strTelsServerName + ":" + iPort.ToString(), 1, 3);
                         await Task.Delay(30000);
+                        if (!m_bContinue) return;
                         m_PopupLog.AddReportLog("try reconnecting to Telsa4Centralizer on " + strTelsServerName + ":" + iPort.ToString(), 1, 3);
                         // Connect is called on the old client, which is then disposed and replaced
                         // by a fresh one. Connected_ is only set once IsConnected on the new
@@ -905,31 +912,27 @@ namespace BrabeZa
                         m_TcpClient.Connect(strTelsServerName, iPort);
                         m_TcpClient?.Dispose();  //if  existed Call Dispose() on current object
                         m_TcpClient = new clsTcpClient(strTelsServerName, iPort, "telsa");
-                        // The client created here is subscribed once in this loop and again after
-                        // it, so packets from it are delivered twice unless the duplicates are
-                        // removed.
-                        m_TcpClient.m_eventReceived += new clsTcpClient.RecHandler(m_Client_Rec);
                     }
                 }
-                m_TcpClient.m_eventReceived += new clsTcpClient.RecHandler(m_Client_Rec);
                 GetScreen();
                 string strLog = "";
                 // The message XML must load before any packet is parsed, because m_XmlGroupSubject
                 // is read by both the filter and the decoder.
                 if (CMsgXmlReader.Read(ref strLog, ref m_XmlGroupSubject, "THW64Message"))
                 {
-                    // Start async message processing task for lifecycle observability
-                    _cts = new CancellationTokenSource();
-                    _signal = new SemaphoreSlim(0, Int32.MaxValue);
-                    _processingTask = Task.Run(() => ProcessMessagesAsync(_cts.Token));
+                    // Start async message processing task for lifecycle observability; the task of
+                    // the last connection is cancelled first.
+                    RestartProcessing();
                     m_PopupLog.AddReportLog($"Started async message processing task (Task ID: {_processingTask.Id})", 1, 3);
+                    // Packets are taken once the catalogue is read and the processing task runs.
+                    m_TcpClient.m_eventReceived += new clsTcpClient.RecHandler(m_Client_Rec);
                 }
                 else
                 {
                     MessageBox.Show("Can not read Xml File, " + strLog);
                     return;
                 }
-                while (m_TcpClient.IsConnected == true)
+                while (m_bContinue && m_TcpClient.IsConnected == true)
                 {
                     await Task.Delay(5000);
                 }
@@ -1214,10 +1217,9 @@ namespace BrabeZa
             List<clsRecordServer> lst = new List<clsRecordServer>();
             try
             {
-                // The cached id is lower-cased but the argument is not, so an id with upper-case
-                // letters always misses the cache. Each miss queries again and appends the results
-                // to the cache.
-                clsRecordServer rs = m_listRecorderServer.FirstOrDefault(m => m.m_strTFId.ToLower() == strRecorderServerTF_Id);
+                // Ids are compared without case; a miss queries again and appends the results to
+                // the cache.
+                clsRecordServer rs = m_listRecorderServer.FirstOrDefault(m => m.m_strTFId.ToLower() == strRecorderServerTF_Id.ToLower());
                 if (rs != null)
                 {
                     lst.Add(rs);
@@ -1320,7 +1322,8 @@ namespace BrabeZa
             {
                 // Logs are keyed by card and channel and created on first use. The list is touched
                 // only from the GUI thread through OnMainJobDelegate.
-                clsChannelLog clsLog = m_listPerChannelLog.FirstOrDefault(m => m.m_iCardNumber == iCard && m.m_iChannelNumber == iChannel);
+                // clsChannelLog keeps the channel one-based.
+                clsChannelLog clsLog = m_listPerChannelLog.FirstOrDefault(m => m.m_iCardNumber == iCard && m.m_iChannelNumber == iChannel + 1);
                 if (clsLog != null)
                 {
                     clsLog.m_LogFile.AddReportLog(strLog, 1, 3);
