@@ -183,10 +183,11 @@ namespace Telsa4Centralizer.Tests
             m_F.Sql("INSERT INTO tblIMS_PersonnelInternalTel (iUserId, chTel) VALUES (5, '201')");
             m_F.Sql("UPDATE GeneralSetting SET IntValue = 2 WHERE SettingId = 'b075e31c-51b2-4278-b71f-0718e062d116'");
             WaitPortFree(4023);
-            int iClients = 0;
+            int iClients = 0, iGone = 0;
             using (clsTcpServer callCenter = new clsTcpServer(4023))
             {
                 callCenter.m_eventClientConnect += c => Interlocked.Increment(ref iClients);
+                callCenter.m_eventClientDisconnect += c => Interlocked.Increment(ref iGone);
                 try
                 {
                     using (clsPopupHost host = new clsPopupHost(m_F.m_strConnection, m_cUserTF_Id, 5))
@@ -205,6 +206,8 @@ namespace Telsa4Centralizer.Tests
                         callCenter.SendMsgToAllAuthenticationClient(CallCenterLine("201", "No"));
                         Assert.True(WaitFor(() => host.Popups().Length == 0));
                     }
+                    // ExitPopUp (in the host's Dispose) lets the server go.
+                    Assert.True(WaitFor(() => iGone == 1));
                 }
                 finally
                 {
