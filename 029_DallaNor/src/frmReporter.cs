@@ -106,8 +106,8 @@ namespace DallaNor
 
                 // Scales to 0–100 because the designer leaves Minimum and Maximum at their
                 // defaults. Example: iValue 3 of iMaxValue 12 gives 25. A maximum of 0 has already
-                // hidden the bar before this division is reached.
-                pb.Value = (100 * iValue) / iMaxValue;
+                // hidden the bar before this division is reached; a value past the maximum shows 100.
+                pb.Value = Math.Max(0, Math.Min(100, (100 * iValue) / iMaxValue));
             }
         }
 
@@ -169,20 +169,29 @@ namespace DallaNor
         #region general methods
 
         /// <summary>
-        /// Runs on the worker thread. Only e_0 has conversion steps.
+        /// Runs on the worker thread. Only e_0 has conversion steps. A failure outside the per-table
+        /// steps is reported in red; the Close button is shown in every case.
         /// </summary>
         private void ReversionFunc()
         {
             AddReport("Start ...", eReportResult.eYellow);
 
-            switch (m_eVersion)
+            try
             {
-                case eVersion.e_0:
-                        Convert0To1();
-                        break;
-                case eVersion.e_1:
-                        break;
+                switch (m_eVersion)
+                {
+                    case eVersion.e_0:
+                            Convert0To1();
+                            break;
+                    case eVersion.e_1:
+                            break;
+                }
             }
+            catch (Exception ex)
+            {
+                AddReport("error : " + ex.Message, eReportResult.eRed);
+            }
+            SetEnable(this.btnClose, true);
         }
 
         #endregion
@@ -446,7 +455,7 @@ namespace DallaNor
 
                             if (strError.Length == 0)
                             {
-                                iMaxiCd = Convert.ToInt32(dsMaxiCd.Tables[0].Rows[0][0].ToString());
+                                iMaxiCd = Convert.IsDBNull(dsMaxiCd.Tables[0].Rows[0][0]) ? 0 : Convert.ToInt32(dsMaxiCd.Tables[0].Rows[0][0].ToString());
                                 iMaxiCd++; 
 
                                 // Single quotes are doubled to form a T-SQL string literal, so a'b
@@ -534,7 +543,7 @@ namespace DallaNor
 
                     if (strError.Length == 0)
                     {
-                        iMaxiId = Convert.ToInt32(dsMaxiCd.Tables[0].Rows[0][0].ToString());
+                        iMaxiId = Convert.IsDBNull(dsMaxiCd.Tables[0].Rows[0][0]) ? 0 : Convert.ToInt32(dsMaxiCd.Tables[0].Rows[0][0].ToString());
                         iMaxiId++;
 
                         // A null or "0" iCId means no parent and is stored as 0.

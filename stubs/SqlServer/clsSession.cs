@@ -58,8 +58,23 @@ namespace SqlServer
             Sql("CREATE TEMP VIEW INFORMATION_SCHEMA_TABLES AS SELECT " + strCat + " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, CASE type WHEN 'view' THEN 'VIEW' ELSE 'BASE TABLE' END AS TABLE_TYPE FROM main.sqlite_master WHERE type IN ('table', 'view') AND name NOT LIKE 'sqlite%'");
             string strBase = "lower(trim(CASE WHEN instr(p.type, '(') > 0 THEN substr(p.type, 1, instr(p.type, '(') - 1) ELSE p.type END))";
             Sql("CREATE TEMP VIEW INFORMATION_SCHEMA_COLUMNS AS SELECT " + strCat + " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, m.name COLLATE NOCASE AS TABLE_NAME, p.name COLLATE NOCASE AS COLUMN_NAME, p.cid + 1 AS ORDINAL_POSITION, p.dflt_value AS COLUMN_DEFAULT, CASE WHEN p.\"notnull\" THEN 'NO' ELSE 'YES' END AS IS_NULLABLE, "
-                + strBase + " AS DATA_TYPE, CASE WHEN (" + strBase + " LIKE '%char' OR " + strBase + " LIKE '%binary') AND instr(p.type, '(') > 0 THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) END AS CHARACTER_MAXIMUM_LENGTH"
+                + "CASE " + strBase + " WHEN 'integer' THEN 'int' ELSE " + strBase + " END AS DATA_TYPE, CASE WHEN (" + strBase + " LIKE '%char' OR " + strBase + " LIKE '%binary') AND instr(p.type, '(') > 0 THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) END AS CHARACTER_MAXIMUM_LENGTH, "
+                + "CASE WHEN " + strBase + " IN ('decimal', 'numeric') THEN CASE WHEN instr(p.type, '(') > 0 THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) ELSE 18 END END AS NUMERIC_PRECISION, "
+                + "CASE WHEN " + strBase + " IN ('decimal', 'numeric') THEN CASE WHEN instr(p.type, ',') > 0 THEN CAST(substr(p.type, instr(p.type, ',') + 1) AS INTEGER) ELSE 0 END END AS NUMERIC_SCALE"
                 + " FROM main.sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' AND m.name NOT LIKE 'sqlite%'");
+            // Keys, named as the schema script names them: PK_<table>, FK_<table>_<referenced table>.
+            string strTables = " FROM main.sqlite_master m JOIN ";
+            string strWhere = " WHERE m.type = 'table' AND m.name NOT LIKE 'sqlite%'";
+            Sql("CREATE TEMP VIEW key_columns_ AS SELECT 'PK_' || m.name COLLATE NOCASE AS CONSTRAINT_NAME, m.name COLLATE NOCASE AS TABLE_NAME, p.name COLLATE NOCASE AS COLUMN_NAME, p.pk AS ORDINAL_POSITION, 'PRIMARY KEY' AS CONSTRAINT_TYPE, NULL AS REFERENCED_TABLE, NULL AS UPDATE_RULE, NULL AS DELETE_RULE"
+                + strTables + "pragma_table_info(m.name) p" + strWhere + " AND p.pk > 0 UNION ALL "
+                // A primary key added by ALTER TABLE stands as the unique index of its constraint name (AlterTable).
+                + "SELECT i.name, m.name, c.name, c.seqno + 1, 'PRIMARY KEY', NULL, NULL, NULL" + strTables + "pragma_index_list(m.name) i JOIN pragma_index_info(i.name) c" + strWhere + " AND i.origin = 'c' AND i.name LIKE 'PK%' UNION ALL "
+                + "SELECT 'FK_' || m.name || '_' || f.\"table\", m.name, f.\"from\", f.seq + 1, 'FOREIGN KEY', f.\"table\", f.on_update, f.on_delete" + strTables + "pragma_foreign_key_list(m.name) f" + strWhere);
+            string strCatalog = strCat + " AS CONSTRAINT_CATALOG, 'dbo' AS CONSTRAINT_SCHEMA, CONSTRAINT_NAME, " + strCat + " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME";
+            Sql("CREATE TEMP VIEW INFORMATION_SCHEMA_KEY_COLUMN_USAGE AS SELECT " + strCatalog + ", COLUMN_NAME, ORDINAL_POSITION FROM key_columns_");
+            Sql("CREATE TEMP VIEW INFORMATION_SCHEMA_TABLE_CONSTRAINTS AS SELECT DISTINCT " + strCatalog + ", CONSTRAINT_TYPE FROM key_columns_");
+            Sql("CREATE TEMP VIEW INFORMATION_SCHEMA_REFERENTIAL_CONSTRAINTS AS SELECT DISTINCT " + strCat + " AS CONSTRAINT_CATALOG, 'dbo' AS CONSTRAINT_SCHEMA, CONSTRAINT_NAME, " + strCat + " AS UNIQUE_CONSTRAINT_CATALOG, 'dbo' AS UNIQUE_CONSTRAINT_SCHEMA, 'PK_' || REFERENCED_TABLE AS UNIQUE_CONSTRAINT_NAME, UPDATE_RULE, DELETE_RULE FROM key_columns_ WHERE CONSTRAINT_TYPE = 'FOREIGN KEY'");
+            Sql("CREATE TEMP VIEW sys_identity_columns AS SELECT m.rowid AS object_id, p.name COLLATE NOCASE AS name" + strTables + "pragma_table_info(m.name) p" + strWhere + " AND p.pk = 1 AND upper(p.type) = 'INTEGER' AND m.sql LIKE '%AUTOINCREMENT%'");
             Sql("CREATE TEMP TABLE sysdatabases (name nvarchar(128) COLLATE NOCASE, dbid smallint, filename nvarchar(260), crdate datetime, cmptlevel tinyint)");
         }
 
@@ -265,12 +280,16 @@ namespace SqlServer
                 string strKind = Word(t, i + 3);
                 if (strKind == "PRIMARY" || strKind == "UNIQUE")
                 {
+                    if (strKind == "PRIMARY" && Convert.ToInt64(m_db.Scalar("SELECT count(*) FROM key_columns_ WHERE TABLE_NAME = @t AND CONSTRAINT_TYPE = 'PRIMARY KEY'", new Dictionary<string, object> { { "@t", strTable.Trim('"') } })) > 0)
+                        throw new clsSqlError(1779, "Table '" + strTable.Trim('"') + "' already has a primary key defined on it.");
                     int p = i; while (p < t.Count && !t[p].IsOp("(")) p++;
                     int e = clsTSqlTranslator.Close(t, p);
                     string strCols = string.Join(", ", t.GetRange(p + 1, e - p - 2).Where(x => x.m_eKind == eTok.Name || (x.m_eKind == eTok.Word && !x.Is("ASC") && !x.Is("DESC"))).Select(x => clsTSqlTranslator.Quote(x.m_strText)));
                     Run1("CREATE UNIQUE INDEX " + clsTSqlTranslator.Quote(t[i + 2].m_strText) + " ON " + strTable + " (" + strCols + ")", 0);
                     return;
                 }
+                if (strKind == "FOREIGN" && Convert.ToInt64(m_db.Scalar("SELECT count(*) FROM key_columns_ WHERE CONSTRAINT_NAME = @n", new Dictionary<string, object> { { "@n", t[i + 2].m_strText } })) > 0)
+                    throw new clsSqlError(2714, "There is already an object named '" + t[i + 2].m_strText + "' in the database.");
                 Done(0, 0, false);    // FOREIGN KEY / DEFAULT .. FOR: SQLite takes these only in CREATE TABLE
                 return;
             }
