@@ -43,6 +43,8 @@ Public Class frmHelp
                 Me.Size = m_UnAccessedSize
                 lblg.Visible = False
                 lblGPortHelp.Visible = False
+            Else
+                Me.Size = m_AccessedSize
             End If
 
         Catch ex As Exception
@@ -84,8 +86,8 @@ Public Class frmHelp
         Dim sFile As String
         Try
             ' The file name comes from the clicked link's Tag, so every link using this handler
-            ' needs a Tag naming a file under utility\help.
-            sFile = Application.StartupPath + "\utility\help\" + sender.Tag
+            ' needs a Tag naming a file under utility/help.
+            sFile = IO.Path.Combine(Application.StartupPath, "utility", "help", sender.Tag)
             System.Diagnostics.Process.Start(sFile)
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
@@ -149,6 +151,46 @@ Public Class frmHelp
 
     End Sub
 
+
+    Private m_lstServerLabels As New List(Of Label)
+    Private m_arNetServers As ArrayList
+
+    Private Sub bwNetWork_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwNetWork.DoWork
+        e.Result = New NorvivexNetUtils.clsNorvivexNetUtils().EnumNetServer()
+    End Sub
+
+    Private Sub bwNetWork_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwNetWork.RunWorkerCompleted
+        m_arNetServers = TryCast(e.Result, ArrayList)
+        ShowNetworkState()
+    End Sub
+
+    ''' <summary>
+    ''' The record servers that bwInit read, one line each (name and address) below the legend.
+    ''' </summary>
+    Private Sub bwInit_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwInit.RunWorkerCompleted
+        Dim dt As DataTable = TryCast(e.Result, DataTable)
+        If dt Is Nothing Then Exit Sub
+        For i As Integer = 0 To dt.Rows.Count - 1
+            Dim lbl As New Label With {.AutoSize = True, .Location = New Point(13, 310 + 20 * i), .Name = "lblServer" & i.ToString,
+                                       .Text = dt.Rows(i)("ServerName").ToString & "  " & dt.Rows(i)("ServerIP").ToString, .Tag = dt.Rows(i)("ServerName").ToString}
+            pnlFarsi.Controls.Add(lbl)
+            m_lstServerLabels.Add(lbl)
+        Next
+        ShowNetworkState()
+    End Sub
+
+    ''' <summary>
+    ''' A record server found on the network (bwNetWork) is shown green, one not found red.
+    ''' </summary>
+    Private Sub ShowNetworkState()
+        If m_arNetServers Is Nothing Then Exit Sub
+        For Each lbl As Label In m_lstServerLabels
+            lbl.ForeColor = Color.Red
+            For Each host As NorvivexNetUtils.HostServer In m_arNetServers
+                If UCase(host.Name) = UCase(lbl.Tag) Then lbl.ForeColor = Color.Green
+            Next
+        Next
+    End Sub
 
     Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Me.Close()

@@ -100,7 +100,7 @@ Partial Public Class frmSetting
 
         ElseIf CidRadioButton.Checked Then
             m_tblClientSetting.iShowIconWindow = 2 'DAL.IconWinShow.onlinecid
-        ElseIf WelneNex.Checked Then
+        ElseIf DiallingRadioButton.Checked Then
             m_tblClientSetting.iShowIconWindow = 0 'DAL.IconWinShow.offlinedialling
         ElseIf AllRadioButton.Checked Then
             m_tblClientSetting.iShowIconWindow = 10 'DAL.IconWinShow.all
@@ -180,7 +180,7 @@ Partial Public Class frmSetting
 
     Private Function ImplementSetting() As Boolean
         m_tblClientSetting = UcSettingManagement1.m_db
-        Dim sKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.OpenSubKey(conRegKey, True)
+        Dim sKey As Microsoft.Win32.RegistryKey = My.Computer.Registry.CurrentUser.CreateSubKey(conRegKey)
         ' The value is written only when absent and deleted only when present.
         ' RegistryKey.DeleteValue throws when the value does not exist.
         If m_tblClientSetting.bAutoRun Then
@@ -227,7 +227,7 @@ Partial Public Class frmSetting
                 Case 2 'DAL.IconWinShow.onlinecid
                     CidRadioButton.Checked = True
                 Case 0 'DAL.IconWinShow.offlinedialling
-                    WelneNex.Checked = True
+                    DiallingRadioButton.Checked = True
                 ' Only this mode enables LongTimeNumericUpDown. It is disabled above for every
                 ' other mode.
                 Case 17
@@ -239,7 +239,7 @@ Partial Public Class frmSetting
             chkShowIcon.Checked = False
             AllRadioButton.Enabled = False
             CidRadioButton.Enabled = False
-            WelneNex.Enabled = False
+            DiallingRadioButton.Enabled = False
             LongtimeRadioButton.Enabled = False
         End If
         chkAutoRun.Checked = m_tblClientSetting.bAutoRun
@@ -481,7 +481,7 @@ L0:
     Private Sub btnSqlServer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSqlServer.Click
         RaiseEvent OnWantReconnectToSql(SqlServerName)
     End Sub
-    Private Sub AutoRunRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkpoll.CheckedChanged, rbFarsi.CheckedChanged, rbEnglish.CheckedChanged, WelneNex.CheckedChanged, HighRadioButton.CheckedChanged, MedumRadioButton.CheckedChanged, NoneRadioButton.CheckedChanged, chkTARecordServer.CheckedChanged, chkTAClient.CheckedChanged, chkTAArchiveServer.CheckedChanged, rbProfPlay.CheckedChanged, rbSimple.CheckedChanged
+    Private Sub AutoRunRadioButton_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkpoll.CheckedChanged, rbFarsi.CheckedChanged, rbEnglish.CheckedChanged, DiallingRadioButton.CheckedChanged, HighRadioButton.CheckedChanged, MedumRadioButton.CheckedChanged, NoneRadioButton.CheckedChanged, chkTARecordServer.CheckedChanged, chkTAClient.CheckedChanged, chkTAArchiveServer.CheckedChanged, rbProfPlay.CheckedChanged, rbSimple.CheckedChanged
         If Not ApplyButton.Enabled Then ApplyButton.Enabled = True
     End Sub
     Private Sub LongTimeNumericUpDown_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WidthNumericUpDown.ValueChanged

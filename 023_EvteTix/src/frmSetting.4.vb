@@ -292,9 +292,9 @@ Partial Public Class frmSetting
                 If Not tvUser.SelectedNode Is Nothing Then
                     Me.EditSelectedUser(tvUser.SelectedNode.Text, tvUser.SelectedNode.Tag(0))
                 Else
-                    ' gbPermissions.Tag holds the key of the last edited node, used when the tree
-                    ' selection has been lost.
-                    Me.EditSelectedUser(tvUser.Nodes.Item(gbPermissions.Tag).Text, tvUser.Nodes.Item(gbPermissions.Tag).Tag(0))
+                    ' gbPermissions.Tag holds the last edited node, used when the tree selection
+                    ' has been lost.
+                    Me.EditSelectedUser(CType(gbPermissions.Tag, TreeNode).Text, CType(gbPermissions.Tag, TreeNode).Tag(0))
                 End If
             Catch ex As Exception
 

@@ -9,8 +9,6 @@ Imports SelreDor
 Partial Public Class frmSetting
     Inherits System.Windows.Forms.Form
 
-    Public Property ChangePassForm As frmChangePass
-
 #Region "USERS"
 
     Private Sub txtUserName_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtUserName.KeyDown, _
@@ -20,7 +18,7 @@ Partial Public Class frmSetting
         chkCCPlay.KeyDown, chkCCAll.KeyDown, chkCcDelete.KeyDown, chkCCRead.KeyDown, chkCCEdit.KeyDown, _
         chkFaxPlay.KeyDown, chkFaxAll.KeyDown, chkFaxDelete.KeyDown, chkFaxRead.KeyDown, chkFaxEdit.KeyDown, chkRLStatus.KeyDown, _
         tv.KeyDown, chkWebSetting.KeyDown, chkAccessToLog.KeyDown, chkAccesstoProgramFolder.KeyDown, txtUserPass.KeyDown, _
-        chkAccessToServiceManager.KeyDown, chkChangePassword.KeyDown, chkAddCartable.KeyDown, chkAccessToIconWindows.KeyDown, chkPBLimited.KeyDown
+        chkAccessToServiceManager.KeyDown, chkChangePassword.KeyDown, chkAddCartable.KeyDown, chkAccessToIconWindows.KeyDown, chkPBLimited.KeyDown, tvUser.KeyDown
         Try
             If e.KeyData = Keys.Return Then
                 ' Enter saves only when saving is currently allowed.
@@ -54,8 +52,7 @@ Partial Public Class frmSetting
             ShowAccessDenied()
             Exit Sub
         End If
-        ' ChangePassForm must be assigned before this button is used. False marks the change as
-        ' voluntary.
+        ' False marks the change as voluntary.
         ChangePassForm.m_bForced = False
         ChangePassForm.Show()
     End Sub
@@ -322,7 +319,7 @@ Partial Public Class frmSetting
 
     Private Sub dgvCallCenterMsgFormat_UserAddedRow(sender As Object, e As DataGridViewRowEventArgs) Handles dgvCallCenterMsgFormat.UserAddedRow
         Try
-            Dim tbl As DataTable = m_ArchiveServerHelper.dtOfflineRecordServer.Tables(0)
+            Dim tbl As DataTable = m_ArchiveServerHelper.dtCallcenterMsgFormat.Tables(0)
             dgvCallCenterMsgFormat.BindingContext.Item(tbl).EndCurrentEdit()
             m_ArchiveServerHelper.daCallcenterMsgFormat.Update(tbl)
         Catch ex As Exception
@@ -331,7 +328,7 @@ Partial Public Class frmSetting
 
     Private Sub dgvCallCenterMsgFormat_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles dgvCallCenterMsgFormat.UserDeletedRow
         Try
-            Dim tbl As DataTable = m_ArchiveServerHelper.dtOfflineRecordServer.Tables(0)
+            Dim tbl As DataTable = m_ArchiveServerHelper.dtCallcenterMsgFormat.Tables(0)
             dgvCallCenterMsgFormat.BindingContext.Item(tbl).EndCurrentEdit()
             m_ArchiveServerHelper.daCallcenterMsgFormat.Update(tbl)
         Catch ex As Exception

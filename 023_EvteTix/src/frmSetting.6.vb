@@ -88,8 +88,9 @@ Partial Public Class frmSetting
                                         ' Node keys join parts with "|" but the user's channel
                                         ' list is searched with "&". For server S1, card 2,
                                         ' channel 5 the key is "S1|2|5" and the lookup is
-                                        ' "S1&2&5".
-                                        tv.Nodes.Item(iMainCount).Nodes.Item(ichCount).Nodes.Item(iafterChid).Checked = IsActive(m_uc.m_UserInfo.tbChannels, dsBankCards(i).Item("serverName").ToString & "&" & dsChannels(c).Item("chCardnum").ToString & "&" & dsChId(ch).Item("chchannelnum").ToString)
+                                        ' "S1&2&5", upper-cased without spaces as IsActive
+                                        ' builds its keys.
+                                        tv.Nodes.Item(iMainCount).Nodes.Item(ichCount).Nodes.Item(iafterChid).Checked = IsActive(m_uc.m_UserInfo.tbChannels, UCase(dsBankCards(i).Item("serverName").ToString & "&" & dsChannels(c).Item("chCardnum").ToString & "&" & dsChId(ch).Item("chchannelnum").ToString).Replace(" ", ""))
                                         tv.Nodes.Item(iMainCount).Nodes.Item(ichCount).Nodes.Item(iafterChid).Tag = dsChId(ch).Item("chid").ToString
                                         ' A card counts as fully checked only if every one of
                                         ' its channels is checked. A card with no channel rows
@@ -304,6 +305,7 @@ Partial Public Class frmSetting
             ' fill.
             Dim obj4() As Object = {3, Nothing, Nothing}
             obj4(1) = m_ArchiveServerHelper.GetTable("CallCenterMsgFormat", enmSettingTableType.CallCenterMsgFormat, "")
+            obj4(2) = m_ArchiveServerHelper.GetCCDecoderEnableAutoAdjust
             e.Result = obj4
 
         ElseIf e.Argument = 4 Then

@@ -524,7 +524,7 @@ Reget:
             End If
         Else
             If dgvOfflineRecordServer.DataSource Is Nothing Then
-                If Not bwGlobalRefresh.IsBusy Then bwGlobalRefresh.RunWorkerAsync(enmSettingTableType.OfflineRecordServer)
+                If Not bwGlobalRefresh.IsBusy Then bwGlobalRefresh.RunWorkerAsync("OfflineRecordServers")
             End If
         End If
     End Sub
@@ -558,9 +558,9 @@ Reget:
 
     Private Sub dgvOfflineChannel_UserAddedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles dgvOfflineChannel.UserAddedRow
         Try
-            Dim dt As DataTable = m_ArchiveServerHelper.dtOfflineRecordServer.Tables(0)
-            dgvOfflineRecordServer.BindingContext(dt).EndCurrentEdit()
-            m_ArchiveServerHelper.daOfflineRecordServer.Update(dt)
+            Dim dt As DataTable = m_ArchiveServerHelper.dtOfflineChannel.Tables(0)
+            dgvOfflineChannel.BindingContext(dt).EndCurrentEdit()
+            m_ArchiveServerHelper.daOfflineChannel.Update(dt)
             m_bRestartOfflineProcees = True
         Catch ex As Exception
 

@@ -96,7 +96,9 @@ Public Class ucSettingManagement
             Return sConnectionstring
         End Get
         Set(ByVal value As String)
+            ' An empty string (the designer's value) leaves the process's connection string as it is.
             If value.Length = 0 Then
+                Exit Property
             End If
             sConnectionstring = value
             ' The type-level connection string is replaced here, so every other user of

@@ -57,6 +57,19 @@ namespace MSITelsaCoDBMng
                 strCommandTimeOut, "@StrValue", strValue, "@SettingId", strId, "@Sequence", iSequence) > 0;
         }
 
+        /// <summary>
+        /// A suite-wide setting written whether or not its row is there (023's archive and fax settings).
+        /// </summary>
+        public bool IfExistUpdateElseInsertStrValue_WithoutEncription(string strId, string strValue, int iSequence = 1)
+        {
+            return UpdateStrValue_WithoutEncription(strId, strValue, iSequence) || Insert(strId, null, iSequence, null, strValue);
+        }
+
+        public bool IfExistUpdateElseInsertStrValue_WithEncription(string strId, string strValue, int iSequence = 1)
+        {
+            return IfExistUpdateElseInsertStrValue_WithoutEncription(strId, strValue.Length == 0 ? "" : MSIEncryption.clsStringCipher.Encrypt(strValue, m_cCipherKey), iSequence);
+        }
+
         public bool UpdateIntValue(string strId, int iValue, int iSequence)
         {
             return clsDataBase.Execute(m_strConnectionString,

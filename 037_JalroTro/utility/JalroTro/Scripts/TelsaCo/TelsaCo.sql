@@ -2384,3 +2384,36 @@ GO
 IF NOT EXISTS (SELECT * FROM [dbo].[GeneralSetting] WHERE [SettingId] = N'edb5c9dc-7e89-4117-b239-333b6345384a')
 INSERT INTO [dbo].[GeneralSetting] ([SettingId], [Pointer], [Sequence], [IntValue], [StrValue]) VALUES (N'edb5c9dc-7e89-4117-b239-333b6345384a', NULL, 1, 0, N'')
 GO
+
+-- Issue 18 (023 EvteTix, NorvivexCoDataBaseManagement): each user's contact-manager client settings
+-- (clstblClientSetting, one row per user), and the built-in ADMIN user (Id 1, Administrator level, no password
+-- set) that 023 keeps from being renamed.
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblClientSetting')
+CREATE TABLE [dbo].[tblClientSetting] (
+	[iUserId] int NOT NULL,
+	[iLanguage] nvarchar(50) NULL,
+	[iShowIconWindow] int NULL,
+	[bAutoRun] bit NULL,
+	[bTopmostIconWindow] bit NULL,
+	[iblinklongsec] int NULL,
+	[iLogMode] int NULL,
+	[iIconwindonHeight] int NULL,
+	[iIconwindonWidth] int NULL,
+	[iTimeAdjustMode] int NULL,
+	[bAlarmingNewRecord] bit NULL,
+	[bDecodeFsk] bit NULL,
+	[bDefaultGoldwave] bit NULL,
+	[iCallCenterMaxDiffer] int NULL,
+	[bShowInactiveCards] bit NULL,
+	[strCallInfoTable] nvarchar(255) NULL,
+	[strShowingElement] nvarchar(max) NULL,
+	[strColumnsWidth] nvarchar(max) NULL,
+	[strFont] nvarchar(255) NULL,
+	[chAdvanced] nvarchar(255) NULL,
+	[iIconwindonMode] int NULL,
+	CONSTRAINT [PK_tblClientSetting] PRIMARY KEY ([iUserId])
+)
+GO
+IF NOT EXISTS (SELECT * FROM [dbo].[User] WHERE [Id] = 1)
+INSERT INTO [dbo].[User] ([Id], [NickName], [Password], [iLevel]) VALUES (1, N'ADMIN', NULL, 2)
+GO

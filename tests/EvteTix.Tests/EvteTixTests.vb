@@ -1,0 +1,261 @@
+Imports EvteTix
+Imports NorvivexSecurityManager
+Imports Xunit
+
+''' <summary>
+''' 023's settings dialog and 008's help form against the SQL stand-in, signed in as the built-in ADMIN (Id 1).
+''' </summary>
+Public Class EvteTixTests
+    Implements IClassFixture(Of clsSqlFixture), IDisposable
+
+    Private ReadOnly m_db As clsSqlFixture
+    Private ReadOnly m_sCs As String
+    Private m_iDialogs As Integer
+    Private ReadOnly m_Closer As System.Windows.Forms.Timer
+    Private m_Form As Form
+
+    Public Sub New(ByVal db As clsSqlFixture)
+        m_db = db
+        m_sCs = db.m_sConnectionString
+        clsSQLConnection.sConnectionString = m_sCs
+        m_Closer = DialogCloser(Sub() m_iDialogs += 1)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_Closer.Dispose()
+        If m_Form IsNot Nothing Then m_Form.Dispose()
+    End Sub
+
+    Private Sub AddUser(ByVal iId As Integer, ByVal sName As String, ByVal sPassword As String, ByVal ParamArray arrObjectLevel() As Object)
+        m_db.Execute("INSERT INTO [User] ([Id], [NickName], [Password], [iLevel]) VALUES (@Id, @Name, @Password, 3)", "@Id", iId, "@Name", sName, "@Password", clsHSA.ComputeHash(sPassword, "SHA256", Nothing))
+        For i As Integer = 0 To arrObjectLevel.Length - 2 Step 2
+            m_db.Execute("INSERT INTO [tblSecurityObjects] ([iUserId], [chObjectName], [iAccessLevel], [value], [iObjectId], [project]) VALUES (@Id, @Object, @Level, '', 0, 'TelsacontactManager')",
+                         "@Id", iId, "@Object", arrObjectLevel(i), "@Level", arrObjectLevel(i + 1))
+        Next
+    End Sub
+
+    ''' <summary>The dialog as the entry's Init makes it, shown and loaded, on the users page.</summary>
+    Private Function OpenSetting() As frmSetting
+        Dim m As New clsNorvivexSettingManagement
+        m.Init(m_sCs, 1, "")
+        Dim f As frmSetting = m.SettingForm
+        m_Form = f
+        f.Show()
+        Assert.True(WaitFor(Function() Find(Of TreeView)(f, "tvUser").Nodes.Count > 0 AndAlso Not Busy(f)))
+        Return f
+    End Function
+
+    Private Sub SelectUser(ByVal f As frmSetting, ByVal sName As String)
+        Dim tc As TabControl = Find(Of TabControl)(f, "tcMainSetting")
+        tc.SelectedTab = Find(Of TabPage)(f, "tpSecurity")
+        Dim tvUser As TreeView = Find(Of TreeView)(f, "tvUser")
+        Assert.True(WaitFor(Function() AllNodes(tvUser.Nodes).Any(Function(n) n.Text = sName)))
+        tvUser.SelectedNode = AllNodes(tvUser.Nodes).First(Function(n) n.Text = sName)
+        Assert.True(WaitFor(Function() Find(Of TextBox)(f, "txtUserName").Text = sName AndAlso tvUser.Enabled))
+    End Sub
+
+    Private Shared Function Busy(ByVal f As frmSetting) As Boolean
+        Return CType(GetType(frmSetting).GetProperty("bwGlobalRefresh", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ComponentModel.BackgroundWorker).IsBusy
+    End Function
+
+    Private Function Checked(ByVal f As Form, ByVal sName As String) As Boolean
+        Return Find(Of CheckBox)(f, sName).Checked
+    End Function
+
+    <Fact>
+    Public Sub Main_LoadsTheSelectedUsersRightsAndChannelsIntoTheDialog()
+        AddUser(20, "OPER20", "pw", "RecordsList", 1001, "PhoneBook", 11, "Security", 100000, "ChangePassword", 1, "IconWindow", 2)
+        ' A channel the user may not use, on a server whose name has a space and small letters.
+        m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [IsActive]) VALUES (5, 'rec a', 1)")
+        m_db.Execute("INSERT INTO [OfflineCard] ([CardID], [RecordServerID], [CardNum]) VALUES (6, 5, 1)")
+        m_db.Execute("INSERT INTO [OfflineChannel] ([ChannelID], [CardID], [RecordServerID], [ChannelNum], [Name]) VALUES (7, 6, 5, 3, 'ch3')")
+        m_db.Execute("INSERT INTO [tblSecurityObjects] ([iUserId], [chObjectName], [iAccessLevel], [iObjectId], [project]) VALUES (20, 'CHANNELID', 0, 7, 'TelsacontactManager')")
+
+        Dim seen As New Dictionary(Of String, Boolean)
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f As frmSetting = Application.OpenForms.OfType(Of frmSetting).FirstOrDefault()
+                               If f Is Nothing OrElse Not f.Visible Then Exit Sub
+                               t.Stop()
+                               WaitFor(Function() Find(Of TreeView)(f, "tvUser").Nodes.Count > 0 AndAlso Not Busy(f))
+                               SelectUser(f, "ADMIN")
+                               seen("admin channel") = Find(Of TreeView)(f, "tv").Nodes(0).Nodes(0).Nodes(0).Checked
+                               SelectUser(f, "OPER20")
+                               For Each s As String In {"chkRLRead", "chkRLPlay", "chkRLEdit", "chkRLAll", "chkPBRead", "chkPBEdit", "chkPBDelete", "chkSCreate", "chkSRemove", "chkChangePassword", "chkAccessToIconWindows", "chkFullControl"}
+                                   seen(s) = Checked(f, s)
+                               Next
+                               seen("channel") = Find(Of TreeView)(f, "tv").Nodes(0).Nodes(0).Nodes(0).Checked
+                               Click(Find(Of Button)(f, "CancelSetting"))
+                           End Sub
+        t.Start()
+        Dim sResult As String = New clsNorvivexSettingManagement().Main(m_sCs, 1, "")
+        t.Dispose()
+
+        Assert.Equal("", sResult)
+        Assert.True(seen("admin channel"))
+        Assert.False(seen("channel"))
+        Assert.True(seen("chkRLRead") AndAlso seen("chkRLPlay") AndAlso seen("chkPBRead") AndAlso seen("chkPBEdit") AndAlso seen("chkSCreate") AndAlso seen("chkChangePassword"))
+        Assert.False(seen("chkRLEdit") OrElse seen("chkRLAll") OrElse seen("chkPBDelete") OrElse seen("chkSRemove") OrElse seen("chkAccessToIconWindows") OrElse seen("chkFullControl"))
+    End Sub
+
+    <Fact>
+    Public Sub RightsGroups_KeepTheirAllBoxAndFullControlInStep()
+        Dim f As frmSetting = OpenSetting()
+        SelectUser(f, "ADMIN")
+        Click(Find(Of Button)(f, "btnNewUser"))
+        Assert.False(Checked(f, "chkRLRead") OrElse Checked(f, "chkFullControl"))
+
+        Click(Find(Of CheckBox)(f, "chkRLAll"))
+        Assert.True(Checked(f, "chkRLRead") AndAlso Checked(f, "chkRLEdit") AndAlso Checked(f, "chkRLDelete") AndAlso Checked(f, "chkRLPlay"))
+        Assert.True(Find(Of Button)(f, "btnSaveUser").Enabled)
+        Click(Find(Of CheckBox)(f, "chkRLEdit"))
+        Assert.False(Checked(f, "chkRLAll"))
+        ' Read stays while play and delete remain, after a message.
+        Dim iDialogs As Integer = m_iDialogs
+        Click(Find(Of CheckBox)(f, "chkRLRead"))
+        Assert.True(WaitFor(Function() m_iDialogs > iDialogs))
+        Assert.True(Checked(f, "chkRLRead"))
+
+        Click(Find(Of CheckBox)(f, "chkPBAll"))
+        Assert.True(Checked(f, "chkPBRead") AndAlso Checked(f, "chkPBEdit") AndAlso Checked(f, "chkPBDelete"))
+        Click(Find(Of CheckBox)(f, "chkSCreate"))
+        Assert.False(Checked(f, "chkSAll"))
+        Click(Find(Of CheckBox)(f, "chkSRemove"))
+        Assert.True(Checked(f, "chkSAll"))
+
+        Click(Find(Of CheckBox)(f, "chkFullControl"))
+        Assert.True(Checked(f, "chkRLAll") AndAlso Checked(f, "chkFaxAll") AndAlso Checked(f, "chkAcSetting"))
+        Click(Find(Of CheckBox)(f, "chkPBDelete"))
+        Assert.False(Checked(f, "chkPBAll") OrElse Checked(f, "chkFullControl"))
+        Click(Find(Of CheckBox)(f, "chkPBDelete"))
+        Assert.True(Checked(f, "chkPBAll") AndAlso Checked(f, "chkFullControl"))
+        Click(Find(Of CheckBox)(f, "chkAcSetting"))
+        Assert.False(Checked(f, "chkFullControl"))
+
+        Find(Of Button)(f, "btnSaveUser").Enabled = False
+        Click(Find(Of CheckBox)(f, "chkWebSetting"))
+        Assert.True(Find(Of Button)(f, "btnSaveUser").Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub NewUser_IsCreatedWithItsRights_AndFoundAgain()
+        Dim f As frmSetting = OpenSetting()
+        SelectUser(f, "ADMIN")
+        Click(Find(Of Button)(f, "btnNewUser"))
+        Find(Of TextBox)(f, "txtUserName").Text = "newop"
+        Find(Of TextBox)(f, "txtUserPass").Text = "pw1"
+        Click(Find(Of CheckBox)(f, "chkRLAll"))
+        Click(Find(Of CheckBox)(f, "chkAccessToLog"))
+        Click(Find(Of Button)(f, "btnSaveUser"))
+
+        Dim iId As Object = Nothing
+        Assert.True(WaitFor(Function()
+                                iId = m_db.Execute("SELECT [Id] FROM [User] WHERE [NickName] = 'NEWOP'")
+                                Return iId IsNot Nothing
+                            End Function))
+        Assert.True(clsHSA.VerifyHash("pw1", "SHA256", m_db.Execute("SELECT [Password] FROM [User] WHERE [Id] = @Id", "@Id", iId).ToString))
+        Assert.Equal(1, CInt(m_db.Execute("SELECT [iObjectId] FROM [tblSecurityObjects] WHERE [iUserId] = @Id AND [chObjectName] = 'USERPARENT'", "@Id", iId)))
+
+        ' Found again under its creator, with the rights it was given.
+        Dim tvUser As TreeView = Find(Of TreeView)(f, "tvUser")
+        Assert.True(WaitFor(Function() AllNodes(tvUser.Nodes).Any(Function(n) n.Text = "NEWOP" AndAlso n.Parent IsNot Nothing AndAlso n.Parent.Text = "ADMIN")))
+        SelectUser(f, "NEWOP")
+        Assert.True(Checked(f, "chkRLAll") AndAlso Checked(f, "chkAccessToLog"))
+        Assert.False(Checked(f, "chkPBRead") OrElse Checked(f, "chkFullControl"))
+    End Sub
+
+    <Fact>
+    Public Sub UserIsRenamedAndItsPasswordChanged()
+        AddUser(30, "RENAMEME", "old", "Security", 0)
+        Dim f As frmSetting = OpenSetting()
+        SelectUser(f, "RENAMEME")
+        Find(Of TextBox)(f, "txtUserName").Text = "renamed"
+        Find(Of TextBox)(f, "txtUserPass").Text = "newpw"
+        Click(Find(Of Button)(f, "btnSaveUser"))
+        Assert.True(WaitFor(Function() AllNodes(Find(Of TreeView)(f, "tvUser").Nodes).Any(Function(n) n.Text = "RENAMED")))
+        Assert.Equal("RENAMED", m_db.Execute("SELECT [NickName] FROM [User] WHERE [Id] = 30"))
+        Assert.True(clsHSA.VerifyHash("newpw", "SHA256", m_db.Execute("SELECT [Password] FROM [User] WHERE [Id] = 30").ToString))
+
+        ' The user's own change asks for the old password; another's needs the right to create users.
+        Dim sc As New clsSecurityManager
+        sc.InitUsers(30)
+        Assert.False(sc.ChangePass("old", "x"))
+        Assert.True(sc.ChangePass("newpw", "third"))
+        Assert.True(clsHSA.VerifyHash("third", "SHA256", m_db.Execute("SELECT [Password] FROM [User] WHERE [Id] = 30").ToString))
+        Assert.False(sc.AdminChangePass("ADMIN", "y"))
+    End Sub
+
+    <Fact>
+    Public Sub ClientAndArchiveSettings_AreSavedOnOk_AndReloaded()
+        Dim f As frmSetting = OpenSetting()
+        ' Loading applies the stored (here default) auto-run: the value is in the current user's Run key.
+        Const sRunKey As String = "HKEY_CURRENT_USER\SOFTWARE\Microsoft\Windows\CurrentVersion\Run"
+        Assert.NotNull(Microsoft.Win32.Registry.GetValue(sRunKey, "NorvivexContactManager", Nothing))
+        Click(Find(Of RadioButton)(f, "rbEnglish"))
+        Find(Of CheckBox)(f, "chkAutoRun").Checked = False
+        Find(Of CheckBox)(f, "chkDecodeFSK").Checked = False
+        Find(Of TextBox)(f, "txtArchivePath").Text = "/srv/arch"
+        Click(Find(Of Button)(f, "OkButton"))
+        Assert.True(WaitFor(Function() Not f.Visible))
+        Assert.Null(Microsoft.Win32.Registry.GetValue(sRunKey, "NorvivexContactManager", Nothing))
+
+        Dim db As New NorvivexCoDataBaseManagement.clstblClientSetting
+        Dim sErr As String = ""
+        Assert.True(db.Load(1, sErr))
+        Assert.Equal("English", db.iLanguage)
+        Assert.False(db.bDecodeFsk)
+        Dim archive As New MSITelsaCoDBMng.clsArchiveSetting(m_sCs)
+        archive.ReadSetting()
+        Assert.Equal("/srv/arch", archive.GetArchivePath())
+    End Sub
+
+    <Fact>
+    Public Sub SchedulerRow_IsAddedChangedAndDeleted()
+        Dim f As frmSetting = OpenSetting()
+        Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpArchiveServer")
+        Find(Of TabControl)(f, "tcArchiveServer").SelectedTab = Find(Of TabPage)(f, "tbScheduler")
+        ' The archive page reloads the archive settings first; the scheduler waits for that.
+        Assert.True(WaitFor(Function() Not Busy(f)))
+        Find(Of ComboBox)(f, "cmbOfflineService").SelectedIndex = 0
+        Dim dgv As DataGridView = Find(Of DataGridView)(f, "dgvOfflineServiceSchedluer")
+        Assert.True(WaitFor(Function() dgv.DataSource IsNot Nothing AndAlso Not Busy(f)))
+
+        Click(Find(Of Button)(f, "btnSchedulerNew"))
+        Find(Of TextBox)(f, "txtSchedulerDescription").Text = "nightly"
+        Click(Find(Of Button)(f, "btnAddSchedule"))
+        Assert.True(WaitFor(Function() dgv.Rows.Count = 1 AndAlso Not Busy(f)))
+        Assert.Equal("1111111", m_db.Execute("SELECT [iWeekDay] FROM [OfflineServiceScheduler] WHERE [iServiceid] = 1 AND [chDes] = 'nightly'"))
+
+        dgv.Rows(0).Selected = True
+        Assert.True(WaitFor(Function() Find(Of Button)(f, "btnSchedulerRemove").Enabled))
+        Find(Of TextBox)(f, "txtSchedulerDescription").Text = "weekly"
+        Click(Find(Of Button)(f, "btnAddSchedule"))
+        Assert.True(WaitFor(Function() "weekly".Equals(m_db.Execute("SELECT [chDes] FROM [OfflineServiceScheduler]"))))
+
+        Assert.True(WaitFor(Function() dgv.Rows.Count = 1 AndAlso Not Busy(f)))
+        dgv.Rows(0).Selected = True
+        Assert.True(WaitFor(Function() Find(Of Button)(f, "btnSchedulerRemove").Enabled))
+        Click(Find(Of Button)(f, "btnSchedulerRemove"))
+        Assert.True(WaitFor(Function() CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineServiceScheduler]")) = 0))
+    End Sub
+
+    <Fact>
+    Public Sub Help_ShowsTheRecordServers_GreenWhenOnTheNetwork()
+        m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (40, 'RECON', '127.0.0.1', 1)")
+        m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (41, 'RECOFF', '127.0.0.1', 2)")
+        Dim sShares As String = IO.Path.Combine(IO.Path.GetTempPath(), "EvteTix.Tests.shares." & Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(IO.Path.Combine(sShares, "RECON"))
+        MSIAuthentication.clsAuthentication.ShareRoot = sShares
+        Try
+            Dim f As New WelveTor.frmHelp("RECON", m_sCs, 1)
+            m_Form = f
+            f.Show()
+            Dim lbls As Func(Of List(Of Label)) = Function() f.Controls.Find("pnlFarsi", True)(0).Controls.OfType(Of Label).Where(Function(l) l.Name.StartsWith("lblServer")).ToList()
+            Assert.True(WaitFor(Function() lbls().Any(Function(l) l.Text.StartsWith("RECON") AndAlso l.ForeColor = Color.Green)))
+            Assert.False(lbls().Any(Function(l) l.Text.StartsWith("RECOFF")))
+            Assert.True(f.KeyPreview)
+        Finally
+            IO.Directory.Delete(sShares, True)
+        End Try
+    End Sub
+End Class
