@@ -1,4 +1,4 @@
-using PELRAVELAuthentication;
+using MSIAuthentication;
 using MSIEncryption;
 using BriraTix;
 using MSISQL;

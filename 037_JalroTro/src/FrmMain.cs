@@ -29,7 +29,8 @@ namespace JalroTro
         {
             m_eServiceStatus = eServiceStatus.eStart;
             m_bContinue = true;
-            m_LogFile = new clsLog("JalroTro", true, 2000);
+            m_strNorvivexCoConnectionString = new ZendeZa.clsXmlSearch().GetLastConnectionString();
+            JalroTro.m_LogFile = m_LogFile = new clsLog("JalroTro", true, 2000);
             m_LogFile.m_eventTcpReceived += new clsLog.TcpReceivedHandler(m_TcpServer_Rec);
             m_thWork = new Thread(new ThreadStart(DoWork));
             m_thBackup = new Thread(new ThreadStart(DoBackup));
@@ -267,7 +268,7 @@ namespace JalroTro
             {
                 iMonth--;
             }
-            return strMainDirectory + iYear.ToString("0000") + "\\" + iMonth.ToString("00") + "\\";
+            return strMainDirectory + iYear.ToString("0000") + Path.DirectorySeparatorChar + iMonth.ToString("00") + Path.DirectorySeparatorChar;
         }
         private void DoBackup()
         {
@@ -275,11 +276,11 @@ namespace JalroTro
             {
                 try
                 {
-                    string strBackupMainDirectory = GetDatabaseDirectory() + "Backup\\";
+                    string strBackupMainDirectory = GetDatabaseDirectory() + "Backup" + Path.DirectorySeparatorChar;
                     m_LogFile.AddReportLog("Main Dir for Backup : " + strBackupMainDirectory, 1, 3);
                     try
                     {
-                        string strDirecotryPath = strBackupMainDirectory + DateTime.Now.Year.ToString("0000") + "\\" + DateTime.Now.Month.ToString("00") + "\\";
+                        string strDirecotryPath = strBackupMainDirectory + DateTime.Now.Year.ToString("0000") + Path.DirectorySeparatorChar + DateTime.Now.Month.ToString("00") + Path.DirectorySeparatorChar;
                         if (!Directory.Exists(strDirecotryPath))
                         {
                             Directory.CreateDirectory(strDirecotryPath);
@@ -297,7 +298,7 @@ namespace JalroTro
                             ManageBackupFile(strDirecotryPath);
                             ManageBackupFile(GetBackupDirectoryOfLastMonth(strBackupMainDirectory));
 
-                            string strBackupScript = MSISQL.clsGenerateScript.GenerateBackupDatabaseScript("NorvivexCo", strDirecotryPath, strFileName);
+                            string strBackupScript = MSISQL.clsGenerateScript.GenerateBackupDatabaseScript("TelsaCo", strDirecotryPath, strFileName);
                             m_LogFile.AddReportLog("Backup script : " + strBackupScript.Replace(Environment.NewLine, "   "), 1, 3);
                             string strEx ="";
                             if (MSISQL.clsGeneralTools.ExecuteCommand(m_strNorvivexCoConnectionString, strBackupScript, ref strEx))
@@ -355,7 +356,7 @@ namespace JalroTro
                         case eServiceStatus.eCheckLicsence:
                             m_LogFile.AddReportLog("STATE --> CheckLicense", 1, 3);
                             {
-                                if (!TFLicenceGeneralTools.clsCheck.CheckVer7Plus(m_strNorvivexCoConnectionString))
+                                if (!TFLicenceGeneralTools.clsCheck.CheckVer7Plus(m_strNorvivexCoConnectionString, false))
                                 {
                                     m_bHasLisecne = false;
                                     m_LogFile.AddReportLog("No License Version7!", 1, 3);
@@ -384,9 +385,9 @@ namespace JalroTro
                             break;
                         case eServiceStatus.eStartProject:
                             m_LogFile.AddReportLog("STATE --> StartProjects", 1, 3);
-                            List<clsSharedColumnNorvivexFrameWork_CacheRow> lst = GetSubserviceExe();
+                            List<clsSharedColumnTelsaFrameWork_CacheRow> lst = GetSubserviceExe();
 
-                            List<clsSharedColumnNorvivexFrameWork_CacheRow> lstDataRow = lst.ToList();
+                            List<clsSharedColumnTelsaFrameWork_CacheRow> lstDataRow = lst.ToList();
                             m_LogFile.AddReportLog("Get project names from DB", 1, 3);
                             int iMaxCount = 0;
                             try
@@ -420,7 +421,7 @@ namespace JalroTro
                                 {
                                     clsNorvivexFramWork.clsRow r = new clsNorvivexFramWork.clsRow();
                                     string strMsg = "";
-                                    r = m_DB.GetRow("NorvivexFrameWork", lstDataRow[i].m_strId, ref strMsg);
+                                    r = m_DB.GetRow("TelsaFrameWork", lstDataRow[i].m_strId, ref strMsg);
                                     m_LogFile.AddReportLog(i.ToString() + "-" + r.m_strData + " : " , 1, 3);
                                     try
                                     {
@@ -456,7 +457,7 @@ namespace JalroTro
                                 Thread.Sleep(1000);
                             }
                             m_LogFile.AddReportLog("Check License Version7!", 1, 3);
-                            if (!TFLicenceGeneralTools.clsCheck.CheckVer7Plus(m_strNorvivexCoConnectionString))
+                            if (!TFLicenceGeneralTools.clsCheck.CheckVer7Plus(m_strNorvivexCoConnectionString, false))
                             {
                                 m_bHasLisecne = false;
                                 m_LogFile.AddReportLog("No License Version7!", 1, 3);
@@ -516,7 +517,7 @@ namespace JalroTro
         {
             clsTFCache tf = new clsTFCache(m_strNorvivexCoConnectionString);
             string strMsg = "";
-            if (tf.DeletAllInTF_TFCache(out strMsg))
+            if (tf.DeletAllInTF_TFCache(ref strMsg))
             {
                 m_LogFile.AddReportLog("Cleare Cache Tbl", 1, 3);
             }
@@ -617,29 +618,29 @@ namespace JalroTro
             m_localDirectory = Path.GetDirectoryName(loadedAssembly.Location);
             if (m_localDirectory.Length > 0)
             {
-                if (!m_localDirectory.EndsWith(@"\"))
+                if (!m_localDirectory.EndsWith(Path.DirectorySeparatorChar.ToString()))
                 {
-                    m_localDirectory += @"\";
+                    m_localDirectory += Path.DirectorySeparatorChar;
                 }
             }
             return m_localDirectory;
         }
-        private List<clsSharedColumnNorvivexFrameWork_CacheRow> GetSubserviceExe()
+        private List<clsSharedColumnTelsaFrameWork_CacheRow> GetSubserviceExe()
         {
-            Norvivex4FrameWork.MainClass main = new Norvivex4FrameWork.MainClass(m_strNorvivexCoConnectionString);
-            Collection<Norvivex4FrameWork.sNorvivexFrameWorkInputs> input = new Collection<Norvivex4FrameWork.sNorvivexFrameWorkInputs>();
-            input.Add(new Norvivex4FrameWork.sNorvivexFrameWorkInputs(Norvivex4FrameWork.eCommandType.eSelectListOfStrDataBySearchingOfStrData, "d84c0025-1008-4a22-80f7-dcea552f78d3", ""));
-            List<clsSharedColumnNorvivexFrameWork_CacheRow> lst = main.MainFunc(input);
+            Telsa4FrameWork.MainClass main = new Telsa4FrameWork.MainClass(m_strNorvivexCoConnectionString);
+            Collection<Telsa4FrameWork.sTelsaFrameWorkInputs> input = new Collection<Telsa4FrameWork.sTelsaFrameWorkInputs>();
+            input.Add(new Telsa4FrameWork.sTelsaFrameWorkInputs(Telsa4FrameWork.eCommandType.eSelectListOfStrDataBySearchingOfStrData, "d84c0025-1008-4a22-80f7-dcea552f78d3", ""));
+            List<clsSharedColumnTelsaFrameWork_CacheRow> lst = main.MainFunc(input);
             main.Close();
             return lst;
         }
         private String GetProjectOfSubService(string strId)
         {
-            Norvivex4FrameWork.MainClass main96 = new Norvivex4FrameWork.MainClass(m_strNorvivexCoConnectionString);
-            Collection<Norvivex4FrameWork.sNorvivexFrameWorkInputs> input96 = new Collection<Norvivex4FrameWork.sNorvivexFrameWorkInputs>();
-            input96.Add(new Norvivex4FrameWork.sNorvivexFrameWorkInputs(Norvivex4FrameWork.eCommandType.eSelectStrDataByStrDataAndStrColumn, strId, "9991d7d0-80f5-4433-890a-30bcaa1fc5f9"));
-            List<clsSharedColumnNorvivexFrameWork_CacheRow> lst96 = main96.MainFunc(input96);
-            List<clsSharedColumnNorvivexFrameWork_CacheRow> LstLite96 = lst96.ToList();
+            Telsa4FrameWork.MainClass main96 = new Telsa4FrameWork.MainClass(m_strNorvivexCoConnectionString);
+            Collection<Telsa4FrameWork.sTelsaFrameWorkInputs> input96 = new Collection<Telsa4FrameWork.sTelsaFrameWorkInputs>();
+            input96.Add(new Telsa4FrameWork.sTelsaFrameWorkInputs(Telsa4FrameWork.eCommandType.eSelectStrDataByStrDataAndStrColumn, strId, "9991d7d0-80f5-4433-890a-30bcaa1fc5f9"));
+            List<clsSharedColumnTelsaFrameWork_CacheRow> lst96 = main96.MainFunc(input96);
+            List<clsSharedColumnTelsaFrameWork_CacheRow> LstLite96 = lst96.ToList();
             String strStrData96 = LstLite96[0].m_strId;
             main96.Close();
             return strStrData96;
@@ -647,11 +648,11 @@ namespace JalroTro
         private string GetDatabaseDirectory()
         {
             string strPath = GetTarget();
-            if (strPath.EndsWith("\\"))
+            if (strPath.EndsWith(Path.DirectorySeparatorChar.ToString()))
             {
                 strPath = strPath.Substring(0, strPath.Length - 1);
             }
-            string strDatabaseDirectory = strPath.Substring(0, strPath.LastIndexOf("\\")) + "\\NorvivexDB\\";
+            string strDatabaseDirectory = Path.Combine(Path.GetDirectoryName(strPath), "NorvivexDB") + Path.DirectorySeparatorChar;
             if (!Directory.Exists(strDatabaseDirectory))
             {
                 Directory.CreateDirectory(strDatabaseDirectory);
@@ -693,9 +694,9 @@ namespace JalroTro
             string strMsg = "";
             bool bIsOk = true;
             bool bIsFunctionOk;
-            NorvivexConvertVer6ToVer7.clsMain objConvertVer6ToVer7 = new NorvivexConvertVer6ToVer7.clsMain(m_strNorvivexCoConnectionString);
+            TelsaConvertVer6ToVer7.clsMain objConvertVer6ToVer7 = new TelsaConvertVer6ToVer7.clsMain(m_strNorvivexCoConnectionString);
 
-            bIsFunctionOk = objConvertVer6ToVer7.DeleteAllUsersFromUserTbl(out strMsg);
+            bIsFunctionOk = objConvertVer6ToVer7.DeleteAllUsersFromUserTbl(ref strMsg);
             if (bIsFunctionOk)
             {
                 m_LogFile.AddSuccessfullyLog("Delete all users from User table", 1, 3);
@@ -707,7 +708,7 @@ namespace JalroTro
             }
             bIsOk &= bIsFunctionOk;
 
-            bIsFunctionOk = objConvertVer6ToVer7.DeleteAllConstraintFromCompanyPersonTbl(out strMsg);
+            bIsFunctionOk = objConvertVer6ToVer7.DeleteAllConstraintFromCompanyPersonTbl(ref strMsg);
             if (bIsFunctionOk)
             {
                 m_LogFile.AddSuccessfullyLog("Delete all Constraint from CompanyPerson table", 1, 3);
@@ -719,7 +720,7 @@ namespace JalroTro
             }
             bIsOk &= bIsFunctionOk;
 
-            bIsFunctionOk = objConvertVer6ToVer7.RenameCompanyPersonTbl(out strMsg);
+            bIsFunctionOk = objConvertVer6ToVer7.RenameCompanyPersonTbl(ref strMsg);
             if (bIsFunctionOk)
             {
                 m_LogFile.AddSuccessfullyLog("Rename CompanyPerson table", 1, 3);
@@ -736,7 +737,7 @@ namespace JalroTro
         private void AlarmForConvert6TO7()
         {
             string strMsg = "";
-            NorvivexAlarm.clsMain objAlarm = new NorvivexAlarm.clsMain();
+            TelsaAlarm.clsMain objAlarm = new TelsaAlarm.clsMain();
             if (objAlarm.NewAlarm(m_strNorvivexCoConnectionString,
                 "95d81ddd-7732-40f6-80cc-0014192523cf",
             "c0fb00c2-6cf3-45bb-95c1-8e41207ef1df",
@@ -1119,7 +1120,7 @@ namespace JalroTro
             string strMsg = "";
 
             ZendeZa.clsXmlSearch search = new ZendeZa.clsXmlSearch();
-            if (!search.SetLastConnectionString(strConnectionString, out strMsg))
+            if (!search.SetLastConnectionString(strConnectionString, ref strMsg))
             {
                 m_LogFile.AddExceptionLog(strMsg, 1, 3);
             }

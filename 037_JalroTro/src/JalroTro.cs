@@ -86,11 +86,31 @@ namespace JalroTro
 
             m_LogFile.AddReportLog("Start JalroTro...", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
 
+            m_LogFile.m_eventTcpReceived += new clsLog.TcpReceivedHandler(m_TcpServer_Rec);
+
+            m_ProjectPresentation.ProjectStatus(m_LogFile, CProjectPresentation.eProjects.JalroTro, CProjectPresentation.eProjectStatus.On);
+
+            this.m_thWork = new System.Threading.Thread(this.DoWork);
+            m_LogFile.AddReportLog("The main Thread is starting ...", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
+            this.m_thWork.Start();
+            new System.Threading.Thread(this.CheckProject).Start();
+
+            m_udpReceiver = new clsUDPReceiver(2050);
+            m_udpReceiver.m_eventReceived += new clsUDPReceiver.RecHandler(m_udpReceiver_Rec);
+            m_udpReceiver.Start();
+            m_udpSender = new clsUDPSender(2000);
+        }
+
+        /// <summary>
+        /// Waits, in the worker thread, until the connection string of Config/JalroTro.xml reaches the SQL server.
+        /// </summary>
+        private void GetConnectionString()
+        {
             try
             {
                 clsXmlSearch xmlSearch = new clsXmlSearch();
                 bool bSuccess = false;
-                while (bSuccess == false)
+                while (bSuccess == false && m_bContinue)
                 {
                     m_strTelsaCoConnectionString = xmlSearch.GetLastConnectionString();
                     m_LogFile.AddReportLog("Connection String: " + HidePassword(m_strTelsaCoConnectionString), (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
@@ -111,19 +131,6 @@ namespace JalroTro
             {
                 m_LogFile.AddErrorLog("GetLastConnectionString: " + ex.Message, (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
             }
-
-            m_LogFile.m_eventTcpReceived += new clsLog.TcpReceivedHandler(m_TcpServer_Rec);
-
-            m_ProjectPresentation.ProjectStatus(m_LogFile, CProjectPresentation.eProjects.JalroTro, CProjectPresentation.eProjectStatus.On);
-
-            this.m_thWork = new System.Threading.Thread(this.DoWork);
-            m_LogFile.AddReportLog("The main Thread is starting ...", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
-            this.m_thWork.Start();
-
-            m_udpReceiver = new clsUDPReceiver(2050);
-            m_udpReceiver.m_eventReceived += new clsUDPReceiver.RecHandler(m_udpReceiver_Rec);
-            m_udpReceiver.Start();
-            m_udpSender = new clsUDPSender(2000);
         }
 
         protected override void OnStop()
@@ -330,17 +337,17 @@ namespace JalroTro
                 month--;
             }
 
-            string strDirectory = strMainDirectory + year.ToString("0000") + "\\" + month.ToString("00") + "\\";
+            string strDirectory = strMainDirectory + year.ToString("0000") + Path.DirectorySeparatorChar + month.ToString("00") + Path.DirectorySeparatorChar;
             return strDirectory;
         }
         private void DoBackup()
         {
-            string strMainDirooBackup = GetDatabaseDirectory() + "Backup\\";
+            string strMainDirooBackup = GetDatabaseDirectory() + "Backup" + Path.DirectorySeparatorChar;
             m_LogFile.AddReportLog("Main Dir for Backup : " + strMainDirooBackup, (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
 
             try
             {
-                string strDir = strMainDirooBackup + DateTime.Now.Year.ToString("0000") + "\\" + DateTime.Now.Month.ToString("00") + "\\";
+                string strDir = strMainDirooBackup + DateTime.Now.Year.ToString("0000") + Path.DirectorySeparatorChar + DateTime.Now.Month.ToString("00") + Path.DirectorySeparatorChar;
                 if (!Directory.Exists(strDir))
                 {
                     Directory.CreateDirectory(strDir);
@@ -384,6 +391,7 @@ namespace JalroTro
 
         private void DoWork()
         {
+            GetConnectionString();
             m_eServiceStatus = eServiceStatus.eStart;
 
             while (m_bContinue)
@@ -468,7 +476,7 @@ namespace JalroTro
                                 {
                                     m_LogFile.AddExceptionLog(ex.Message, (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
                                 }
-                                while (cntService == 0)
+                                while (cntService == 0 && m_bContinue)
                                 {
                                     Thread.Sleep(3000);
                                     dtListOfSubserviceExeFile = GetSubserviceExe();
@@ -564,6 +572,7 @@ namespace JalroTro
                 catch (Exception ex)
                 {
                     m_LogFile.AddExceptionLog(ex.Message, (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
+                    Thread.Sleep(1000);
                 }
             }
         }
@@ -835,8 +844,8 @@ namespace JalroTro
 
             if (strPath.Length > 0)
             {
-                if (strPath.EndsWith("\\") == false)
-                    strPath = strPath + "\\";
+                if (strPath.EndsWith(Path.DirectorySeparatorChar.ToString()) == false)
+                    strPath = strPath + Path.DirectorySeparatorChar;
             }
             return strPath;
         }
@@ -870,11 +879,11 @@ namespace JalroTro
             string strPath;
             strPath = GetTarget();
            
-            if (strPath.EndsWith("\\"))
+            if (strPath.EndsWith(Path.DirectorySeparatorChar.ToString()))
             {
                 strPath = strPath.Substring(0, strPath.Length - 1);
             }
-            strPath = strPath.Substring(0, strPath.LastIndexOf("\\")) + "\\TelsaDB\\";
+            strPath = Path.Combine(Path.GetDirectoryName(strPath), "TelsaDB") + Path.DirectorySeparatorChar;
             if (!Directory.Exists(strPath))
             {
                 Directory.CreateDirectory(strPath);
@@ -932,6 +941,8 @@ namespace JalroTro
 
                 }
                 CreateTelsaCoDatabase(strPath);
+                // An open that failed while the catalog was missing leaves its pool refusing every open for a while.
+                SqlConnection.ClearAllPools();
                 m_LogFile.AddReportLog("Now TelsaCo Database with all tables are existed.", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
 
                 m_LogFile.AddReportLog("Now TelsaUserSQL is Existed ", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
@@ -1238,7 +1249,7 @@ namespace JalroTro
             string strErrorLocal = "";
             try
             {
-                string strPath = GetTarget() + "utility\\JalroTro\\Scripts\\TelsaCo\\";
+                string strPath = Path.Combine(GetTarget(), "utility", "JalroTro", "Scripts", "TelsaCo") + Path.DirectorySeparatorChar;
                 string strFileName = "TelsaCo.sql";
                 if (File.Exists(strPath + strFileName))
                 {
@@ -1338,7 +1349,7 @@ namespace JalroTro
                 if (!CheckTelsaFrameWorkTableIsInTelsaCompany())
                 {
                     m_LogFile.AddReportLog("Not Telsa", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
-                    string[] strTableXmlFiles = System.IO.Directory.GetFiles(GetTarget() + "Xml\\Table2XML\\TelsaCo");
+                    string[] strTableXmlFiles = System.IO.Directory.GetFiles(Path.Combine(GetTarget(), "Xml", "Table2XML", "TelsaCo"));
                     m_LogFile.AddReportLog("Get all xml files of tables : " + strTableXmlFiles.Count().ToString(), (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
 
                     clsImport import = new TFImportExport2Xml.clsImport(false);
@@ -1422,11 +1433,18 @@ namespace JalroTro
 
         public string GetIP(string strMachineName)
         {
-            IPAddress ipAddress = System.Net.Dns.GetHostEntry(strMachineName)
-                                                .AddressList
-                                                .Where(o => o.AddressFamily == System.Net.Sockets.AddressFamily.InterNetwork)
-                                                .First();
-            return ipAddress.ToString();
+            try
+            {
+                IPAddress ipAddress = System.Net.Dns.GetHostEntry(strMachineName)
+                                                    .AddressList
+                                                    .Where(o => o.AddressFamily == System.Net.Sockets.AddressFamily.InterNetwork)
+                                                    .First();
+                return ipAddress.ToString();
+            }
+            catch (Exception)
+            {
+                return "";      // a name that does not resolve is no address of this machine
+            }
         }
 
         private string CreateMasterConnectionString(string strTelsaCoConnectionString)

@@ -25,8 +25,8 @@ namespace JalroTro
 		 // directory.
 		 strTarget = Path.GetDirectoryName(assembly.Location);
 		 if (strTarget.Length>0)
-			if (!strTarget.EndsWith(@"\"))
-			   strTarget += @"\";
+			if (!strTarget.EndsWith(Path.DirectorySeparatorChar.ToString()))
+			   strTarget += Path.DirectorySeparatorChar;
 		 return strTarget;
 	  }
 			
@@ -37,9 +37,10 @@ namespace JalroTro
 		 m_strConnectionString = strConnectionString;
 		 m_Process.StartInfo.WindowStyle = 
 			ProcessWindowStyle.Hidden;
-		 m_Process.StartInfo.FileName = @GetTarget()+m_strName;
+		 // The helper program runs in Mono: its path is the first argument.
+		 m_Process.StartInfo.FileName = "mono";
 		 // The connection string is wrapped in quotes so that spaces in it stay one argument.
-		 string paramString = @"""" + 
+		 string paramString = @"""" + GetTarget() + m_strName + @""" """ + 
 			m_strConnectionString + @"""";
 		 m_Process.StartInfo.Arguments = paramString;
 	  }

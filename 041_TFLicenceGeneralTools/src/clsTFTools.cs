@@ -106,6 +106,3 @@ namespace TFLicenceGeneralTools
         }
     }
 }
-
-// clsSql imports Telsa4FrameWork and uses none of its types; its library is not in the build yet.
-namespace Telsa4FrameWork { }

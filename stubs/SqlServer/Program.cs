@@ -54,7 +54,8 @@ namespace SqlServer
                 conn.ChangeDatabase(strCatalog);
                 foreach (string strBatch in Regex.Split(strScript, @"^\s*GO\s*$", RegexOptions.Multiline))
                 {
-                    if (strBatch.Trim().Length > 0) new SqlCommand(strBatch, conn).ExecuteNonQuery();
+                    // A batch that switches the catalog (as 037 reads the script) is skipped: this one stays on its catalog.
+                    if (strBatch.Trim().Length > 0 && !strBatch.Trim().StartsWith("USE ", StringComparison.OrdinalIgnoreCase)) new SqlCommand(strBatch, conn).ExecuteNonQuery();
                 }
             }
         }

@@ -1,10 +1,19 @@
--- TelsaCo.sql: the suite's database schema. 037 (JalroTro) runs it at install on the TelsaCo catalog, split
--- into batches on the separator lines; the office and store side (006, 021, 022, 029, 039) uses the same
--- tables in the NorvivexCo catalog, made from this same script. Every table and seed row is guarded, so a
--- second run adds only what is missing. Note for editors: 037 splits this text on every upper-case "G"+"O", so that
--- pair of letters appears nowhere else in the file, and no batch names a catalog.
+USE [master]
+GO
+-- TelsaCo.sql: the suite's database schema. 037 (JalroTro) runs it at install, split into batches on the
+-- separator lines: a batch that switches the catalog only tells 037 where the next batches run, so the catalog
+-- TelsaCo is made on the server's master catalog first and everything after it runs in TelsaCo. The office and
+-- store side (006, 021, 022, 029, 039) uses the same tables in the NorvivexCo catalog, made from this same script
+-- (the SQL stand-in's -script and the tests skip the switching batches). Every table and seed row is guarded, so
+-- a second run adds only what is missing. Note for editors: 037 splits this text on every upper-case "G"+"O", so
+-- that pair of letters appears nowhere else in the file, and only the two switching batches name a catalog.
 -- Tables and columns are those the suite's code reads and writes; TF_Id columns are GUIDs given by the
 -- server when the code leaves them out.
+IF NOT EXISTS (SELECT * FROM sysdatabases WHERE name = N'TelsaCo')
+CREATE DATABASE [TelsaCo]
+GO
+USE [TelsaCo]
+GO
 
 -- GeneralSetting: General settings of MSITelsaCoDBMng.clsGeneralSetting: setting id (GUID text, one is 37 characters), pointer (record or user TF_Id; NULL for suite-wide settings), sequence, int and string value.
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'GeneralSetting')
@@ -19,13 +28,12 @@ CREATE TABLE [dbo].[GeneralSetting] (
 )
 GO
 
--- TelsaFrameWork: Framework rows (tables, columns, programs...) read by clsTelsaFramWork.GetRow and the framework library; 037 tests LockForTelsa to know the table is the suite's.
+-- TelsaFrameWork: Framework rows (tables, columns, programs...) read by clsTelsaFramWork.GetRow and the framework library. Only the vendor's own database has a LockForTelsa column: 037 imports the shipped Xml/Table2XML data where it is missing.
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'TelsaFrameWork')
 CREATE TABLE [dbo].[TelsaFrameWork] (
 	[TF_Id] uniqueidentifier NOT NULL DEFAULT (newid()),
 	[Data] nvarchar(max) NULL,
 	[NoActive] bit NOT NULL DEFAULT ((0)),
-	[LockForTelsa] bit NOT NULL DEFAULT ((0)),
 	CONSTRAINT [PK_TelsaFrameWork] PRIMARY KEY ([TF_Id])
 )
 GO
@@ -2383,4 +2391,45 @@ INSERT INTO [dbo].[GeneralSetting] ([SettingId], [Pointer], [Sequence], [IntValu
 GO
 IF NOT EXISTS (SELECT * FROM [dbo].[GeneralSetting] WHERE [SettingId] = N'edb5c9dc-7e89-4117-b239-333b6345384a')
 INSERT INTO [dbo].[GeneralSetting] ([SettingId], [Pointer], [Sequence], [IntValue], [StrValue]) VALUES (N'edb5c9dc-7e89-4117-b239-333b6345384a', NULL, 1, 0, N'')
+GO
+
+-- Issue 9 (037 JalroTro): the alarms of TelsaAlarm.clsMain.NewAlarm, and the helper programs JalroTro starts.
+-- TF_Alarm: an alarm to the user: its kind, the program that raised it, the text, a parameter and the action of its Run button.
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'TF_Alarm')
+CREATE TABLE [dbo].[TF_Alarm] (
+	[TF_Id] uniqueidentifier NOT NULL DEFAULT (newid()),
+	[AlarmTypePointer] nvarchar(50) NULL,
+	[SenderPointer] nvarchar(50) NULL,
+	[Text] nvarchar(max) NULL,
+	[Parameter] nvarchar(max) NULL,
+	[Active] bit NOT NULL DEFAULT ((1)),
+	[ActionPointer] nvarchar(50) NULL,
+	[CreateDate] datetime NULL,
+	CONSTRAINT [PK_TF_Alarm] PRIMARY KEY ([TF_Id])
+)
+GO
+-- The helper programs (009, 028, 030, 034, 002): framework rows of the kind Subservice (d84c0025...), which
+-- JalroTro reads through Telsa4FrameWork and starts next to itself; NoActive = 1 leaves one out.
+IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
+INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('d84c0025-1008-4a22-80f7-dcea552f78d3', N'Subservice', 0)
+IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = 'e0d4b5bd-448f-40a8-81b3-7968b5eb2712')
+INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('e0d4b5bd-448f-40a8-81b3-7968b5eb2712', N'Telsa4Centralizer.exe', 0)
+IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = 'e0d4b5bd-448f-40a8-81b3-7968b5eb2712' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
+INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('e0d4b5bd-448f-40a8-81b3-7968b5eb2712', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
+IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = '4e1c1067-b995-4f36-96df-25e132da2218')
+INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('4e1c1067-b995-4f36-96df-25e132da2218', N'TelsaAiServer.exe', 0)
+IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = '4e1c1067-b995-4f36-96df-25e132da2218' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
+INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('4e1c1067-b995-4f36-96df-25e132da2218', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
+IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = '63546432-54c6-4fa8-8173-b2008bdb0b50')
+INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('63546432-54c6-4fa8-8173-b2008bdb0b50', N'TelsaFaxDetection.exe', 0)
+IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = '63546432-54c6-4fa8-8173-b2008bdb0b50' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
+INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('63546432-54c6-4fa8-8173-b2008bdb0b50', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
+IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = '39f24065-6e67-47a4-8814-2b3cc7a410fa')
+INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('39f24065-6e67-47a4-8814-2b3cc7a410fa', N'AllaRo.exe', 0)
+IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = '39f24065-6e67-47a4-8814-2b3cc7a410fa' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
+INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('39f24065-6e67-47a4-8814-2b3cc7a410fa', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
+IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = '5abdefb2-f715-4bb6-b9a4-ae1fbe33ccf4')
+INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('5abdefb2-f715-4bb6-b9a4-ae1fbe33ccf4', N'JalvoVex.exe', 0)
+IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = '5abdefb2-f715-4bb6-b9a4-ae1fbe33ccf4' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
+INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('5abdefb2-f715-4bb6-b9a4-ae1fbe33ccf4', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
 GO

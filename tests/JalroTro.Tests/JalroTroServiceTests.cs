@@ -1,0 +1,199 @@
+using System;
+using System.Collections.Concurrent;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading;
+using MSITelsaCoDBMng.Tests;
+using Xunit;
+
+/// <summary>
+/// JalroTro.exe run as a service by mono-service, from an installed copy of bin/ (its own update file, Config,
+/// logs and ../TelsaDB), against the SQL stand-in. The helper program it starts is the SQL stand-in's exe under
+/// the name of 009 (Telsa4Centralizer.exe, a row of the schema), listening on a port of its own.
+/// </summary>
+public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposable
+{
+    readonly clsSqlServerFixture m_Sql;
+    readonly string m_strRoot = Path.Combine(Path.GetTempPath(), "JalroTro.Tests." + Guid.NewGuid().ToString("N"));
+    readonly string m_strBin, m_strConnection;
+    readonly int m_iChildPort = TestUtil.FreePort();
+    Process m_Service;
+
+    public JalroTroServiceTests(clsSqlServerFixture sql)
+    {
+        m_Sql = sql;
+        m_strBin = Path.Combine(m_strRoot, "bin");
+        // Pooled, as the service's own connections are.
+        m_strConnection = sql.ConnectionString("TelsaCo").Replace(";Pooling=false", "");
+        string strBuilt = Path.Combine(sql.m_strRoot, "bin");
+        Directory.CreateDirectory(Path.Combine(m_strBin, "Config"));
+        foreach (string strFile in Directory.GetFiles(strBuilt, "*.dll").Concat(new[] { Path.Combine(strBuilt, "JalroTro.exe") }))
+            File.Copy(strFile, Path.Combine(m_strBin, Path.GetFileName(strFile)));
+        foreach (string strDir in new[] { "utility", "Xml" })
+            foreach (string strFile in Directory.GetFiles(Path.Combine(strBuilt, strDir), "*", SearchOption.AllDirectories))
+            {
+                string strTo = Path.Combine(m_strBin, strFile.Substring(strBuilt.Length + 1));
+                Directory.CreateDirectory(Path.GetDirectoryName(strTo));
+                File.Copy(strFile, strTo);
+            }
+        File.Copy(Path.Combine(sql.m_strRoot, "037_JalroTro", "update"), Path.Combine(m_strBin, "update"));
+        // The licence server is this machine's, where nothing listens: the uploads give up at once.
+        File.WriteAllText(Path.Combine(m_strBin, "JalroTro.exe.config"), File.ReadAllText(Path.Combine(strBuilt, "JalroTro.exe.config"))
+            .Replace("203.0.113.10\" />", "127.0.0.1\" /><add key=\"LicenceServerPort\" value=\"" + TestUtil.FreePort() + "\" />"));
+        // As README: the connection string goes in through 011's SetLastConnectionString (into a file that exists).
+        File.WriteAllText(Path.Combine(m_strBin, "Config", "JalroTro.xml"), "<Config><ServerCongig><ConnectionString /></ServerCongig></Config>");
+        Csharp("string e = \"\"; new ZendeZa.clsXmlSearch().SetLastConnectionString(\"" + m_strConnection + "\", ref e);", "ZendeZa.dll");
+        File.Copy(Path.Combine(strBuilt, "SqlServer.exe"), Path.Combine(m_strBin, "Telsa4Centralizer.exe"));
+        File.WriteAllText(Path.Combine(m_strBin, "Telsa4Centralizer.exe.config"), "<configuration><appSettings><add key=\"Port\" value=\"" + m_iChildPort
+            + "\" /><add key=\"DataFolder\" value=\"" + Path.Combine(m_strRoot, "child") + "\" /></appSettings></configuration>");
+    }
+
+    public void Dispose()
+    {
+        StopService();
+        try { Directory.Delete(m_strRoot, true); } catch { }
+    }
+
+    void Csharp(string strCode, string strReference)
+    {
+        Process p = Process.Start(new ProcessStartInfo("csharp", "-r:" + strReference + " -e '" + strCode + "'") { WorkingDirectory = m_strBin, UseShellExecute = false });
+        Assert.True(p.WaitForExit(60000));
+    }
+
+    void StartService()
+    {
+        // Its working directory is the installed folder, as a service's (the test's own holds the same assemblies).
+        m_Service = Process.Start(new ProcessStartInfo("mono-service", "--no-daemon -l:" + Path.Combine(m_strRoot, "JalroTro.lock") + " -d:" + m_strBin + " " + Path.Combine(m_strBin, "JalroTro.exe"))
+        { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true });
+        m_Service.OutputDataReceived += (s, e) => { };
+        m_Service.ErrorDataReceived += (s, e) => { };
+        m_Service.BeginOutputReadLine();
+        m_Service.BeginErrorReadLine();
+    }
+
+    /// <summary>As mono-service is told to end a service: SIGTERM, then OnStop.</summary>
+    void StopService()
+    {
+        if (m_Service == null || m_Service.HasExited) return;
+        Process.Start("kill", m_Service.Id.ToString()).WaitForExit();
+        if (!m_Service.WaitForExit(15000)) m_Service.Kill();
+        foreach (int iPid in ChildPids()) try { Process.GetProcessById(iPid).Kill(); } catch { }
+    }
+
+    int[] ChildPids()
+    {
+        string strChild = Path.Combine(m_strBin, "Telsa4Centralizer.exe");
+        return Directory.GetDirectories("/proc").Select(d => Path.GetFileName(d)).Where(s => s.All(char.IsDigit))
+            .Where(s => { try { return File.ReadAllText("/proc/" + s + "/cmdline").Contains(strChild); } catch { return false; } })
+            .Select(int.Parse).ToArray();
+    }
+
+    static bool Listening(int iPort)
+    {
+        try { using (new TcpClient("127.0.0.1", iPort)) return true; }
+        catch (SocketException) { return false; }
+    }
+
+    string Log()
+    {
+        string strFile = Directory.GetFiles(Path.Combine(m_strBin, "Log", "JalroTro"), "*.log", SearchOption.AllDirectories).OrderBy(f => f).Last();
+        using (StreamReader r = new StreamReader(new FileStream(strFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))) return r.ReadToEnd();
+    }
+
+    /// <summary>The TCP console on port 2000, logged on with clsLog's password.</summary>
+    static ConcurrentQueue<string> Console(out BRIREVEL.clsTcpClient client)
+    {
+        ConcurrentQueue<string> replies = new ConcurrentQueue<string>();
+        client = new BRIREVEL.clsTcpClient("127.0.0.1", 2000, "<tcp-password>");
+        client.m_eventReceived += m => replies.Enqueue(m);
+        Assert.True(TestUtil.WaitFor(() => replies.Any(m => m.Contains("? -> Help"))));
+        return replies;
+    }
+
+    [Fact]
+    public void OnAnEmptyServer_MakesTelsaCo_StartsItsHelperAgainWhenItDies_AndAnswersConsoleAndUdp()
+    {
+        m_Sql.Execute(m_Sql.ConnectionString("master"), "DROP DATABASE [TelsaCo]");
+        StartService();
+
+        // The database task: the catalog from the script, the shipped users imported, the update file marked.
+        Assert.True(TestUtil.WaitFor(() => File.ReadAllText(Path.Combine(m_strBin, "update")).Contains("Script:1"), 90000), Log());
+        string strCs = m_Sql.ConnectionString("TelsaCo");
+        Assert.Equal("ADMIN", m_Sql.Scalar(strCs, "SELECT [NickName] FROM [dbo].[User] WHERE [Id] = 1"));
+        Assert.True(TestUtil.WaitFor(() => Environment.MachineName.Equals(m_Sql.Scalar(strCs,
+            "SELECT [StrValue] FROM [dbo].[GeneralSetting] WHERE [SettingId] = N'4a07c1b0-e6f4-4223-9212-528896c228b8'"))));
+
+        // The helper programs of the schema's rows; a dead one is started again by the 30 s check.
+        Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort), 30000), Log());
+        Assert.True(TestUtil.WaitFor(() => Log().Contains("no AI Licence for TelsaAiServer.exe")));
+        foreach (int iPid in ChildPids()) Process.GetProcessById(iPid).Kill();
+        Assert.True(TestUtil.WaitFor(() => !Listening(m_iChildPort)));
+        Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort), 45000), Log());
+
+        BRIREVEL.clsTcpClient client;
+        ConcurrentQueue<string> replies = Console(out client);
+        try
+        {
+            client.SendMsg("?");
+            Assert.True(TestUtil.WaitFor(() => replies.Contains("Stop:ProjectName!     -> Stop The ProjectName")));
+            client.SendMsg("ProjectList?");
+            Assert.True(TestUtil.WaitFor(() => replies.Contains("     0 : Telsa4Centralizer.exe")));
+            Assert.Contains("ProjectList : 4 project", replies);
+            client.SendMsg("MachineCode?");
+            Assert.True(TestUtil.WaitFor(() => replies.Contains(MachineCodeGenerator.CodeGenerator.GeneratedCode())));
+            client.SendMsg("Stop:telsa4centralizer!");
+            Assert.True(TestUtil.WaitFor(() => !Listening(m_iChildPort)));
+            client.SendMsg("Start:Telsa4Centralizer!");
+            Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort)));
+            client.SendMsg("Stop:Telsa9!");
+            Assert.True(TestUtil.WaitFor(() => replies.Contains("Your project name is not in my list.")));
+        }
+        finally { client.Dispose(); }
+
+        // Discovery: the reply goes to port 2000 of the address of the setting (this machine).
+        using (UdpClient udp = new UdpClient(new IPEndPoint(IPAddress.Loopback, 2000)))
+        {
+            udp.Client.ReceiveTimeout = 10000;
+            byte[] arrAsk = Encoding.UTF8.GetBytes("GetJalroTro!");
+            udp.Send(arrAsk, arrAsk.Length, "127.0.0.1", 2050);
+            IPEndPoint from = new IPEndPoint(IPAddress.Any, 0);
+            string[] arrReply = Encoding.UTF8.GetString(udp.Receive(ref from)).Split(new[] { "***" }, StringSplitOptions.None);
+            Assert.Equal("JalroTro:" + Environment.MachineName, arrReply[0]);
+            Assert.Equal(m_strConnection, MSIEncryption.clsStringCipher.Decrypt(arrReply[2], "<cipher-key>"));
+        }
+
+        // Stopping the service stops its helpers.
+        StopService();
+        Assert.True(TestUtil.WaitFor(() => !Listening(m_iChildPort)));
+    }
+
+    [Fact]
+    public void WithChannelsAndNoLicence_StartsNoHelper()
+    {
+        string strCs = m_Sql.ConnectionString("TelsaCo");
+        m_Sql.Execute(strCs, "UPDATE [dbo].[GeneralSetting] SET [IntValue] = 8 WHERE [SettingId] = N'edb5c9dc-7e89-4117-b239-333b6345384a'");
+        try
+        {
+            StartService();
+            Assert.True(TestUtil.WaitFor(() => Directory.Exists(Path.Combine(m_strBin, "Log", "JalroTro")) && Log().Contains("No License Version 8!"), 90000));
+            BRIREVEL.clsTcpClient client;
+            ConcurrentQueue<string> replies = Console(out client);
+            try
+            {
+                client.SendMsg("ProjectList?");
+                Assert.True(TestUtil.WaitFor(() => replies.Contains("ProjectList : 0 project")));
+            }
+            finally { client.Dispose(); }
+            Assert.False(Listening(m_iChildPort));
+            Assert.DoesNotContain("STATE --> StartProjects", Log());
+        }
+        finally
+        {
+            m_Sql.Execute(strCs, "UPDATE [dbo].[GeneralSetting] SET [IntValue] = 0 WHERE [SettingId] = N'edb5c9dc-7e89-4117-b239-333b6345384a'");
+        }
+    }
+}
