@@ -579,7 +579,7 @@ namespace JalroTro
             try
             {
                 string strProjectNameWithoutExe = strProject.Substring(0, strProject.Length - 4);
-                var lst = System.Diagnostics.Process.GetProcesses().Where(pr => pr.ProcessName == strProjectNameWithoutExe);
+                var lst = System.Diagnostics.Process.GetProcessesByName(strProjectNameWithoutExe);
                 foreach (Process pr in lst)
                 {
                     pr.Kill();

@@ -708,9 +708,8 @@ namespace JalroTro
             {
                 string strProjectNameWithoutExe = strProject.Substring(0, strProject.Length - 4);
 
-                var process = from pr in Process.GetProcesses()
-                              where pr.ProcessName == strProjectNameWithoutExe
-                              select pr;
+                // Reading the name of a process that ends meanwhile throws: the lookup by name passes over it.
+                var process = Process.GetProcessesByName(strProjectNameWithoutExe);
                 foreach (Process process1 in process)
                 {
                     m_LogFile.AddReportLog(process1.ProcessName + " was existed so it is killed.", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
