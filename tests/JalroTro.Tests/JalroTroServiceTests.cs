@@ -100,7 +100,9 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
 
     string Log()
     {
-        string strFile = Directory.GetFiles(Path.Combine(m_strBin, "Log", "JalroTro"), "*.log", SearchOption.AllDirectories).OrderBy(f => f).Last();
+        string strDir = Path.Combine(m_strBin, "Log", "JalroTro");
+        string strFile = Directory.Exists(strDir) ? Directory.GetFiles(strDir, "*.log", SearchOption.AllDirectories).OrderBy(f => f).LastOrDefault() : null;
+        if (strFile == null) return "";
         using (StreamReader r = new StreamReader(new FileStream(strFile, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))) return r.ReadToEnd();
     }
 
@@ -179,7 +181,7 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
         try
         {
             StartService();
-            Assert.True(TestUtil.WaitFor(() => Directory.Exists(Path.Combine(m_strBin, "Log", "JalroTro")) && Log().Contains("No License Version 8!"), 90000));
+            Assert.True(TestUtil.WaitFor(() => Log().Contains("No License Version 8!"), 90000));
             BRIREVEL.clsTcpClient client;
             ConcurrentQueue<string> replies = Console(out client);
             try
