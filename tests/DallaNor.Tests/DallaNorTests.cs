@@ -72,7 +72,7 @@ namespace DallaNor.Tests
             Stopwatch sw = Stopwatch.StartNew();
             timer.Tick += delegate
             {
-                Form frm = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Name == "frmReporter");
+                Form frm = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Name == "frmReporter" && f.Visible && !f.IsDisposed);
                 if (frm == null) return;
                 Button btnClose = (Button)frm.Controls.Find("btnClose", true)[0];
                 if (!btnClose.Visible && sw.Elapsed < TimeSpan.FromSeconds(60)) return;
