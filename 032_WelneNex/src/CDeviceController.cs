@@ -11,7 +11,6 @@ using Newtonsoft.Json;
 using WelneNex.Models;
 using Network;
 using CyUSB;
-using MSIUDP;
 
 namespace WelneNex
 {
@@ -222,11 +221,6 @@ namespace WelneNex
 
                 if (_deviceList.Count != usbDevices.Count)
                     m_logger.AddErrorLog($"_deviceList.Count = {_deviceList.Count} but GetCyDeviceList.Count = list.Count == 0", 0);
-
-                // Once any card is registered, the search only logs the count check and returns.
-                // New cards are then added only through the attach event.
-                if (_deviceList.Count>0)
-                    return;
 
                 // This query is deferred. Each loop over devices builds new CDevice objects from
                 // the USB list again.
@@ -767,6 +761,8 @@ namespace WelneNex
                 m_logger.AddReportLog("DeviceController Stopping", 1);
                 m_bTerminate = true;
                 _deviceTimer.Enabled = false;
+                timerSearchCard.Stop();
+                timerIOCheck.Stop();
                 foreach (var device in _deviceList)
                 {
                     device.Stop(true);

@@ -205,8 +205,8 @@ namespace WelneNex
             }
             else if (m_iIndex == m_cCurrentIndex)
             {
-                // for current index
-                CreatePacketForIndex(subject.Index.Name, iCardJumper, iCurrentIndex, dataList);
+                // for current index, which is 0-based: the index of the code is 1-based
+                CreatePacketForIndex(subject.Index.Name, iCardJumper, iCurrentIndex + 1, dataList);
             }
             else
             {
@@ -491,7 +491,7 @@ namespace WelneNex
         /// <summary>
         /// Sends a single packet for one index. For the four channel kinds, the 1-based index from
         /// the code becomes 0-based, so 3 is sent as 2. Service, Card and the buffer kinds pass the
-        /// index unchanged. The same rule applies when iIndex is the caller's current index.
+        /// index unchanged.
         /// </summary>
         private void CreatePacketForIndex(string strIndexName, ulong iCardJumper, int iIndex, List<CDataStructure> listData)
         {

@@ -4,7 +4,7 @@ using Microsoft.Win32;
 using BriraTix;
 using BRIREVEL;
 using LanriLio;
-using LanriLio.CXmlStructure;
+using static LanriLio.CXmlStructure;
 using Newtonsoft.Json;
 using System;
 using System.Collections.Generic;
@@ -1638,7 +1638,7 @@ namespace WelneNex
                         {
                             if (listData.Count == iDataStructCount)
                             {//  set
-                                string productPath = CGeneral.GetTarget() + "dxs\\dls" + listData[0].m_strValue + ".dxs";
+                                string productPath = System.IO.Path.Combine(CGeneral.GetTarget(), "dxs", "dls" + listData[0].m_strValue + ".dxs");
                                 if (IsPathInsideFolder(productPath, CGeneral.GetTarget() + "dxs"))
                                 {
                                     device.DownloadFirmware(productPath);
@@ -1664,7 +1664,7 @@ namespace WelneNex
                             if (listData.Count == iDataStructCount)
                             {//  set
                                 string programPath = "";
-                                programPath = CGeneral.GetTarget() + "dxs\\dls" + listData[1].m_strValue + ".dxs";
+                                programPath = System.IO.Path.Combine(CGeneral.GetTarget(), "dxs", "dls" + listData[1].m_strValue + ".dxs");
                                 if (IsPathInsideFolder(programPath, CGeneral.GetTarget() + "dxs"))
                                 {
                                     device.ProgramDownload(programPath, Convert.ToInt32(listData[0].m_strValue));
@@ -2070,7 +2070,7 @@ namespace WelneNex
         static bool TodayIsHoliday()
         {
             DataTable dt = new DataTable();
-            dt.ReadXml(CGeneral.GetTarget() + "Xml\\Table2XML\\NorvivexCo\\tblIMS_Calendar.xml");
+            dt.ReadXml(System.IO.Path.Combine(CGeneral.GetTarget(), "Xml", "Table2XML", "NorvivexCo", "tblIMS_Calendar.xml"));
 
             PersianCalendar pCalender = new PersianCalendar();
 
@@ -2314,7 +2314,7 @@ namespace WelneNex
         static void ManageShortcuts(CDevice device, clsAcceptableClient client, int iShortcutId, int iType, ulong iCardJumper,
             int iRdVoiceChannelIndex, int iWrVoiceChannelIndex, int iRdDataChannelIndex, int iWrDataChannelIndex, int iRdBuffer, int iWrBuffer)
         {
-            m_SHMng.NewShortcut(device, client, iShortcutId, iType, iCardJumper, iRdVoiceChannelIndex, iWrDataChannelIndex, iRdDataChannelIndex, iWrDataChannelIndex, iRdBuffer, iWrBuffer);
+            m_SHMng.NewShortcut(device, client, iShortcutId, iType, iCardJumper, iRdVoiceChannelIndex, iWrVoiceChannelIndex, iRdDataChannelIndex, iWrDataChannelIndex, iRdBuffer, iWrBuffer);
         }
 
         private static void DecodeServiceReceiveFromCardNonQuestion(CDevice device, CMsgPacket packet)
