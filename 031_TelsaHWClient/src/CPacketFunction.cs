@@ -207,7 +207,7 @@ namespace TelsaHWClient
                     List<CMsgPacket> listCmPacket = CreatePacketListForAllIndex(parentCtrl, packet, bDataMustBeInclude);
                     for (int iIndex = 0; iIndex < listCmPacket.Count; iIndex++)
                     {
-                        ctrl = GetCtrl(parentCtrl, listCmPacket[iIndex]);
+                        // A reply is decoded with the server control, as every other reply.
                         ReceiveFromService(parentCtrl, ctrl, tcp, listCmPacket[iIndex], bDataMustBeInclude, objParam);
                     }
                 }

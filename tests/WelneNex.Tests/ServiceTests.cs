@@ -48,6 +48,19 @@ namespace WelneNex.Tests
                 m_Sql.Execute(m_strCs, "INSERT INTO [dbo].[OfflineRecordServers] ([ServerName]) VALUES (@N)", "@N", Environment.MachineName);
         }
 
+        public static bool Listening(int iPort)
+        {
+            try
+            {
+                new TcpClient("127.0.0.1", iPort).Close();
+                return true;
+            }
+            catch (SocketException)
+            {
+                return false;
+            }
+        }
+
         public void Dispose()
         {
             m_Service.Stop();
@@ -297,7 +310,7 @@ namespace WelneNex.Tests
                 }), "no stream on " + iPort);
                 Assert.Contains(buffer.Take(iRead), b => b != 0xD5);
                 client.Send(m_cCard + " | Channel:1 | TelsaRecorder | ShowSignal | State: Off");
-                Assert.True(TestUtil.WaitFor(() => { try { new TcpClient("127.0.0.1", iPort).Close(); return false; } catch (SocketException) { return true; } }));
+                Assert.True(TestUtil.WaitFor(() => !clsServiceFixture.Listening(iPort)));
             }
         }
 
