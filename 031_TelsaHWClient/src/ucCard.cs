@@ -27,7 +27,7 @@ namespace TelsaHWClient
         {
             m_Server = server;
             m_JsonCardModel = card;
-            FlowLayoutPanel pnl = new FlowLayoutPanel { Dock = DockStyle.Fill, FlowDirection = FlowDirection.TopDown, AutoScroll = true };
+            FlowLayoutPanel pnl = new FlowLayoutPanel { Dock = DockStyle.Fill, FlowDirection = FlowDirection.TopDown, WrapContents = false, AutoScroll = true };
             GroupBox grp = new GroupBox { Text = card.CardName, Dock = DockStyle.Fill };
             grp.Controls.Add(pnl);
             lblIO.AutoSize = true;
@@ -44,7 +44,7 @@ namespace TelsaHWClient
             pnlBuffers.Controls.AddRange(m_listReadBuffer.Concat(m_listWriteBuffer).ToArray());
             pnl.Controls.Add(pnlBuffers);
             Controls.Add(grp);
-            Size = new Size(420, 460);
+            Size = new Size(560, 470);
             ShowIO();
         }
 

@@ -28,19 +28,19 @@ namespace TelsaHWClient
             m_iChannelIndex = channel.ChannelIndex;
             m_bVoice = channel.ChannelMode == "RealMap";
             m_bRead = bRead;
-            Label lblName = new Label { Text = channel.ChannelName, Location = new Point(22, 5), Width = 110 };
+            Label lblName = new Label { Text = channel.ChannelName ?? (bRead ? "" : "Write ") + (m_bVoice ? "Channel " : "Data Channel ") + (channel.ChannelIndex + 1), Location = new Point(22, 5), Width = 130 };
             pnlLed.SetBounds(4, 7, 12, 12);
-            lblState.SetBounds(135, 5, 150, 20);
-            btnRecord.SetBounds(290, 2, 55, 24);
+            lblState.SetBounds(155, 5, 250, 20);
+            btnRecord.SetBounds(410, 2, 55, 24);
             btnRecord.Text = "Record";
             btnRecord.Visible = bRead && m_bVoice;
             btnRecord.Click += (sender, e) => Record(!m_bRecording);
-            btnSignal.SetBounds(348, 2, 55, 24);
+            btnSignal.SetBounds(468, 2, 55, 24);
             btnSignal.Text = "Signal";
             btnSignal.Visible = bRead;
             btnSignal.Click += (sender, e) => Send(m_bVoice ? CTFConst.CSubjectCost.m_SubjectCode_ShowSignalRdVoiceChannel : CTFConst.CSubjectCost.m_SubjectCode_ShowSignalRdDataChannel, "1", true);
             Controls.AddRange(new Control[] { pnlLed, lblName, lblState, btnRecord, btnSignal });
-            Size = new Size(406, 28);
+            Size = new Size(526, 28);
             SetLedCommand(channel.IsRecording ? 2 : 0);
         }
 

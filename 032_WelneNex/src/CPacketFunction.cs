@@ -398,7 +398,8 @@ namespace WelneNex
                     List<CMsgPacket> listPacket = CreatePacketListForAllIndex(packet);
                     for (int i = 0; i < listPacket.Count; i++)
                     {
-                        ReceiveFromClient(device, client, listPacket[i]);
+                        // A packet for all cards comes with no card: each copy goes to its own.
+                        ReceiveFromClient(device ?? CMainControl.Mc.GetDeviceList().FirstOrDefault(d => d.DeviceInfo.CardJumper_UInt64 == listPacket[i].m_iCardJumper), client, listPacket[i]);
                     }
                 }
                 else

@@ -232,6 +232,19 @@ namespace WelneNex.Tests
         }
 
         [Fact]
+        public void CommandForAllCards_ReachesEveryChannelOfEveryCard()
+        {
+            using (CClient client = Client())
+            {
+                Func<bool, bool> all = b => m_Fixture.m_Service.GetDeviceList().All(d => d.DeviceInfo.ReadVoiceChannelList.All(c => c.IsRecording == b));
+                client.Send("Card:All | Channel:All | TelsaRecorder | Save | Action: Start");
+                Assert.True(TestUtil.WaitFor(() => all(true)));
+                client.Send("Card:All | Channel:All | TelsaRecorder | Save | Action: Stop");
+                Assert.True(TestUtil.WaitFor(() => all(false)));
+            }
+        }
+
+        [Fact]
         public void FeatureCode_RunsWithThePasswordSetByFeatureCodePass()
         {
             using (CClient client = Client())
