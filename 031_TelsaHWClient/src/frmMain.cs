@@ -59,6 +59,8 @@ namespace TelsaHWClient
             m_ucServer.m_tcpMessage = m_tcpMessage;
             m_tcpClientInfo = new clsTcpClient(m_strServer, m_iClientInfoPort, m_cPassword, false);
             m_tcpClientInfo.m_eventReceived += s => BeginInvoke(new Action<string>(ReceiveClientInfo), s);
+            // The password may have gone before the handler was there: then this asks the cards.
+            m_tcpClientInfo.SendMsg("ServerInfo");
         }
 
         private void ReceiveMessage(string strMsg)
@@ -71,8 +73,8 @@ namespace TelsaHWClient
         }
 
         /// <summary>
-        /// The cards are asked once the password is sent; the answers, and the cards attached or
-        /// removed later, come as "machine>what>data".
+        /// The cards are asked once the password is sent (a question before it goes unanswered);
+        /// the answers, and the cards attached or removed later, come as "machine>what>data".
         /// </summary>
         private void ReceiveClientInfo(string strMsg)
         {

@@ -73,11 +73,6 @@ namespace CyUSB
             get { return m_listDevices.Count; }
         }
 
-        public CyUSBDevice this[int iIndex]
-        {
-            get { return m_listDevices[iIndex]; }
-        }
-
         public IEnumerator GetEnumerator()
         {
             return m_listDevices.GetEnumerator();
@@ -92,7 +87,6 @@ namespace CyUSB
     {
         public byte Address;
         public bool bIn;
-        public int TimeOut = 1000;
         protected readonly CyUSBDevice m_Device;
 
         public CyUSBEndPoint(CyUSBDevice device, byte address, bool bIsIn)
@@ -170,7 +164,6 @@ namespace CyUSB
         public string SerialNumber;
         public ushort ProductID = 1;
         public CyControlEndPoint ControlEndPt;
-        public CyBulkEndPoint BulkInEndPt;
         public CyBulkEndPoint BulkOutEndPt;
         public CyUSBEndPoint[] EndPoints;
 
@@ -195,9 +188,8 @@ namespace CyUSB
             m_iReadVoiceChannels = iReadVoiceChannels;
             m_iWriteVoiceChannels = iWriteVoiceChannels;
             ControlEndPt = new CyControlEndPoint(this);
-            BulkInEndPt = new CyBulkEndPoint(this, 0x82, true);
             BulkOutEndPt = new CyBulkEndPoint(this, 0x06, false);
-            EndPoints = new CyUSBEndPoint[] { ControlEndPt, BulkInEndPt, BulkOutEndPt };
+            EndPoints = new CyUSBEndPoint[] { ControlEndPt, new CyBulkEndPoint(this, 0x82, true), BulkOutEndPt };
             for (int i = 0; i < m_cBufferSize; i++)
                 m_arrTone[i] = CG711.ALawEncode((short)(8000 * Math.Sin(2 * Math.PI * 1000 * i / 8000)));
         }

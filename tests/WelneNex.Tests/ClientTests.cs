@@ -28,7 +28,7 @@ namespace WelneNex.Tests
             using (frmMain frm = new frmMain())
             {
                 frm.Show();
-                Assert.True(TestUtil.WaitFor(() => frm.m_ucServer.m_listCards.Any(c => c.m_JsonCardModel.CardJumper_UInt64 == 0x1A2B3C4D)));
+                Assert.True(TestUtil.WaitFor(() => frm.m_ucServer.m_listCards.Any(c => c.m_JsonCardModel.CardJumper_UInt64 == 0x1A2B3C4D)), "no card");
                 ucCard card = frm.m_ucServer.m_listCards.First(c => c.m_JsonCardModel.CardJumper_UInt64 == 0x1A2B3C4D);
                 Assert.Equal(8, card.m_listReadVoiceChannels.Count);
                 Assert.Equal(2, card.m_listReadDataChannels.Count);
@@ -38,16 +38,16 @@ namespace WelneNex.Tests
                 ucChannel channel = card.m_listReadVoiceChannels[3];
                 channel.btnRecord.PerformClick();
                 Assert.True(TestUtil.WaitFor(() => channel.m_bRecording && Guid.TryParse(channel.lblState.Text, out _)), channel.lblState.Text);
-                Assert.True(m_Fixture.m_Device.DeviceInfo.ReadVoiceChannelList[3].IsRecording);
+                Assert.True(m_Fixture.m_Device.DeviceInfo.ReadVoiceChannelList[3].IsRecording, "not recording");
                 channel.btnRecord.PerformClick();
-                Assert.True(TestUtil.WaitFor(() => !m_Fixture.m_Device.DeviceInfo.ReadVoiceChannelList[3].IsRecording));
+                Assert.True(TestUtil.WaitFor(() => !m_Fixture.m_Device.DeviceInfo.ReadVoiceChannelList[3].IsRecording), "still recording");
 
                 // The signal view gets the channel's stream; closing it stops the stream.
                 channel.btnSignal.PerformClick();
                 frmSignal signal = Application.OpenForms.OfType<frmSignal>().Single();
-                Assert.True(TestUtil.WaitFor(() => signal.m_lReceived > 0 && signal.m_arrSamples.Any(s => s > 1000)));
+                Assert.True(TestUtil.WaitFor(() => signal.m_lReceived > 0 && signal.m_arrSamples.Any(s => s > 1000)), "no signal");
                 signal.Close();
-                Assert.True(TestUtil.WaitFor(() => !clsServiceFixture.Listening(2603)));
+                Assert.True(TestUtil.WaitFor(() => !clsServiceFixture.Listening(2603)), "still streaming");
                 frm.Close();
             }
         }

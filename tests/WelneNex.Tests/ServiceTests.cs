@@ -42,7 +42,7 @@ namespace WelneNex.Tests
             m_Service.Start();
             Assert.True(TestUtil.WaitFor(() => m_Service.GetDeviceList().Count == 1 && m_Service.GetDeviceList()[0].DeviceInfo.CardJumper_Int == 1));
             m_Device = m_Service.GetDeviceList()[0];
-            m_Card = new USBDeviceList(CyConst.DEVICES_CYUSB)[0];
+            m_Card = new USBDeviceList(CyConst.DEVICES_CYUSB).Cast<CyUSBDevice>().First();
             // The service's own row of the recorder servers: its config is mirrored to SQL under it.
             if (Convert.ToInt32(m_Sql.Scalar(m_strCs, "SELECT COUNT(*) FROM [dbo].[OfflineRecordServers]")) == 0)
                 m_Sql.Execute(m_strCs, "INSERT INTO [dbo].[OfflineRecordServers] ([ServerName]) VALUES (@N)", "@N", Environment.MachineName);
