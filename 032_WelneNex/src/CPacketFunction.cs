@@ -4,7 +4,7 @@ using Microsoft.Win32;
 using BriraTix;
 using BRIREVEL;
 using LanriLio;
-using LanriLio.CXmlStructure;
+using static LanriLio.CXmlStructure;
 using Newtonsoft.Json;
 using System;
 using System.Collections.Generic;
@@ -398,7 +398,8 @@ namespace WelneNex
                     List<CMsgPacket> listPacket = CreatePacketListForAllIndex(packet);
                     for (int i = 0; i < listPacket.Count; i++)
                     {
-                        ReceiveFromClient(device, client, listPacket[i]);
+                        // A packet for all cards comes with no card: each copy goes to its own.
+                        ReceiveFromClient(device ?? CMainControl.Mc.GetDeviceList().FirstOrDefault(d => d.DeviceInfo.CardJumper_UInt64 == listPacket[i].m_iCardJumper), client, listPacket[i]);
                     }
                 }
                 else
@@ -1638,7 +1639,7 @@ namespace WelneNex
                         {
                             if (listData.Count == iDataStructCount)
                             {//  set
-                                string productPath = CGeneral.GetTarget() + "dxs\\dls" + listData[0].m_strValue + ".dxs";
+                                string productPath = System.IO.Path.Combine(CGeneral.GetTarget(), "dxs", "dls" + listData[0].m_strValue + ".dxs");
                                 if (IsPathInsideFolder(productPath, CGeneral.GetTarget() + "dxs"))
                                 {
                                     device.DownloadFirmware(productPath);
@@ -1664,7 +1665,7 @@ namespace WelneNex
                             if (listData.Count == iDataStructCount)
                             {//  set
                                 string programPath = "";
-                                programPath = CGeneral.GetTarget() + "dxs\\dls" + listData[1].m_strValue + ".dxs";
+                                programPath = System.IO.Path.Combine(CGeneral.GetTarget(), "dxs", "dls" + listData[1].m_strValue + ".dxs");
                                 if (IsPathInsideFolder(programPath, CGeneral.GetTarget() + "dxs"))
                                 {
                                     device.ProgramDownload(programPath, Convert.ToInt32(listData[0].m_strValue));
@@ -2070,7 +2071,7 @@ namespace WelneNex
         static bool TodayIsHoliday()
         {
             DataTable dt = new DataTable();
-            dt.ReadXml(CGeneral.GetTarget() + "Xml\\Table2XML\\NorvivexCo\\tblIMS_Calendar.xml");
+            dt.ReadXml(System.IO.Path.Combine(CGeneral.GetTarget(), "Xml", "Table2XML", "NorvivexCo", "tblIMS_Calendar.xml"));
 
             PersianCalendar pCalender = new PersianCalendar();
 
@@ -2314,7 +2315,7 @@ namespace WelneNex
         static void ManageShortcuts(CDevice device, clsAcceptableClient client, int iShortcutId, int iType, ulong iCardJumper,
             int iRdVoiceChannelIndex, int iWrVoiceChannelIndex, int iRdDataChannelIndex, int iWrDataChannelIndex, int iRdBuffer, int iWrBuffer)
         {
-            m_SHMng.NewShortcut(device, client, iShortcutId, iType, iCardJumper, iRdVoiceChannelIndex, iWrDataChannelIndex, iRdDataChannelIndex, iWrDataChannelIndex, iRdBuffer, iWrBuffer);
+            m_SHMng.NewShortcut(device, client, iShortcutId, iType, iCardJumper, iRdVoiceChannelIndex, iWrVoiceChannelIndex, iRdDataChannelIndex, iWrDataChannelIndex, iRdBuffer, iWrBuffer);
         }
 
         private static void DecodeServiceReceiveFromCardNonQuestion(CDevice device, CMsgPacket packet)
