@@ -11,6 +11,7 @@ using Newtonsoft.Json;
 using WelneNex.Models;
 using Network;
 using CyUSB;
+using MSIUDP;
 
 namespace WelneNex
 {
