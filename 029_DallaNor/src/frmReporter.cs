@@ -1256,12 +1256,14 @@ namespace DallaNor
 
         private void frmReporter_Load(object sender, System.EventArgs e)
         {
-            // The worker starts from Load rather than the constructor because Control.Invoke needs
-            // the window handle, which exists by the time Load fires. Every report and progress
-            // call on the worker goes through Invoke. Threads are foreground by default, so the
-            // process keeps running until the worker returns.
+            // The worker starts after Load rather than from the constructor because Control.Invoke
+            // needs the window handle; it is started from the message loop once Load has returned,
+            // since under Mono Load can fire before the handle's owning thread is recorded, and an
+            // Invoke then runs on the worker itself. Every report and progress call on the worker
+            // goes through Invoke. Threads are foreground by default, so the process keeps running
+            // until the worker returns.
             m_thReversion = new Thread(new ThreadStart(this.ReversionFunc)); 
-            m_thReversion.Start(); 
+            BeginInvoke(new MethodInvoker(m_thReversion.Start)); 
         }
 
         private void btnClose_Click(object sender, System.EventArgs e)
