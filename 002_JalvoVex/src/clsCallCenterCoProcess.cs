@@ -36,6 +36,7 @@ namespace JalvoVex
             m_Db = new clsDatabase(strConnectionString);
             m_bContinue = true;
             Thread th = new Thread(Processor);
+            th.IsBackground = true;
             th.Start();
 
         }
@@ -60,9 +61,8 @@ namespace JalvoVex
         void Processor()
         {
             m_listChannels = m_Db.GetChannels();
-            // An empty table is retried every 5 seconds forever; nothing else stops this wait, not
-            // even Close.
-            while (m_listChannels.Count == 0)
+            // An empty table is retried every 5 seconds until Close.
+            while (m_listChannels.Count == 0 && m_bContinue)
             {
                 svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Channel table is empty!, sleep for 5 sec", 1, 3);
                 Thread.Sleep(5000);
@@ -152,7 +152,7 @@ namespace JalvoVex
                                     {
                                         strCallNumber = dmsg.m_dmsg.m_strCallNumber;
                                     }
-                                    m_Db.SearchInCallInfo(ref iRecorderServer, ref iCardId, ref iChannelId, strCallNumber, bIncoming, dmsg.m_dmsg.m_iStartDate.ToString(), dmsg.m_dmsg.m_iStartTime.ToString());
+                                    m_Db.SearchInCallInfo(ref iRecorderServer, ref iCardId, ref iChannelId, strCallNumber, bIncoming, dmsg.m_dmsg.m_iStartDate.ToString(), dmsg.m_dmsg.m_iStartTime.ToString("000000"));
                                     // Zero in any of the three ids means no single row matched,
                                     // because SearchInCallInfo fills them only when exactly one
                                     // row comes back.
@@ -213,16 +213,15 @@ namespace JalvoVex
         }
 
         /// <summary>
-        /// Expects the date as yyyyMMdd (8 digits) and the time as HHmmss (6 digits). Example:
-        /// 20240105 and 93000 have only 5 time digits, so they return false. Any other length or an
-        /// invalid date also returns false, never true.
+        /// Expects the date as yyyyMMdd (8 digits) and the time as HHmmss (6 digits, so 93000 is
+        /// 09:30:00). Any other length or an invalid date returns false, never true.
         /// </summary>
         private bool IsOlderThan1Hour(int iDate, int iTime)
         {
             try
             {
                 string strDate = iDate.ToString();
-                string strTime = iTime.ToString();
+                string strTime = iTime.ToString("000000");
                 if (strDate.Length == 8 && strTime.Length == 6)
                 {
                     DateTime dt = new DateTime(Convert.ToInt32(strDate.Substring(0, 4)), Convert.ToInt32(strDate.Substring(4, 2)), Convert.ToInt32(strDate.Substring(6, 2)),
@@ -254,7 +253,7 @@ namespace JalvoVex
             try
             {
                 string strDate = iDate.ToString();
-                string strTime = iTime.ToString();
+                string strTime = iTime.ToString("000000");
                 if (strDate.Length == 8 && strTime.Length == 6)
                 {
                     DateTime dt = new DateTime(Convert.ToInt32(strDate.Substring(0, 4)), Convert.ToInt32(strDate.Substring(4, 2)), Convert.ToInt32(strDate.Substring(6, 2)),

@@ -310,17 +310,17 @@ namespace JalvoVex
         /// The call-info table is partitioned by Persian-calendar year and month. Example: 1402,
         /// month 7 gives OfflineCallInfo_140207.
         /// </summary>
-        private string GetCurrentCallInfoTableName()
+        private string GetCurrentCallInfoTableName(DateTime dt)
         {
             PersianCalendar pc = new PersianCalendar();
-            string strYear = pc.GetYear(DateTime.Now).ToString("0000");
-            string strMonth = pc.GetMonth(DateTime.Now).ToString("00");
+            string strYear = pc.GetYear(dt).ToString("0000");
+            string strMonth = pc.GetMonth(dt).ToString("00");
             return "OfflineCallInfo_" + strYear + strMonth;
         }
 
         /// <summary>
-        /// The window is built from today's date plus the record's time, ±30 minutes; strDate is
-        /// not used. Example: 093000 gives 09:00:00 to 10:00:00, encoded as yyyyMMddHHmmss numbers.
+        /// The window is built from the record's date (yyyyMMdd) and time, ±30 minutes. Example:
+        /// 093000 gives 09:00:00 to 10:00:00, encoded as yyyyMMddHHmmss numbers.
         /// The ids are set only when exactly one row matches. true means the query ran, not that a
         /// match was found.
         /// </summary>
@@ -328,21 +328,19 @@ namespace JalvoVex
         {
             try
             {
-                if (strTime.Length == 6)
+                if (strDate.Length == 8 && strTime.Length == 6)
                 {
                     int iH = Convert.ToInt32(strTime.Substring(0, 2));
                     int iM = Convert.ToInt32(strTime.Substring(2, 2));
                     int iS = Convert.ToInt32(strTime.Substring(4, 2));
-                    DateTime dt = new DateTime(DateTime.Now.Year, DateTime.Now.Month, DateTime.Now.Day, iH, iM, iS);
+                    DateTime dt = new DateTime(Convert.ToInt32(strDate.Substring(0, 4)), Convert.ToInt32(strDate.Substring(4, 2)), Convert.ToInt32(strDate.Substring(6, 2)), iH, iM, iS);
                     DateTime dtBegin = dt - new TimeSpan(0, 30, 0);
                     DateTime dtEnd = dt + new TimeSpan(0, 30, 0);
 
                     Int64 iBeginDate = dtBegin.Year * 10000000000 + (dtBegin.Month * 100000000) + (dtBegin.Day  * 1000000) + (dtBegin.Hour * 10000) + (dtBegin.Minute * 100) + dtBegin.Second;
                     Int64 iEndDate = dtEnd.Year * 10000000000 + (dtEnd.Month * 100000000) + (dtEnd.Day * 1000000) + (dtEnd.Hour * 10000) + (dtEnd.Minute * 100) + dtEnd.Second;
                     
-                    // The table is chosen by the current month, not the record's date, so a call
-                    // near a month boundary may be looked up in the wrong table.
-                    string strSql = $"select [RecordServerID], [CardID], [ChannelID] from [dbo].[{GetCurrentCallInfoTableName()}] where GregorianStartSaveDateTime < {iEndDate} " +
+                    string strSql = $"select [RecordServerID], [CardID], [ChannelID] from [dbo].[{GetCurrentCallInfoTableName(dt)}] where GregorianStartSaveDateTime < {iEndDate} " +
                                                                                                                                           $"and GregorianStartSaveDateTime > {iBeginDate} and ";
                     
                     string strCallText = SqlText(strCall);

@@ -5,7 +5,8 @@ using System.Reflection;
 using System.Linq;
 using MSITelsaCoDBMng;
 using MSIAuthentication;
-using NorvivexCallCenterDecoderEngine;
+using TelsaCallCenterDecoderEngine;
+using BriraTix;
 
 namespace JalvoVex
 {
@@ -27,27 +28,28 @@ namespace JalvoVex
         {
             try
             {
-                m_CallCenterDecoderEngine = new clsMain(svrNorvivexCallCenterPhsicalLayer.m_Log, svrNorvivexCallCenterPhsicalLayer.m_strConnectionString);
+                m_CallCenterDecoderEngine = new clsMain(svrTelsaCallCenterPhsicalLayer.m_Log, svrTelsaCallCenterPhsicalLayer.m_strConnectionString);
 
                 m_strPhysicalLayerId = strPhysicalLayerId;
                 m_strPhysicalLayerName = strPhysicalLayerName;
                 m_strPhysicalLayerType = strPhysicalLayerType;
 
-                m_strDirectory = GetTarget()+ @"CallCenterRecord\ReadFromFile\" + strPhysicalLayerType + "_" + strPhysicalLayerName + @"\";
+                m_strDirectory = clsAuthentication.GetLocalPath(GetTarget()+ @"CallCenterRecord\ReadFromFile\" + strPhysicalLayerType + "_" + strPhysicalLayerName + @"\");
                 if (!Directory.Exists(m_strDirectory))
                 {
                     Directory.CreateDirectory(m_strDirectory);
                 }
-                // The poller runs on a plain foreground thread; it only stops after Close clears
+                // The poller runs on a background thread; it only stops after Close clears
                 // m_bContinu, and then only between directory passes or file lines.
                 Thread thr = new Thread(CheckExistanceOfFile);
+                thr.IsBackground = true;
                 m_bContinu = true;
                 thr.Start();
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Directory for Read : " + m_strDirectory, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Directory for Read : " + m_strDirectory, (int)clsLog.level.normal, (int)clsLog.type.file);
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog("Directory for Read : " + m_strDirectory + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Directory for Read : " + m_strDirectory + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
             }
         }
         /// <summary>
@@ -67,22 +69,22 @@ namespace JalvoVex
                 m_strDirectory = GetTarget() + @"CallCenterRecord\Read\V6\";
                 if (Directory.Exists(m_strDirectory))
                 {
-                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Threre are some file of version 6 for reading.", (int)clsLog.level.normal, (int)clsLog.type.file);
+                    svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Threre are some file of version 6 for reading.", (int)clsLog.level.normal, (int)clsLog.type.file);
                     Thread thr = new Thread(CheckExistanceOfFile);
                     m_bContinu = true;
                     thr.Start();
-                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Directory for Read : " + m_strDirectory, (int)clsLog.level.normal, (int)clsLog.type.file);
+                    svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Directory for Read : " + m_strDirectory, (int)clsLog.level.normal, (int)clsLog.type.file);
                 }
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog("Directory for Read : " + m_strDirectory + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Directory for Read : " + m_strDirectory + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
             }
         }
 
         private void CheckExistanceOfFile()
         {
-            svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Start file reader : " + m_strDirectory, (int)clsLog.level.normal, (int)clsLog.type.file);
+            svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Start file reader : " + m_strDirectory, (int)clsLog.level.normal, (int)clsLog.type.file);
             // Three levels are expected below the root, year, month and day, with record files in
             // the day folders. A folder found empty is removed after a 10 second pause.
             while (m_bContinu)
@@ -90,7 +92,7 @@ namespace JalvoVex
                 // Any exception here escapes the loop and ends the thread with nothing logged, for
                 // instance when the root folder has been removed.
                 string[] astrStates = Directory.GetDirectories(m_strDirectory);
-                if(astrStates.Count() != 0) svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("There are " + astrStates.Count().ToString() + " year directories to read", (int)clsLog.level.normal, (int)clsLog.type.file);
+                if(astrStates.Count() != 0) svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("There are " + astrStates.Count().ToString() + " year directories to read", (int)clsLog.level.normal, (int)clsLog.type.file);
                 if (astrStates.Count() == 0)
                 {
                     Thread.Sleep(10000);
@@ -104,7 +106,7 @@ namespace JalvoVex
                         string strstateDir = stateDir.Name;
 
                         string[] astrFolders = Directory.GetDirectories(strState);
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("There are " + astrFolders.Count().ToString() + " month directories to read", (int)clsLog.level.normal, (int)clsLog.type.file);
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("There are " + astrFolders.Count().ToString() + " month directories to read", (int)clsLog.level.normal, (int)clsLog.type.file);
                         if (astrFolders.Count() == 0)
                         {
                             Thread.Sleep(10000);
@@ -120,7 +122,7 @@ namespace JalvoVex
                                 string strFolderName = folder.Name;
 
                                 string[] astrFolders2 = Directory.GetDirectories(strFolder);
-                                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("There are " + astrFolders2.Count().ToString() + " day directories to read", (int)clsLog.level.normal, (int)clsLog.type.file);
+                                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("There are " + astrFolders2.Count().ToString() + " day directories to read", (int)clsLog.level.normal, (int)clsLog.type.file);
                                 if (astrFolders2.Count() == 0)
                                 {
                                     Thread.Sleep(10000);
@@ -134,7 +136,7 @@ namespace JalvoVex
                                         string strFolderName2 = folder2.Name;
 
                                         string[] astrFiles = Directory.GetFiles(strFolder2);
-                                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("There are " + astrFiles.Count().ToString() + " files to read", (int)clsLog.level.normal, (int)clsLog.type.file);
+                                        svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("There are " + astrFiles.Count().ToString() + " files to read", (int)clsLog.level.normal, (int)clsLog.type.file);
                                         if (astrFiles.Count() == 0)
                                         {
                                             Thread.Sleep(10000);
@@ -150,7 +152,7 @@ namespace JalvoVex
                                                 // names need zero-padded digits or the whole file is
                                                 // skipped.
                                                 string strDate = strstateDir + strFolderName + strFolderName2;
-                                                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("ver : " + m_iVersion + " " + strDate + ", " + astrFile, (int)clsLog.level.normal, (int)clsLog.type.file);
+                                                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("ver : " + m_iVersion + " " + strDate + ", " + astrFile, (int)clsLog.level.normal, (int)clsLog.type.file);
 
                                                 if (m_iVersion == 7)
                                                     DecodeV7(strDate, astrFile);
@@ -177,7 +179,7 @@ namespace JalvoVex
         /// </summary>
         private string GetTarget()
         {
-            clsGeneralSetting generalSetting = new clsGeneralSetting(svrNorvivexCallCenterPhsicalLayer.m_strConnectionString);
+            clsGeneralSetting generalSetting = new clsGeneralSetting(svrTelsaCallCenterPhsicalLayer.m_strConnectionString);
             string strDirSever = generalSetting.GetStrValue_WithoutEncription("5c8c059c-b815-4c0b-9fc2-8f2d67289dbb", 1);
             string strUser = generalSetting.GetStrValue_WithoutEncription("69be0beb-c101-4c00-99f3-cb5067f0bacd", 1);
             string strPassword = generalSetting.GetStrValue_WithEncription("342c0211-6e0d-49d4-a366-46946009584d", 1);
@@ -199,7 +201,7 @@ namespace JalvoVex
                 }
                 else
                 {
-                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Can not connect to ArchiveServer ReadFromFile", (int)clsLog.level.normal, (int)clsLog.type.file);
+                    svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Can not connect to ArchiveServer ReadFromFile", (int)clsLog.level.normal, (int)clsLog.type.file);
                     string strPath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly().Location);
                     if (strPath[strPath.Length - 1] != '\\')
                     {
@@ -223,39 +225,39 @@ namespace JalvoVex
             try
             {
                 int iDate = Convert.ToInt32(strDate);
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog(String.Format("Date : {0}", (int)iDate), (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog(String.Format("Date : {0}", (int)iDate), (int)clsLog.level.normal, (int)clsLog.type.file);
                 StreamReader receiveStream = new StreamReader(strFileName);
                 // If Close is called while reading, the loop stops early, but the code below still
                 // closes and deletes the file, so its unread lines are lost.
                 while (!receiveStream.EndOfStream && m_bContinu)
                 {
                     string strValue = receiveStream.ReadLine();
-                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Line : " + strValue, (int)clsLog.level.normal, (int)clsLog.type.file);
+                    svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Line : " + strValue, (int)clsLog.level.normal, (int)clsLog.type.file);
                     if (strValue.Length > 0 && strValue.Contains(">>"))
                     {
                         int iPos = strValue.IndexOf(">>");
                         string strPhysicalLayerId = strValue.Substring(0, iPos);
                         string strRawMsg = strValue.Substring(iPos + 2, strValue.Length - iPos - 2).Trim();
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("PhysicalLayerId = " + strPhysicalLayerId + ", Raw Msg = " + strRawMsg, (int)clsLog.level.full, (int)clsLog.type.file);
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("PhysicalLayerId = " + strPhysicalLayerId + ", Raw Msg = " + strRawMsg, (int)clsLog.level.full, (int)clsLog.type.file);
 
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Read data from File: " + strRawMsg, (int)clsLog.level.normal, (int)clsLog.type.file);
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Read data from File: " + strRawMsg, (int)clsLog.level.normal, (int)clsLog.type.file);
                         // Single quotes become colons before decoding and before storing; the raw
                         // text sent to clients keeps the original quotes.
                         clsDecodedMessage objDecodedMessage = m_CallCenterDecoderEngine.Decode(strRawMsg.Replace("'", ":"), m_strPhysicalLayerId);
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Decoded Msg", (int)clsLog.level.full, (int)clsLog.type.file);
-                        svrNorvivexCallCenterPhsicalLayer.m_Database.InsertDecodedMsg(iDate, m_strPhysicalLayerId, strRawMsg.Replace("'", ":"), objDecodedMessage.m_iStatus, objDecodedMessage.m_iStartDate, objDecodedMessage.m_iStartTime,
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Decoded Msg", (int)clsLog.level.full, (int)clsLog.type.file);
+                        svrTelsaCallCenterPhsicalLayer.m_Database.InsertDecodedMsg(iDate, m_strPhysicalLayerId, strRawMsg.Replace("'", ":"), objDecodedMessage.m_iStatus, objDecodedMessage.m_iStartDate, objDecodedMessage.m_iStartTime,
                             objDecodedMessage.m_strExt, objDecodedMessage.m_strCo, objDecodedMessage.m_iDirection, objDecodedMessage.m_strCallNumber, objDecodedMessage.m_strCallerID, objDecodedMessage.m_iRing,
                             objDecodedMessage.m_iDuration, objDecodedMessage.m_bIsInternal, objDecodedMessage.m_bIsTransfer, objDecodedMessage.m_bIsNotAnswer);
                         
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Inserted in DB Msg", (int)clsLog.level.normal, (int)clsLog.type.file);
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Inserted in DB Msg", (int)clsLog.level.normal, (int)clsLog.type.file);
 
-                        svrNorvivexCallCenterPhsicalLayer.SendDecodedMessage(m_strPhysicalLayerId, m_strPhysicalLayerName, objDecodedMessage);
-                        svrNorvivexCallCenterPhsicalLayer.m_TcpRawMessageReporter.SendMsgToAllAuthenticationClient(m_strPhysicalLayerId + "||" + strRawMsg);
-                        svrNorvivexCallCenterPhsicalLayer.m_WriteToTcp.SendData(strRawMsg);
+                        svrTelsaCallCenterPhsicalLayer.SendDecodedMessage(m_strPhysicalLayerId, m_strPhysicalLayerName, objDecodedMessage);
+                        svrTelsaCallCenterPhsicalLayer.m_TcpRawMessageReporter.SendMsgToAllAuthenticationClient(m_strPhysicalLayerId + "||" + strRawMsg);
+                        svrTelsaCallCenterPhsicalLayer.m_WriteToTcp.SendData(strRawMsg);
                     }
                     else
                     {
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Incorrect format in line", (int)clsLog.level.normal, (int)clsLog.type.file);
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Incorrect format in line", (int)clsLog.level.normal, (int)clsLog.type.file);
                     }
                 }
                 receiveStream.Close();
@@ -266,7 +268,7 @@ namespace JalvoVex
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog("Read File : " + strFileName + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Read File : " + strFileName + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
             }
         }   
         /// <summary>

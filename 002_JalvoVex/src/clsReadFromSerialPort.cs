@@ -1,4 +1,5 @@
-using NorvivexCallCenterDecoderEngine;
+using TelsaCallCenterDecoderEngine;
+using BriraTix;
 using System;
 using System.Threading;
 using System.IO.Ports;
@@ -22,12 +23,13 @@ namespace JalvoVex
         private clsMain m_CallCenterDecoderEngine;
         private string m_strPhysicalLayerId = "";
         private SerialPort m_SerialPort = new SerialPort();
+        private System.IO.FileStream m_PtyStream;
         private bool m_bContinu = true;
         private string m_strPortName = "";
 
         public clsReadFromSerialPort()
         {
-            m_CallCenterDecoderEngine = new clsMain(svrNorvivexCallCenterPhsicalLayer.m_Log, svrNorvivexCallCenterPhsicalLayer.m_strConnectionString);
+            m_CallCenterDecoderEngine = new clsMain(svrTelsaCallCenterPhsicalLayer.m_Log, svrTelsaCallCenterPhsicalLayer.m_strConnectionString);
         }
         public void SetSetting(string strPhysicalLayerId, string strPortName, int iBaudRate, int iDataBit, int iHandShake, int iParity, int iStopBit, int iDtr, int iRts)
         {
@@ -49,8 +51,8 @@ namespace JalvoVex
             m_SerialPort.BaudRate = iBaudRate;
             m_SerialPort.DataBits = iDataBit;
             // Codes outside the cases leave the port's current handshake, parity or stop bits
-            // unchanged. Note that parity code 0 means Even, not None. On assignment SerialPort
-            // rejects StopBits.None, so stop bit code 0 makes this method throw.
+            // unchanged. Note that parity code 0 means Even, not None. SerialPort rejects
+            // StopBits.None, so stop bit code 0 also leaves them unchanged.
             switch (iHandShake)
             {
                 case 0: m_SerialPort.Handshake = Handshake.None; break;
@@ -68,7 +70,6 @@ namespace JalvoVex
             }
             switch (iStopBit)
             {
-                case 0: m_SerialPort.StopBits = StopBits.None; break;
                 case 1: m_SerialPort.StopBits = StopBits.One; break;
                 case 2: m_SerialPort.StopBits = StopBits.OnePointFive; break;
                 case 3: m_SerialPort.StopBits = StopBits.Two; break;
@@ -84,10 +85,20 @@ namespace JalvoVex
             m_bContinu = true;
             try
             {
-                m_SerialPort.Open();
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Open Port " + m_SerialPort.PortName, (int)clsLog.level.normal, (int)clsLog.type.file);
+                try
+                {
+                    m_SerialPort.Open();
+                }
+                catch (System.IO.IOException)
+                {
+                    // Mono's SerialPort sets the modem lines, which a pseudo-terminal (such as the
+                    // PBX stand-in's) does not have: the device is then read as a file.
+                    m_PtyStream = new System.IO.FileStream(m_SerialPort.PortName, System.IO.FileMode.Open, System.IO.FileAccess.Read);
+                }
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Open Port " + m_SerialPort.PortName, (int)clsLog.level.normal, (int)clsLog.type.file);
 
                 Thread m_threadReadSP = new Thread(ReceiveData);
+                m_threadReadSP.IsBackground = true;
                 // Each successful open starts another reader thread. When the reopen is called
                 // from within ReceiveData, the calling loop also keeps running.
                 m_threadReadSP.Start();
@@ -95,7 +106,7 @@ namespace JalvoVex
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog("Open Port " + m_SerialPort.PortName + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Open Port " + m_SerialPort.PortName + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
                 return false;
             }
         }
@@ -109,19 +120,21 @@ namespace JalvoVex
             m_bContinu = false;
             try
             {
+                m_PtyStream?.Close();
+                m_PtyStream = null;
                 m_SerialPort.Close();
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Close Port " + m_SerialPort.PortName, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Close Port " + m_SerialPort.PortName, (int)clsLog.level.normal, (int)clsLog.type.file);
                 return true;
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog("Close Port " + m_SerialPort.PortName + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Close Port " + m_SerialPort.PortName + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
                 return false;
             }
         }
         public bool IsOpen()
         {
-            return m_SerialPort.IsOpen;
+            return m_SerialPort.IsOpen || m_PtyStream != null;
         }
         public string GetPortNameAsSetting()
         {
@@ -174,9 +187,9 @@ namespace JalvoVex
                 {
                     if (IsOpen())
                     {
-                        if (m_SerialPort != null && m_SerialPort.IsOpen)
+                        if ((m_SerialPort != null && m_SerialPort.IsOpen) || m_PtyStream != null)
                         {
-                            int iVal = m_SerialPort.ReadChar();
+                            int iVal = m_PtyStream != null ? m_PtyStream.ReadByte() : m_SerialPort.ReadChar();
                             strMsg += (char)iVal;
                             // The ending CR or LF is already in strMsg, so the length test counts
                             // it. A bare CR, or a CR followed by LF, stays below 3 and keeps
@@ -186,41 +199,41 @@ namespace JalvoVex
                                 if (strMsg.Length > 2)
                                 {
                                     strMsg = strMsg.Trim();
-                                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Read data from SerialPort : " + m_strPortName + " : " + strMsg, (int)clsLog.level.normal, (int)clsLog.type.file);
+                                    svrTelsaCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Read data from SerialPort : " + m_strPortName + " : " + strMsg, (int)clsLog.level.normal, (int)clsLog.type.file);
                                     
 
                                     clsDecodedMessage objDecodedMessage = m_CallCenterDecoderEngine.Decode(strMsg.Replace("'", ":"), m_strPhysicalLayerId);                                    
-                                    svrNorvivexCallCenterPhsicalLayer.m_Database.InsertDecodedMsg(GetTodayDate(), m_strPhysicalLayerId, strMsg.Replace("'", ":"), objDecodedMessage.m_iStatus, objDecodedMessage.m_iStartDate, objDecodedMessage.m_iStartTime,
+                                    svrTelsaCallCenterPhsicalLayer.m_Database.InsertDecodedMsg(GetTodayDate(), m_strPhysicalLayerId, strMsg.Replace("'", ":"), objDecodedMessage.m_iStatus, objDecodedMessage.m_iStartDate, objDecodedMessage.m_iStartTime,
                                         objDecodedMessage.m_strExt, objDecodedMessage.m_strCo, objDecodedMessage.m_iDirection, objDecodedMessage.m_strCallNumber, objDecodedMessage.m_strCallerID, objDecodedMessage.m_iRing,
                                         objDecodedMessage.m_iDuration, objDecodedMessage.m_bIsInternal, objDecodedMessage.m_bIsTransfer, objDecodedMessage.m_bIsNotAnswer);
-                                    svrNorvivexCallCenterPhsicalLayer.SendDecodedMessage(m_strPhysicalLayerId, m_strPortName, objDecodedMessage);
-                                    svrNorvivexCallCenterPhsicalLayer.m_TcpRawMessageReporter.SendMsgToAllAuthenticationClient(m_strPhysicalLayerId + "||" + strMsg);
-                                    svrNorvivexCallCenterPhsicalLayer.m_WriteToTcp.SendData(strMsg);
+                                    svrTelsaCallCenterPhsicalLayer.SendDecodedMessage(m_strPhysicalLayerId, m_strPortName, objDecodedMessage);
+                                    svrTelsaCallCenterPhsicalLayer.m_TcpRawMessageReporter.SendMsgToAllAuthenticationClient(m_strPhysicalLayerId + "||" + strMsg);
+                                    svrTelsaCallCenterPhsicalLayer.m_WriteToTcp.SendData(strMsg);
                                     strMsg = "";
                                 }
                             }
                         }
                         else  // port is closed
                         {
-                            svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Port is closed, Try to open ...", (int)clsLog.level.normal, (int)clsLog.type.file);
+                            svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Port is closed, Try to open ...", (int)clsLog.level.normal, (int)clsLog.type.file);
                             OpenPort();                            
                         }
                     }
                     else    // port is closed
                     {
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Port is closed, Try to open ...", (int)clsLog.level.normal, (int)clsLog.type.file);                        
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Port is closed, Try to open ...", (int)clsLog.level.normal, (int)clsLog.type.file);                        
                         OpenPort();
                     }
                 }
                 catch (InvalidOperationException ex)
                 {
-                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Port " + m_strPortName + " is closed: " + ex.Message, (int)clsLog.level.full, (int)clsLog.type.file);
+                    svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Port " + m_strPortName + " is closed: " + ex.Message, (int)clsLog.level.full, (int)clsLog.type.file);
 
                     System.Threading.Thread.Sleep(1000);
                 }
                 catch (TimeoutException ex)
                 {
-                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Timeout reading from " + m_strPortName + ": " + ex.Message, (int)clsLog.level.full, (int)clsLog.type.file);
+                    svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Timeout reading from " + m_strPortName + ": " + ex.Message, (int)clsLog.level.full, (int)clsLog.type.file);
                 }
                 catch (Exception ex)
                 {
@@ -228,7 +241,7 @@ namespace JalvoVex
                     // during a read and are left out of the log.
                     if (ex.Message.Contains("aborted") == false && ex.Message.Contains("I/O operation") == false)
                     {
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
                     }
                     System.Threading.Thread.Sleep(1000);
                 }

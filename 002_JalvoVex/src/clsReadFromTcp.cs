@@ -2,7 +2,8 @@ using System;
 using System.Timers;
 using System.Threading;
 using BRIREVEL;
-using NorvivexCallCenterDecoderEngine;
+using TelsaCallCenterDecoderEngine;
+using BriraTix;
 
 namespace JalvoVex
 {
@@ -31,7 +32,7 @@ namespace JalvoVex
         }
         public clsReadFromTcp()
         {
-            m_CallCenterDecoderEngine = new clsMain(svrNorvivexCallCenterPhsicalLayer.m_Log, svrNorvivexCallCenterPhsicalLayer.m_strConnectionString);
+            m_CallCenterDecoderEngine = new clsMain(svrTelsaCallCenterPhsicalLayer.m_Log, svrTelsaCallCenterPhsicalLayer.m_strConnectionString);
 
             m_timerLastReceived.Interval = 600000;  // in every 10 min
             m_timerLastReceived.Elapsed += M_timerLastReceived_Elapsed;
@@ -43,14 +44,14 @@ namespace JalvoVex
         /// </summary>
         private void M_timerLastReceived_Elapsed(object sender, ElapsedEventArgs e)
         {
-            svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("No recevied more than 10 minutes --> restart tcp", (int)clsLog.level.normal, (int)clsLog.type.file);
+            svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("No recevied more than 10 minutes --> restart tcp", (int)clsLog.level.normal, (int)clsLog.type.file);
             if (m_TcpClient.IsConnected)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog(m_strIP + " : is connected", (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog(m_strIP + " : is connected", (int)clsLog.level.normal, (int)clsLog.type.file);
             }
             else
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog(m_strIP + " : is disconnected, try to reconnect", (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog(m_strIP + " : is disconnected, try to reconnect", (int)clsLog.level.normal, (int)clsLog.type.file);
             }
             Stop(false);
             m_TcpClient = null;            
@@ -65,12 +66,12 @@ namespace JalvoVex
                 m_strIP = strIp;
                 m_iPort = iPort;
                 m_strPassword = strPassword;
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("IP : " + strIp + ", Port : " + iPort.ToString(), (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("IP : " + strIp + ", Port : " + iPort.ToString(), (int)clsLog.level.normal, (int)clsLog.type.file);
                 m_ReadFromFile = new clsReadFromFile ("TcpIp", strPhysicalLayerId, strIp);
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
             }
         }
 
@@ -96,20 +97,20 @@ namespace JalvoVex
                 m_TcpClient = new clsTcpClient(m_strIP, m_iPort, false, false);            
                 m_TcpClient.m_eventReceived += new clsTcpClient.RecHandler(m_TcpClient_Rec);
                 m_TcpClient.m_eventLog += M_TcpClient_m_eventLog;
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Start Tcp...", (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Start Tcp...", (int)clsLog.level.normal, (int)clsLog.type.file);
 
                 m_TcpClient.SendMsg("SMDR\r\n");
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Tcp on port " + m_iPort.ToString() + " > Send: SMDR", (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Tcp on port " + m_iPort.ToString() + " > Send: SMDR", (int)clsLog.level.normal, (int)clsLog.type.file);
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
             }
         }
 
         private void M_TcpClient_m_eventLog(string strMsg)
         {
-            svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog(strMsg, (int)clsLog.level.normal, (int)clsLog.type.file);
+            svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog(strMsg, (int)clsLog.level.normal, (int)clsLog.type.file);
         }
 
         public void Stop(bool bExitProgram)
@@ -123,13 +124,13 @@ namespace JalvoVex
                 if (m_TcpClient != null)
                 {
                     m_TcpClient.Disconnect();
-                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Stop Tcp...", (int)clsLog.level.normal, (int)clsLog.type.file);
+                    svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Stop Tcp...", (int)clsLog.level.normal, (int)clsLog.type.file);
                 }                
                 m_TcpClient = null;                
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
             }
         }
         
@@ -144,13 +145,13 @@ namespace JalvoVex
         {
             try
             {                
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Tcp on port " + m_iPort.ToString() + " > Rec: " + strMsg, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Tcp on port " + m_iPort.ToString() + " > Rec: " + strMsg, (int)clsLog.level.normal, (int)clsLog.type.file);
                 // Any incoming message containing "password", in any case, is treated as a login
                 // prompt and is never decoded.
                 if (strMsg.ToLower().Contains("password"))
                 {
                     m_TcpClient.SendMsg(m_strPassword);
-                    svrNorvivexCallCenterPhsicalLayer.m_Log.AddReportLog("Tcp on port " + m_iPort.ToString() + " > Send: ****", (int)clsLog.level.normal, (int)clsLog.type.file);
+                    svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Tcp on port " + m_iPort.ToString() + " > Send: ****", (int)clsLog.level.normal, (int)clsLog.type.file);
                 }                
                 else
                 {
@@ -158,15 +159,15 @@ namespace JalvoVex
                     if (strMsg1.Length > 0)
                     {
                         strMsg1 = strMsg1.Trim();
-                        svrNorvivexCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Read data from Tcp : " + m_strIP + " : " + strMsg1, (int)clsLog.level.normal, (int)clsLog.type.file);
+                        svrTelsaCallCenterPhsicalLayer.m_Log.AddSuccessfullyLog("Read data from Tcp : " + m_strIP + " : " + strMsg1, (int)clsLog.level.normal, (int)clsLog.type.file);
 
                         clsDecodedMessage objDecodedMessage = m_CallCenterDecoderEngine.Decode(strMsg1.Replace("'", ":"), m_strPhysicalLayerId);
-                        svrNorvivexCallCenterPhsicalLayer.m_Database.InsertDecodedMsg(GetTodayDate(), m_strPhysicalLayerId, strMsg1.Replace("'", ":"), objDecodedMessage.m_iStatus, objDecodedMessage.m_iStartDate, objDecodedMessage.m_iStartTime,
+                        svrTelsaCallCenterPhsicalLayer.m_Database.InsertDecodedMsg(GetTodayDate(), m_strPhysicalLayerId, strMsg1.Replace("'", ":"), objDecodedMessage.m_iStatus, objDecodedMessage.m_iStartDate, objDecodedMessage.m_iStartTime,
                             objDecodedMessage.m_strExt, objDecodedMessage.m_strCo, objDecodedMessage.m_iDirection, objDecodedMessage.m_strCallNumber, objDecodedMessage.m_strCallerID, objDecodedMessage.m_iRing,
                             objDecodedMessage.m_iDuration, objDecodedMessage.m_bIsInternal, objDecodedMessage.m_bIsTransfer, objDecodedMessage.m_bIsNotAnswer);                        
-                        svrNorvivexCallCenterPhsicalLayer.SendDecodedMessage(m_strPhysicalLayerId, m_strIP, objDecodedMessage);
-                        svrNorvivexCallCenterPhsicalLayer.m_TcpRawMessageReporter.SendMsgToAllAuthenticationClient(m_strPhysicalLayerId + "||" + strMsg1);
-                        svrNorvivexCallCenterPhsicalLayer.m_WriteToTcp.SendData(strMsg1);
+                        svrTelsaCallCenterPhsicalLayer.SendDecodedMessage(m_strPhysicalLayerId, m_strIP, objDecodedMessage);
+                        svrTelsaCallCenterPhsicalLayer.m_TcpRawMessageReporter.SendMsgToAllAuthenticationClient(m_strPhysicalLayerId + "||" + strMsg1);
+                        svrTelsaCallCenterPhsicalLayer.m_WriteToTcp.SendData(strMsg1);
                         
                         // start timer to know, there is any problem in receiving data or not in order to restart tcp
                         m_timerLastReceived.Stop();
@@ -176,7 +177,7 @@ namespace JalvoVex
             }
             catch (Exception ex)
             {
-                svrNorvivexCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog(ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
                 System.Threading.Thread.Sleep(1000);
             }
         }

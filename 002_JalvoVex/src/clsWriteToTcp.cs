@@ -12,8 +12,7 @@ namespace JalvoVex
         private bool m_bHasLicenc = false;
         public clsWriteToTcp(bool bHasLicnce)
         {
-            // The licence flag is ignored and m_bHasLicenc stays false, so SendData never sends
-            // anything.
+            m_bHasLicenc = bHasLicnce;
             m_tcpServer = new clsTcpServer(2003);
         }
         public void SendData(string strMsg)

@@ -221,6 +221,8 @@ namespace JalvoVex
                   catch { }
                    
                 }
+                m_CallCenterCoProcess?.Close();
+                m_WriteToTcp?.Close();
                 m_TcpRawMessageReporter?.Dispose();
                 m_TcpDecodedMessageReporter?.Dispose();
                 m_Log?.Close();
