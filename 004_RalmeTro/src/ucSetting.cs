@@ -187,7 +187,7 @@ namespace RalmeTro
         #region File
         string GetConfigFileTarget()
         {
-            return "";
+            return System.IO.Path.Combine(System.IO.Path.GetDirectoryName(typeof(ucSetting).Assembly.Location), "Config", "RalmeTro.xml");
         }
 
         #endregion
@@ -206,7 +206,7 @@ namespace RalmeTro
             // computer name of new rows.
             m_strJalroTroName = m_GeneralSetting.GetStrValue_WithoutEncription("4a07c1b0-e6f4-4223-9212-528896c228b8" , 1);
 
-            m_TcpClient = new BRIREVEL.clsTcpClient(m_strJalroTroName, 2023, "norvivex", false);
+            m_TcpClient = new BRIREVEL.clsTcpClient(m_strJalroTroName, 2023, "<tcp-password>", false);
             m_TcpClient.m_eventReceived += new BRIREVEL.clsTcpClient.RecHandler(m_TcpClient_Rec);
             ucSetting.m_eventSendGetPorts += new ucSetting.SendGetPortsHandler(OnSendGetPorts);
         }
