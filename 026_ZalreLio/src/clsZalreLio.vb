@@ -70,18 +70,22 @@ Public Class clsZalreLio
 
         Dim mesData As New NorvivexCoDataBaseManagement.clsCallCenterMassage
         Dim CallCenterMessage As NorvivexCoDataBaseManagement.clsCallCenterMassage.TCallCenterMessage = mesData.GetMessageInfo(sConnectionString, m_strQuery)
-        MapperForm.Init(CallCenterMessage)
         ' If reading the settings fails, the remaining shared values keep their defaults (False,
         ' Nothing or 0).
         Try
             MapperForm.UcSettingManagement1.ConnectionString = sConnectionString
             MapperForm.UcSettingManagement1.UserId = iUserId
-            m_bDecodeFSK = MapperForm.UcSettingManagement1.DecodeFsk(True)
+            ' The first read loads the user's settings; the others read what it loaded.
+            m_bDecodeFSK = MapperForm.UcSettingManagement1.DecodeFsk(False)
             m_strCallInfoTable = MapperForm.UcSettingManagement1.CallInfoTableName(True)
+            ' The search reads the call table under clsOfflineCallInfo's name.
+            clsOfflineCallInfo.m_CallInfo = m_strCallInfoTable
             m_iCallCenterShift = MapperForm.UcSettingManagement1.CallCenterMaxDiffer(True)
             m_strShowingColumn = MapperForm.UcSettingManagement1.ShowingElement(True)
         Catch ex As Exception
         End Try
+        ' The search starts once the settings it reads are in place.
+        MapperForm.Init(CallCenterMessage)
 
     End Sub
 

@@ -198,11 +198,11 @@ Partial Class frmMapper
         Me.UcSettingManagement1.ConnectionString = ""
         Me.UcSettingManagement1.IconwindonHeight = CType(180, Short)
         Me.UcSettingManagement1.IconwindonWidth = CType(260, Short)
-        Me.UcSettingManagement1.IconWindowMode = EvteTix.enmIconWindowMode.Any_Where
+        Me.UcSettingManagement1.IconWindowMode = EvteTix.enmIconWindowMode.Default
         Me.UcSettingManagement1.Location = New System.Drawing.Point(641, 108)
-        Me.UcSettingManagement1.LogMode = EvteTix.enmLogState.Disable
+        Me.UcSettingManagement1.LogMode = EvteTix.enmLogState.None
         Me.UcSettingManagement1.Name = "UcSettingManagement1"
-        Me.UcSettingManagement1.ShowIconWindow = EvteTix.enmIconType.Life_Time
+        Me.UcSettingManagement1.ShowIconWindow = EvteTix.enmIconType.All
         Me.UcSettingManagement1.ShowingElement = ""
         Me.UcSettingManagement1.Size = New System.Drawing.Size(25, 17)
         Me.UcSettingManagement1.TabIndex = 14

@@ -546,12 +546,11 @@ Public Class frmMapper
             ' The query and the table name travel together, separated by a pipe.
             Dim sSql As String = "Select CallId From " & m_strCallInfoTable & " Where CallId='" & gid & "'|" & m_strCallInfoTable
 
-            ' Only the first call creates and initialises the player. While m_player is set, later
-            ' calls pass neither gid nor sSql.
+            ' Only the first call creates the player; every call hands it the record to play.
             If m_player Is Nothing Then
                 m_player = New Norvivex4MediaPlayer.clsNorvivex4MediaPlayer
-                m_player.Init(clsSQLConnection.sConnectionString, m_usr.m_UserInfo.iId, "", sSql)
             End If
+            m_player.Init(clsSQLConnection.sConnectionString, m_usr.m_UserInfo.iId, "", sSql)
         End If
     End Sub
 #End Region
@@ -795,10 +794,10 @@ Public Class frmMapper
         ' at position 0 next to colPlayed, so the menu order must keep matching the column order.
         For i As Integer = 0 To item.Owner.Items.Count - 1
             If item.Owner.Items(i).Name = item.Name Then
+                ' A position the stored string lacks is a shown column, as RefreshColumns leaves it.
+                m_strShowingColumn = m_strShowingColumn.PadRight(item.Owner.Items.Count, "1"c)
                 If item.Checked Then
                     dgv.Columns(i).Visible = True
-                    ' This replaces one character, which requires m_strShowingColumn to be longer
-                    ' than i.
                     m_strShowingColumn = m_strShowingColumn.Remove(i, 1)
                     m_strShowingColumn = m_strShowingColumn.Insert(i, "1")
                 Else
@@ -855,9 +854,9 @@ Public Class frmMapper
                     MsgBox("This file dose not exist in wav or mp3 format!", MsgBoxStyle.Critical)
                     Exit Sub
                 End If
-                Dim s() As String = Path.Split(CChar("\"))
+                Dim s() As String = Path.Split(CChar("\"), IO.Path.DirectorySeparatorChar)
                 ' An existing file with the same name in the target folder is overwritten.
-                My.Computer.FileSystem.CopyFile(Path, sPath & "\" & s(s.Length - 1), True)
+                My.Computer.FileSystem.CopyFile(Path, IO.Path.Combine(sPath, s(s.Length - 1)), True)
                 iCount += 1
             Next
             MsgBox(iCount.ToString & " file(s) copied successfully", MsgBoxStyle.Information)

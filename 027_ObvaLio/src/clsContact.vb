@@ -52,6 +52,7 @@ Public Class clsContact
             com.CommandText = " SELECT cp.chTel1 as chTel1, cp.chTel2 as chTel2 , cp.chTel3 as chTel3 , cp.chTel3 as chTel3 , cp.chTel4 as chTel4 , cp.chTel5 as chTel5 , cp.chTel6 as chTel6 , cp.chTel7 as chTel7 , " & _
                               "cp.chTel8 as chTel8 , cp.chTel9 as chTel9 , cp.chTel10 as chTel10 , cp.chFax as chFax , cp.chMobile as chMobile ,  cp.chAddress as chAddress , cp.chE_Mail as chE_Mail , cp.chNote as chNote , " & _
                               "cp.chPostalCode as chPostalCode , cp.chWeb_Page as chWeb_Page , cp.iCType as iCType , cp.bC as bC ,  cp.iID as iID , cp.ChName as ChName , cp.ChPFName as ChPFName ,cp.iCid as iCid , cp.iDate as iDate , " & _
+                              "cp.iCJobGroupCd as iCJobGroupCd , cp.iCityCd as iCityCd , cp.iPJobTitleCd as iPJobTitleCd , " & _
                               "icp.ChPFName as uChPFName , icp.ChName as uChName " & _
               " FROM dbo.tblIMS_CompanyPerson  cp inner join   dbo.tblIMS_CompanyPerson icp on  icp.iId = cp.iuserId  where cp.iId = " & iId.ToString
             dt = com.ExecuteReader
@@ -60,28 +61,32 @@ Public Class clsContact
                 dt.Read()
                 Cp = Me
                 Cp.bDelete = False
-                Cp.chAddress = dt("chAddress")
-                Cp.chE_Mail = dt("chE_Mail")
-                Cp.chFax = dt("chFax")
-                Cp.chMobile = dt("chMobile")
-                Cp.chName = dt("chName")
-                Cp.chNote = dt("chNote")
-                Cp.chPFName = dt("chPFName")
-                Cp.chPostalCode = dt("chPostalCode")
-                Cp.chTel1 = dt("chTel1")
-                Cp.chTel2 = dt("chTel2")
-                Cp.chTel3 = dt("chTel3")
-                Cp.chTel4 = dt("chTel4")
-                Cp.chTel5 = dt("chTel5")
-                Cp.chTel6 = dt("chTel6")
-                Cp.chTel7 = dt("chTel7")
-                Cp.chTel8 = dt("chTel8")
-                Cp.chTel9 = dt("chTel9")
-                Cp.chTel10 = dt("chTel10")
-                Cp.chWeb_Page = dt("chWeb_Page")
-                Cp.iCId = dt("iCId")
-                Cp.bC = dt("bC")
-                Cp.iCType = dt("iCType")
+                Cp.chAddress = dt("chAddress").ToString
+                Cp.chE_Mail = dt("chE_Mail").ToString
+                Cp.chFax = dt("chFax").ToString
+                Cp.chMobile = dt("chMobile").ToString
+                Cp.chName = dt("chName").ToString
+                Cp.chNote = dt("chNote").ToString
+                Cp.chPFName = dt("chPFName").ToString
+                Cp.chPostalCode = dt("chPostalCode").ToString
+                Cp.chTel1 = dt("chTel1").ToString
+                Cp.chTel2 = dt("chTel2").ToString
+                Cp.chTel3 = dt("chTel3").ToString
+                Cp.chTel4 = dt("chTel4").ToString
+                Cp.chTel5 = dt("chTel5").ToString
+                Cp.chTel6 = dt("chTel6").ToString
+                Cp.chTel7 = dt("chTel7").ToString
+                Cp.chTel8 = dt("chTel8").ToString
+                Cp.chTel9 = dt("chTel9").ToString
+                Cp.chTel10 = dt("chTel10").ToString
+                Cp.chWeb_Page = dt("chWeb_Page").ToString
+                ' A NULL column reads as empty text or 0, so the contact still shows.
+                Cp.iCId = If(IsDBNull(dt("iCId")), 0, dt("iCId"))
+                Cp.bC = If(IsDBNull(dt("bC")), False, dt("bC"))
+                Cp.iCType = If(IsDBNull(dt("iCType")), 0, dt("iCType"))
+                Cp.iCJobGroupCd = If(IsDBNull(dt("iCJobGroupCd")), -1, dt("iCJobGroupCd"))
+                Cp.iCityCd = If(IsDBNull(dt("iCityCd")), -1, dt("iCityCd"))
+                Cp.iPJobTitleCd = If(IsDBNull(dt("iPJobTitleCd")), -1, dt("iPJobTitleCd"))
                 Cp.iDate = dt("iDate").ToString
 
                 Cp.sCauser = IIf(IsDBNull(dt("uchpfName")), "", dt("uchpfName") & " ") & dt("uchName")
@@ -96,7 +101,7 @@ Public Class clsContact
                     dt = com.ExecuteReader
                     If dt.HasRows Then
                         dt.Read()
-                        Cp.Companyname = dt("chName")
+                        Cp.Companyname = dt("chName").ToString
                     End If
                     dt.Close()
                 Else

@@ -19,7 +19,7 @@ Public Class clsFax
                 If dt.HasRows Then
                     dt.Read()
                     nPageNo = dt("PageNo")
-                    sDescription = dt("Description")
+                    sDescription = dt("Description").ToString
                     dt.Close()
                 Else
                     Return Nothing

@@ -166,7 +166,7 @@ Public Class clsObvaLio
                                 " WHEN 4 THEN '.tif' " & _
                                 "WHEN 5 THEN '.tls' " & _
                                 "WHEN 6 THEN '.MP3'  ELSE '.WAV' END as Path , " & _
-                                " i.IsFax,i.PalsNumber,i.PhoneBookID, " & _
+                                " i.IsFax,i.FaxID,i.PalsNumber,i.PhoneBookID, " & _
                                 " ch.Name as ChannelName,rs.ServerName,i.PlayLock,i.IsProcessed,i.Refrence,i.CallCenterTone,i.CallCenterCid " & _
                                 " From " & QuoteTableName(m_sTableName) & " i inner join OfflinePath p on i.LocationID = p.TF_Id" & _
                                 " inner join offlineCard ca on ca.cardid = i.cardid" & _
@@ -224,13 +224,11 @@ Public Class clsObvaLio
                     FileInfoForm.txtcComment.Text = CheckNull(dt.Rows(0)("Comment"))
                     FileInfoForm.lblFileFormat.Text = GetSaveType(CheckNull(dt.Rows(0)("SaveType")))
                     FileInfoForm.btnCommentchange.Enabled = False
-                    ' bNotFax ends True only when IsFax equals 1. DBNull or any other value leaves
-                    ' it False.
+                    ' bNotFax ends False only when IsFax equals 1 (a fax). DBNull (not checked yet)
+                    ' or any other value leaves it True.
                     Dim bNotFax As Boolean = True
-                    If IsDBNull(dt.Rows(0)("IsFax")) Then
-                        bNotFax = False
-                    Else
-                        If dt.Rows(0)("IsFax") <> 1 Then
+                    If Not IsDBNull(dt.Rows(0)("IsFax")) Then
+                        If dt.Rows(0)("IsFax") = 1 Then
                             bNotFax = False
                         End If
                     End If
@@ -246,6 +244,8 @@ Public Class clsObvaLio
                         FileInfoForm.picFax.Visible = True
                         FileInfoForm.pnlFax.Enabled = True
                         FileInfoForm.lblFaxProperties.Visible = True
+                        ' The fax's pages and description are kept in OfflineFax under the call's FaxID.
+                        UpdateFaxInfo(CheckNull(dt.Rows(0)("FaxID")), FileInfoForm.lblSavePath.Text)
                     End If
                     ' Must follow the label assignments, because GetActivePhone reads the filled
                     ' labels. PhoneBookID may be DBNull, which UpdateContactInfo handles.
@@ -524,7 +524,7 @@ Public Class clsObvaLio
                 ContactInfoForm.txtchName.Text = oContact.chName
                 ContactInfoForm.txtchNote.Text = oContact.chNote
                 ContactInfoForm.txtchpfName.Text = oContact.chPFName
-                ContactInfoForm.lblchPostalCode.Text = oContact.chPostalCode
+                ContactInfoForm.txtchPostalcode.Text = oContact.chPostalCode
                 ContactInfoForm.txtchWebPage.Text = oContact.chWeb_Page
                 ' Any failure here also skips the remaining Tag assignments, which stay -1.
                 Try

@@ -76,6 +76,31 @@ namespace SqlServer
             Sql("CREATE TEMP VIEW INFORMATION_SCHEMA_REFERENTIAL_CONSTRAINTS AS SELECT DISTINCT " + strCat + " AS CONSTRAINT_CATALOG, 'dbo' AS CONSTRAINT_SCHEMA, CONSTRAINT_NAME, " + strCat + " AS UNIQUE_CONSTRAINT_CATALOG, 'dbo' AS UNIQUE_CONSTRAINT_SCHEMA, 'PK_' || REFERENCED_TABLE AS UNIQUE_CONSTRAINT_NAME, UPDATE_RULE, DELETE_RULE FROM key_columns_ WHERE CONSTRAINT_TYPE = 'FOREIGN KEY'");
             Sql("CREATE TEMP VIEW sys_identity_columns AS SELECT m.rowid AS object_id, p.name COLLATE NOCASE AS name" + strTables + "pragma_table_info(m.name) p" + strWhere + " AND p.pk = 1 AND upper(p.type) = 'INTEGER' AND m.sql LIKE '%AUTOINCREMENT%'");
             Sql("CREATE TEMP TABLE sysdatabases (name nvarchar(128) COLLATE NOCASE, dbid smallint, filename nvarchar(260), crdate datetime, cmptlevel tinyint)");
+            if (m_db.Scalar("SELECT name FROM main.sqlite_master WHERE name = 'sqlitefunctions'") != null)
+                foreach (object[] row in Execute("SELECT definition FROM main.sqlitefunctions").m_listRows)
+                    Register(new clsScalarFunction(clsTSqlTranslator.Tokenize((string)row[0])));
+        }
+
+        // ---------------- scalar functions ----------------
+        // A catalog keeps its functions' definitions in the table sqlitefunctions: a name starting "sqlite" that the
+        // catalog views above leave out.
+        void Register(clsScalarFunction f)
+        {
+            clsSqlite db = m_db;
+            db.CreateFunction(f.m_strName, f.m_listParams.Count, args => f.Call(db, this, args));
+        }
+
+        void CreateFunction(List<clsToken> t)
+        {
+            clsScalarFunction f = new clsScalarFunction(t);
+            Sql("CREATE TABLE IF NOT EXISTS main.sqlitefunctions (name TEXT PRIMARY KEY COLLATE NOCASE, definition TEXT)");
+            Dictionary<string, object> dic = new Dictionary<string, object> { { "@n", f.m_strName } };
+            if (m_db.Scalar("SELECT name FROM main.sqlitefunctions WHERE name = @n", dic) != null)
+                throw new clsSqlError(2714, "There is already an object named '" + f.m_strName + "' in the database.");
+            dic["@d"] = string.Join(" ", t.Select(x => x.m_eKind == eTok.Str ? clsTSqlTranslator.Lit(x.m_strText) : x.m_eKind == eTok.Name ? "[" + x.m_strText.Replace("]", "]]") + "]" : x.m_strText));
+            m_db.Execute("INSERT INTO main.sqlitefunctions (name, definition) VALUES (@n, @d)", dic);
+            Register(f);
+            Done(0, 0, false);
         }
 
         /// <summary>A pooled connection handed on again: back to the login catalog, no transaction.</summary>
@@ -183,7 +208,8 @@ namespace SqlServer
                 case "CREATE":
                     if (strSecond == "DATABASE") { m_Catalogs.Create(t[2].m_strText); Done(0, 0, false); return; }
                     if (strSecond == "TABLE") { string strTable; Run1(clsTSqlTranslator.CreateTable(t, this, out strTable), 0); return; }
-                    if (strSecond == "FUNCTION" || strSecond == "PROCEDURE" || strSecond == "PROC" || strSecond == "TRIGGER")
+                    if (strSecond == "FUNCTION") { CreateFunction(t); return; }
+                    if (strSecond == "PROCEDURE" || strSecond == "PROC" || strSecond == "TRIGGER")
                         throw new clsSqlError(50000, "CREATE " + strSecond + " is not supported by the SQL Server stand-in.");
                     break;
                 case "DROP":
@@ -233,7 +259,7 @@ namespace SqlServer
                     break;
             }
             ushort curCmd = (ushort)(strFirst == "SELECT" ? 0xC1 : strFirst == "INSERT" ? 0xC3 : strFirst == "DELETE" ? 0xC4 : strFirst == "UPDATE" ? 0xC5 : 0);
-            Run1(clsTSqlTranslator.Translate(t, 0, t.Count, this), curCmd);
+            Run1(clsTSqlTranslator.Translate(t, 0, t.Count, this), curCmd, strFirst == "SELECT" ? clsTSqlTranslator.TextColumns(t) : null);
         }
 
         clsResult Execute(string strSql)
@@ -253,9 +279,13 @@ namespace SqlServer
             catch (clsSqliteException ex) { throw clsSqlError.From(ex.Message); }
         }
 
-        void Run1(string strSql, ushort curCmd)
+        /// <summary>Runs one statement; lstText tells which result columns that SQLite declares no type for give text.</summary>
+        void Run1(string strSql, ushort curCmd, List<bool> lstText = null)
         {
             clsResult r = Execute(strSql);
+            if (lstText != null && lstText.Count == r.m_listDeclTypes.Count)
+                for (int i = 0; i < lstText.Count; i++)
+                    if (lstText[i] && r.m_listDeclTypes[i] == null) r.m_listDeclTypes[i] = "nvarchar(max)";
             if (r.m_listNames.Count > 0)
             {
                 m_w.Result(r);

@@ -52,10 +52,23 @@ namespace SqlServer
         [DllImport(LIB)] static extern IntPtr sqlite3_errmsg16(IntPtr db);
         [DllImport(LIB)] static extern int sqlite3_busy_timeout(IntPtr db, int ms);
         [DllImport(LIB)] static extern int sqlite3_get_autocommit(IntPtr db);
+        [DllImport(LIB, CharSet = CharSet.Unicode)] static extern int sqlite3_create_function16(IntPtr db, string strName, int nArg, int eTextRep, IntPtr pApp, SqliteFunction xFunc, IntPtr xStep, IntPtr xFinal);
+        [DllImport(LIB)] static extern int sqlite3_value_type(IntPtr v);
+        [DllImport(LIB)] static extern long sqlite3_value_int64(IntPtr v);
+        [DllImport(LIB)] static extern double sqlite3_value_double(IntPtr v);
+        [DllImport(LIB)] static extern IntPtr sqlite3_value_text16(IntPtr v);
+        [DllImport(LIB)] static extern int sqlite3_value_bytes16(IntPtr v);
+        [DllImport(LIB)] static extern void sqlite3_result_null(IntPtr ctx);
+        [DllImport(LIB)] static extern void sqlite3_result_int64(IntPtr ctx, long v);
+        [DllImport(LIB)] static extern void sqlite3_result_double(IntPtr ctx, double v);
+        [DllImport(LIB, CharSet = CharSet.Unicode)] static extern void sqlite3_result_text16(IntPtr ctx, string v, int n, IntPtr destructor);
+        [DllImport(LIB, CharSet = CharSet.Unicode)] static extern void sqlite3_result_error16(IntPtr ctx, string v, int n);
+        [UnmanagedFunctionPointer(CallingConvention.Cdecl)] delegate void SqliteFunction(IntPtr ctx, int argc, IntPtr argv);
 
         static readonly IntPtr SQLITE_TRANSIENT = new IntPtr(-1);
         IntPtr m_db;
         public string m_strFile;
+        List<SqliteFunction> m_listFunctions = new List<SqliteFunction>();     // kept alive while SQLite may call them
 
         public clsSqlite(string strFile)
         {
@@ -117,6 +130,34 @@ namespace SqlServer
         {
             clsResult r = Execute(strSql, dicParams);
             return r.m_listRows.Count > 0 && r.m_listRows[0].Length > 0 ? r.m_listRows[0][0] : null;
+        }
+
+        /// <summary>Makes f a scalar function of this connection's SQL, called with iArgs values.</summary>
+        public void CreateFunction(string strName, int iArgs, Func<object[], object> f)
+        {
+            SqliteFunction x = (ctx, argc, argv) =>
+            {
+                try
+                {
+                    object[] args = new object[argc];
+                    for (int i = 0; i < argc; i++)
+                    {
+                        IntPtr v = Marshal.ReadIntPtr(argv, i * IntPtr.Size);
+                        int iType = sqlite3_value_type(v);
+                        args[i] = iType == 1 ? sqlite3_value_int64(v) : iType == 2 ? sqlite3_value_double(v)
+                            : iType == 3 ? Marshal.PtrToStringUni(sqlite3_value_text16(v), sqlite3_value_bytes16(v) / 2) : (object)null;
+                    }
+                    object o = f(args);
+                    if (o == null) sqlite3_result_null(ctx);
+                    else if (o is long || o is int || o is bool) sqlite3_result_int64(ctx, Convert.ToInt64(o));
+                    else if (o is double) sqlite3_result_double(ctx, (double)o);
+                    else sqlite3_result_text16(ctx, o.ToString(), -1, SQLITE_TRANSIENT);
+                }
+                catch (Exception ex) { sqlite3_result_error16(ctx, ex.Message, -1); }
+            };
+            m_listFunctions.Add(x);
+            if (sqlite3_create_function16(m_db, strName, iArgs, 1, IntPtr.Zero, x, IntPtr.Zero, IntPtr.Zero) != 0)
+                throw new clsSqliteException(Error());
         }
 
         string Error()

@@ -100,8 +100,12 @@ namespace SqlServer
 
         public static List<clsStatement> Parse(string strSql)
         {
-            List<clsToken> t = Tokenize(strSql);
-            int i = 0;
+            return Parse(Tokenize(strSql), 0);
+        }
+
+        /// <summary>The statements of the tokens from i on.</summary>
+        public static List<clsStatement> Parse(List<clsToken> t, int i)
+        {
             return ParseList(t, ref i, false);
         }
 
@@ -137,6 +141,12 @@ namespace SqlServer
                 i++;
                 st.m_bBlock = true;
                 st.m_listBlock = ParseList(t, ref i, true);
+                return st;
+            }
+            if (t[i].Is("CREATE") && i + 1 < t.Count && t[i + 1].Is("FUNCTION"))
+            {
+                st.m_listTokens = t.GetRange(i, t.Count - i);     // CREATE FUNCTION is a batch of its own, its body included
+                i = t.Count;
                 return st;
             }
             st.m_listTokens.Add(t[i++]);
@@ -288,6 +298,28 @@ namespace SqlServer
             return false;
         }
 
+        /// <summary>
+        /// Each item of a SELECT's list: true when it gives text (a string, strings joined by '+', a CASE of strings),
+        /// which SQLite declares no type for and an empty result can't show by its values.
+        /// </summary>
+        public static List<bool> TextColumns(List<clsToken> t)
+        {
+            int i = 1;
+            if (i < t.Count && t[i].Is("DISTINCT")) i++;
+            if (i < t.Count && t[i].Is("TOP")) i = t[i + 1].IsOp("(") ? Close(t, i + 1) : i + 2;
+            int iEnd = i, d = 0;
+            for (; iEnd < t.Count && !(d == 0 && t[iEnd].Is("FROM")); iEnd++)
+                d += t[iEnd].IsOp("(") ? 1 : t[iEnd].IsOp(")") ? -1 : 0;
+            HashSet<int> plus = StringPlus(t, i, iEnd);
+            List<bool> list = new List<bool>();
+            for (int c = Comma(t, i, iEnd); i < iEnd; i = c + 1, c = Comma(t, i, iEnd))
+            {
+                int e = c - i > 2 && t[c - 2].Is("AS") ? c - 2 : c;
+                list.Add((e - i == 1 && t[i].m_eKind == eTok.Str) || plus.Any(p => p > i && p < e) || (StringCase(t, i, e) && t[e - 1].Is("END")));
+            }
+            return list;
+        }
+
         static int OperandStart(List<clsToken> t, int i, int iFrom)
         {
             if (i < iFrom) return i;
@@ -409,6 +441,7 @@ namespace SqlServer
                             sb.Append("(SELECT seq FROM sqlite_sequence WHERE name = " + Translate(t, i + 2, iEnd - 1, names) + " COLLATE NOCASE) ");
                             i = iEnd; continue;
                         case "ISNULL": sb.Append("ifnull"); i++; continue;
+                        case "STR": sb.Append("printf('%10.0f', "); closers.Push(")"); i += 2; continue;
                         case "LEN": sb.Append("length(rtrim"); closers.Push("))"); sb.Append("("); i += 2; continue;
                         case "CHARINDEX":
                             {
