@@ -112,9 +112,7 @@ Partial Public Class mdiMain
 
     Private Sub toolBylaw_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles toolByLaw.Click
         Dim access As New clsPersonnelAccess
-        ' The access key here is "frmBylaw2", while the tree is opened below with "frmByLaw2"; the
-        ' two strings differ only in letter case.
-        If access.Access(iUserId, sConnect, sUserAccess, "frmBylaw2", "تنظیم آیین نامه") = 0 Then Exit Sub
+        If access.Access(iUserId, sConnect, sUserAccess, "frmByLaw2", "تنظیم آیین نامه") = 0 Then Exit Sub
         chActiveForm = "       *******       تنظیم آیین نامه      *******              "
         If ToolBarToolStripMenuItem.Checked = True Then sActiveForm = chActiveForm
         If Timer1.Enabled = False Then Me.Text = sSysName & sUserName & sActiveForm & sDate

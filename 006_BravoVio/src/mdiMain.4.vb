@@ -255,7 +255,7 @@ Partial Public Class mdiMain
     Private Sub TimeToolStripMenuItem_Click(ByVal sender As Object, ByVal e As EventArgs) Handles TimeToolStripMenuItem.Click
         Timer1.Enabled = TimeToolStripMenuItem.Checked
         If Timer1.Enabled = False Then
-            Me.Text = sSysName & chUserName & sActiveForm & sDate
+            Me.Text = sSysName & sUserName & sActiveForm & sDate
         End If
     End Sub
 
@@ -292,7 +292,7 @@ Partial Public Class mdiMain
         Try
             ' The time is shown as seconds, then minutes, then hours, with no zero padding, for
             ' example "5 :7 :14".
-            Me.Text = sSysName & chUserName & sActiveForm & sDate & Now.TimeOfDay.Seconds & " :" & Now.TimeOfDay.Minutes & " :" & Now.TimeOfDay.Hours
+            Me.Text = sSysName & sUserName & sActiveForm & sDate & Now.TimeOfDay.Seconds & " :" & Now.TimeOfDay.Minutes & " :" & Now.TimeOfDay.Hours
         Catch ex As Exception
         End Try
     End Sub
@@ -364,7 +364,7 @@ Partial Public Class mdiMain
                 System.Media.SystemSounds.Beep.Play()
 
                 Beep()
-                My.Computer.Audio.Play("c:\Windows\Media\chimes.wav")
+                If IO.File.Exists("c:\Windows\Media\chimes.wav") Then My.Computer.Audio.Play("c:\Windows\Media\chimes.wav")
 
             Next j
 

@@ -108,7 +108,7 @@ Partial Public Class mdiMain
                         ' The sounds and the window handling below run only when the detail query
                         ' returned at least one row.
                         System.Media.SystemSounds.Beep.Play()
-                        My.Computer.Audio.Play("c:\Windows\Media\ding.wav")
+                        If IO.File.Exists("c:\Windows\Media\ding.wav") Then My.Computer.Audio.Play("c:\Windows\Media\ding.wav")
                         .BringToFront()
                         ' A minimized message window is only restored. Otherwise it is attached to
                         ' this MDI parent and shown.
@@ -167,7 +167,7 @@ Partial Public Class mdiMain
         End Try
     End Sub
     Private Sub btnSoundMsg_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSoundMsg.Click
-        Call Process.Start("calc.exe")
+        Call Process.Start(IO.Path.Combine(Application.StartupPath, "calc.exe"))
     End Sub
 
 
@@ -315,7 +315,7 @@ Partial Public Class mdiMain
         End Try
     End Sub
 
-    Private Sub تعریفتوضیحاتفاکتورهاToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub تعریفتوضیحاتفاکتورهاToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles تعریفتوضیحاتفاکتورهاToolStripMenuItem.Click
         Try
             Dim objAccess As New BravoVioClass.clsPersonnelAccess
             If Not objAccess.Access(iUserId, sConnect, sUserAccess, "frmDynamicComments", "تعریف توضیحات فاکتورها") Then Exit Sub
@@ -327,7 +327,7 @@ Partial Public Class mdiMain
         End Try
     End Sub
 
-    Private Sub انواعاسنادانبارToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub انواعاسنادانبارToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles انواعاسنادانبارToolStripMenuItem.Click
         Try
             Dim objAccess As New BravoVioClass.clsPersonnelAccess
             If Not objAccess.Access(iUserId, sConnect, sUserAccess, "StoreIOTypes", "انواع اسناد انبار") Then Exit Sub
@@ -351,23 +351,22 @@ Partial Public Class mdiMain
         m_frmMsg = New frmMsg
         m_frmIcon = New frmIcon
     End Sub
-    Dim n As New GarveRen.FormStoreIOTypes(sConnect, iUserId, sUserPasswordDll)
     Private Sub NorvivexProjectManagerToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
 
     End Sub
 
-    Private Sub NorvivexFrameWorkToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NorvivexFrameWorkToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NorvivexFrameWorkToolStripMenuItem.Click
         Dim n As New Norvivex3FrameWorkUI.MainClass
         n.MainFunc(sConnect, iUserId, sUserPasswordDll, Me)
     End Sub
 
-    Private Sub toolClockSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub toolClockSetting_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles toolClockSetting.Click
         Dim frm As frmClockSetting = New frmClockSetting(sConnect)
         frm.MdiParent = Me
         frm.Show()
     End Sub
 
-    Private Sub NorvivexPalizClockToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub NorvivexPalizClockToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NorvivexPalizClockToolStripMenuItem.Click
         Dim NorvivexClock As New NorvivexPalizClock.clsMain
         NorvivexClock.MainFunc(sConnect, Me)
     End Sub
@@ -389,7 +388,7 @@ Partial Public Class mdiMain
         System.Diagnostics.Process.Start(chPath + "TorriNia.exe")
     End Sub
 
-    Private Sub ReportSerialNumberToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ReportSerialNumberToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReportSerialNumberToolStripMenuItem.Click
         Try
             Dim objAccess As New BravoVioClass.clsPersonnelAccess
             If Not objAccess.Access(iUserId, sConnect, sUserAccess, "StoreSerialNo", "جستجوی شماره سریال") Then Exit Sub
@@ -403,7 +402,7 @@ Partial Public Class mdiMain
         End Try
     End Sub
 
-    Private Sub ReportFactorsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ReportFactorsToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReportFactorsToolStripMenuItem.Click
         Try
             Dim objAccess As New BravoVioClass.clsPersonnelAccess
             If Not objAccess.Access(iUserId, sConnect, sUserAccess, "NorvivexFactorReport", "گزارش فاکتورها") Then Exit Sub

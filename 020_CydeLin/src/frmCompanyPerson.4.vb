@@ -266,7 +266,7 @@ Partial Public Class frmCompanyPerson
     Private Sub btnEmploy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' 0 is passed through unchanged; any other id is passed plus one. Example: 7 opens the
         ' form with 8.
-        Dim frmE As New Telsa4Employment.frmEmploy(sConnect, iUserId, sUserAccess, IIf(nEmployId.Value = 0, 0, nEmployId.Value + 1))
+        Dim frmE As New Norvivex4Employment.frmEmploy(sConnect, iUserId, sUserAccess, IIf(nEmployId.Value = 0, 0, nEmployId.Value + 1))
         frmE.MdiParent = Me.MdiParent
         frmE.Show()
     End Sub
@@ -459,7 +459,7 @@ Partial Public Class frmCompanyPerson
             msg.ShowMessage(0, ".لطفاً ابتدا شرکت را انتخاب نمائید", "خطا", "تاًييد", "", " ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign)
             Return
         End If
-        Dim d As New Telsa4RepFinance2.repFinance(sConnect, iUserId, sUserAccess, lblId.Text)
+        Dim d As New Norvivex4RepFinance2.repFinance(sConnect, iUserId, sUserAccess, lblId.Text)
         d.MdiParent = Me.MdiParent
         d.Show()
     End Sub
@@ -487,7 +487,7 @@ Partial Public Class frmCompanyPerson
         If AD.Access(iUserId, sConnect, sUserAccess, "SellFacture", "فاکتور فروش") = False Then
             Return
         End If
-        Dim frm As New Telsa3Factor.FormSellFacture(sConnect, iUserId, sUserPasswordDll, "", txtName.Text, Telsa3Factor.FormSellFacture.EFactureType.Sell)
+        Dim frm As New Norvivex3Factor.FormSellFacture(sConnect, iUserId, sUserPasswordDll, "", txtName.Text, Norvivex3Factor.FormSellFacture.EFactureType.Sell)
         If frm.IsDisposed = True Then
             frm.Close()
         Else

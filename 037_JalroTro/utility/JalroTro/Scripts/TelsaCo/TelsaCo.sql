@@ -1751,6 +1751,7 @@ CREATE TABLE [dbo].[tblIMS_PersonnelAccess] (
 	[iId] int IDENTITY(1,1) NOT NULL,
 	[iUserId] int NULL,
 	[iFormId] int NULL,
+	[iAccess] int NULL,
 	CONSTRAINT [PK_tblIMS_PersonnelAccess] PRIMARY KEY ([iId])
 )
 GO
@@ -1778,7 +1779,7 @@ GO
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Work')
 CREATE TABLE [dbo].[tblIMS_Work] (
 	[iId] int NOT NULL,
-	[iRow] int NULL,
+	[iRow] int NOT NULL,
 	[iPId] int NULL,
 	[iUserId] int NULL,
 	[iCPId] int NULL,
@@ -1790,7 +1791,11 @@ CREATE TABLE [dbo].[tblIMS_Work] (
 	[chDes] nvarchar(max) NULL,
 	[chAlarmDate] nvarchar(50) NULL,
 	[chAlarmTime] nvarchar(50) NULL,
-	CONSTRAINT [PK_tblIMS_Work] PRIMARY KEY ([iId])
+	[chWorkTime] nvarchar(50) NULL,
+	[chFilePath] nvarchar(255) NULL,
+	[iCallId] int NULL,
+	[iCartablId] int NULL,
+	CONSTRAINT [PK_tblIMS_Work] PRIMARY KEY ([iId], [iRow])
 )
 GO
 
@@ -1800,6 +1805,7 @@ CREATE TABLE [dbo].[tblIMS_Calendar] (
 	[iYear] int NULL,
 	[chDate] nvarchar(50) NULL,
 	[bholiday] bit NULL,
+	[chDes] nvarchar(255) NULL,
 	CONSTRAINT [PK_tblIMS_Calendar] PRIMARY KEY ([iId])
 )
 GO
@@ -1809,6 +1815,22 @@ CREATE TABLE [dbo].[tblIMS_Options] (
 	[iId] int NOT NULL,
 	[iMaxFixQNo] int NULL,
 	[sQAdminUserId] nvarchar(50) NULL,
+	[iQDays] int NULL,
+	[chCompanyName] nvarchar(255) NULL,
+	[chCompanyTel] nvarchar(50) NULL,
+	[chCompanyAddress] nvarchar(255) NULL,
+	[chCompanyWebSite] nvarchar(255) NULL,
+	[chLate] nvarchar(50) NULL,
+	[iLateNo] int NULL,
+	[chEnd] nvarchar(50) NULL,
+	[chParticular] nvarchar(50) NULL,
+	[iKartSub] int NULL,
+	[iLateSub] int NULL,
+	[iWorkRepSub] int NULL,
+	[iWorkHour] int NULL,
+	[iWorkHourSub] int NULL,
+	[iInsuranceHour] int NULL,
+	[iInsurancePrice] int NULL,
 	CONSTRAINT [PK_tblIMS_Options] PRIMARY KEY ([iId])
 )
 GO
@@ -1825,6 +1847,8 @@ IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Version')
 CREATE TABLE [dbo].[tblIMS_Version] (
 	[iId] int NOT NULL,
 	[chFilePath] nvarchar(255) NULL,
+	[chVersion] nvarchar(50) NULL,
+	[chDate] nvarchar(50) NULL,
 	CONSTRAINT [PK_tblIMS_Version] PRIMARY KEY ([iId])
 )
 GO
@@ -2383,4 +2407,209 @@ INSERT INTO [dbo].[GeneralSetting] ([SettingId], [Pointer], [Sequence], [IntValu
 GO
 IF NOT EXISTS (SELECT * FROM [dbo].[GeneralSetting] WHERE [SettingId] = N'edb5c9dc-7e89-4117-b239-333b6345384a')
 INSERT INTO [dbo].[GeneralSetting] ([SettingId], [Pointer], [Sequence], [IntValue], [StrValue]) VALUES (N'edb5c9dc-7e89-4117-b239-333b6345384a', NULL, 1, 0, N'')
+GO
+
+-- Issue 14, 006 BravoVio and its modules: the code/description lists, the bylaw tree, the bug and login logs of
+-- BravoVioClass, and the tables of the office windows (support, meetings, employment forms, notebook, pay slips,
+-- attendance clocks and their records).
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Inventory')
+CREATE TABLE [dbo].[tblIMS_Inventory] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_Inventory] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_CompanyUnit')
+CREATE TABLE [dbo].[tblIMS_CompanyUnit] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_CompanyUnit] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_CustLevel')
+CREATE TABLE [dbo].[tblIMS_CustLevel] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_CustLevel] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Project')
+CREATE TABLE [dbo].[tblIMS_Project] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_Project] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_DocType')
+CREATE TABLE [dbo].[tblIMS_DocType] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_DocType] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Province')
+CREATE TABLE [dbo].[tblIMS_Province] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_Province] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_ProvinceCity')
+CREATE TABLE [dbo].[tblIMS_ProvinceCity] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_ProvinceCity] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Cartabl')
+CREATE TABLE [dbo].[tblIMS_Cartabl] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_Cartabl] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_CompanyBuilding')
+CREATE TABLE [dbo].[tblIMS_CompanyBuilding] (
+	[iCd] int NOT NULL,
+	[chDes] nvarchar(255) NULL,
+	CONSTRAINT [PK_tblIMS_CompanyBuilding] PRIMARY KEY ([iCd])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_ByLaw')
+CREATE TABLE [dbo].[tblIMS_ByLaw] (
+	[iId] int NOT NULL,
+	[iParentId] int NULL,
+	[chDes] nvarchar(max) NULL,
+	CONSTRAINT [PK_tblIMS_ByLaw] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Bug')
+CREATE TABLE [dbo].[tblIMS_Bug] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[iUserId] int NULL,
+	[chWinUser] nvarchar(255) NULL,
+	[chWhere] nvarchar(max) NULL,
+	[chParams] nvarchar(max) NULL,
+	[chSql] nvarchar(max) NULL,
+	[iApp] int NULL,
+	[iLevel] int NULL,
+	[chMsg] nvarchar(max) NULL,
+	[bFlag] bit NULL,
+	[iX] int NULL,
+	[bHistory] bit NULL,
+	[chDate] nvarchar(50) NULL,
+	CONSTRAINT [PK_tblIMS_Bug] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Login')
+CREATE TABLE [dbo].[tblIMS_Login] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[iUserId] int NULL,
+	[chWinUser] nvarchar(255) NULL,
+	[chFormKey] nvarchar(255) NULL,
+	[chAction] nvarchar(50) NULL,
+	[chTitle] nvarchar(255) NULL,
+	[chDate] nvarchar(50) NULL,
+	CONSTRAINT [PK_tblIMS_Login] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Debug')
+CREATE TABLE [dbo].[tblIMS_Debug] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[iCPId] int NULL,
+	[chDate] nvarchar(50) NULL,
+	[chDes] nvarchar(max) NULL,
+	[chAnswer] nvarchar(max) NULL,
+	[bDone] bit NULL,
+	[iUserId] int NULL,
+	CONSTRAINT [PK_tblIMS_Debug] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Meeting')
+CREATE TABLE [dbo].[tblIMS_Meeting] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[iCPId] int NULL,
+	[chDate] nvarchar(50) NULL,
+	[chStartTime] nvarchar(50) NULL,
+	[iMinutes] int NULL,
+	[chDes] nvarchar(max) NULL,
+	[iUserId] int NULL,
+	CONSTRAINT [PK_tblIMS_Meeting] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Employment')
+CREATE TABLE [dbo].[tblIMS_Employment] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[chName] nvarchar(255) NULL,
+	[chPFName] nvarchar(255) NULL,
+	[chBirthDate] nvarchar(50) NULL,
+	[chTel] nvarchar(50) NULL,
+	[chEducation] nvarchar(255) NULL,
+	[chJob] nvarchar(255) NULL,
+	[chDate] nvarchar(50) NULL,
+	[chDes] nvarchar(max) NULL,
+	[iState] int NULL,
+	CONSTRAINT [PK_tblIMS_Employment] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_NoteBook')
+CREATE TABLE [dbo].[tblIMS_NoteBook] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[iUserId] int NULL,
+	[chDate] nvarchar(50) NULL,
+	[chDes] nvarchar(max) NULL,
+	CONSTRAINT [PK_tblIMS_NoteBook] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_PersonnelStrap')
+CREATE TABLE [dbo].[tblIMS_PersonnelStrap] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[iUserId] int NULL,
+	[iYear] int NULL,
+	[iMonth] int NULL,
+	[iSalary] bigint NULL,
+	[iAdd] bigint NULL,
+	[iSub] bigint NULL,
+	[iPay] bigint NULL,
+	[chDes] nvarchar(max) NULL,
+	CONSTRAINT [PK_tblIMS_PersonnelStrap] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_ClockSetting')
+CREATE TABLE [dbo].[tblIMS_ClockSetting] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[chName] nvarchar(255) NULL,
+	[chIP] nvarchar(50) NULL,
+	[iPort] int NULL,
+	[iMachineNo] int NULL,
+	CONSTRAINT [PK_tblIMS_ClockSetting] PRIMARY KEY ([iId])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_ClockRecord')
+CREATE TABLE [dbo].[tblIMS_ClockRecord] (
+	[iId] int IDENTITY(1,1) NOT NULL,
+	[iClockId] int NULL,
+	[iKartNo] int NULL,
+	[chDate] nvarchar(50) NULL,
+	[chTime] nvarchar(50) NULL,
+	CONSTRAINT [PK_tblIMS_ClockRecord] PRIMARY KEY ([iId])
+)
 GO
