@@ -118,15 +118,12 @@ Namespace Norvivex3DBManagement
             LoadReport()
         End Sub
 
-        ''' <summary>
-        ''' BACKUP DATABASE takes the file as a literal here (the SQL stand-in reads no variable in it): its quotes
-        ''' are doubled.
-        ''' </summary>
         Private Sub btnBackup_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnBackup.Click
             Try
                 Using cn As New SqlConnection(sConnect)
                     cn.Open()
-                    Dim cmd As New SqlCommand("BACKUP DATABASE [" & cn.Database.Replace("]", "]]") & "] TO DISK = N'" & txtFile.Text.Replace("'", "''") & "'", cn)
+                    Dim cmd As New SqlCommand("BACKUP DATABASE [" & cn.Database.Replace("]", "]]") & "] TO DISK = @File", cn)
+                    cmd.Parameters.AddWithValue("@File", txtFile.Text)
                     cmd.ExecuteNonQuery()
                 End Using
                 txtFile.BackColor = Color.LightGreen

@@ -239,9 +239,12 @@ namespace SqlServer
                     throw new clsSqlError(2812, "Could not find stored procedure '" + (t.Count > 1 ? t[1].m_strText : "") + "'.");
                 case "BACKUP":
                     {
-                        clsToken file = t.FirstOrDefault(x => x.m_eKind == eTok.Str);
+                        clsToken file = t.FirstOrDefault(x => x.m_eKind == eTok.Str || x.m_eKind == eTok.Var);
                         if (strSecond != "DATABASE" || file == null) throw new clsSqlError(102, "Incorrect syntax near 'BACKUP'.");
-                        m_Catalogs.Backup(t[2].m_strText, file.m_strText);
+                        object value = null;
+                        if (file.m_eKind == eTok.Var && (m_dicParams == null || !m_dicParams.TryGetValue(file.m_strText, out value)))
+                            throw new clsSqlError(137, "Must declare the scalar variable \"" + file.m_strText + "\".");
+                        m_Catalogs.Backup(t[2].m_strText, file.m_eKind == eTok.Var ? Convert.ToString(value) : file.m_strText);
                         Info(3014, "BACKUP DATABASE successfully processed.");
                         Done(0, 0, false);
                         return;
