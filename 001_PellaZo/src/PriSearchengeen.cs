@@ -10,7 +10,9 @@ namespace PellaZo
     {
         crCompiledSuccessfully,
         crCompiledWithErrors,
-        crCantCompile
+        crCantCompile,
+        // The 0xFF-marked layout that CompileData255 decodes, which 019's Channel 16 reader asks for.
+        C255
     }
     /// <summary>
     /// Keeps one call table across calls of Q931CompileMessage, keyed by the masked call reference,

@@ -652,7 +652,11 @@ Public Class clsASClient
     End Property
 
     ''' <summary>
-    ''' One connection session. Opens the socket on port 2022, then reads until the server closes
+    ''' The centralizer's port, 2022 unless the host sets another.
+    ''' </summary>
+    Public Shared CentralizerPort As Int32 = 2022
+    ''' <summary>
+    ''' One connection session. Opens the socket on CentralizerPort, then reads until the server closes
     ''' it, a read fails or m_bStop is set. A refused connection raises a SocketException, which is
     ''' caught, so tr_Connect treats it like a dropped one. Other exceptions reach tr_Connect, which
     ''' reports Errored.
@@ -660,7 +664,7 @@ Public Class clsASClient
     Public Sub Connect()
         Try
 
-            Dim port As Int32 = 2022
+            Dim port As Int32 = CentralizerPort
             ' Drops commands queued for the previous session before the new socket exists, so
             ' nothing stale is written ahead of the login exchange.
             Me.ClearCommands()

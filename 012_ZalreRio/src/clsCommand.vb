@@ -242,8 +242,8 @@ Partial Public Class clsASClient
                         sCheck = "VOXSENSIVITY"
                     ElseIf scommand.Contains("SLIENCETIMEOUT") Then
                         sCheck = "SLIENCETIMEOUT"
-                    ElseIf scommand.Contains("GETVOXSENSITIVITY") Then
-                        sCheck = "GETVOXSENSITIVITY"
+                    ElseIf scommand.Contains("VOXSENSITIVITY(") Then
+                        sCheck = "VOXSENSITIVITY"
 
                     ElseIf scommand.Contains("FLASHTIME(") Then
                         sCheck = "FLASHTIME"
@@ -265,8 +265,8 @@ Partial Public Class clsASClient
                         sCheck = "RESETMSPTIME"
                     ElseIf scommand.Contains("REALIGHNTIME(") Then
                         sCheck = "REALIGHNTIME"
-                    ElseIf scommand.Contains("OUSBWATCHER(") Then
-                        sCheck = "OUSBWATCHER"
+                    ElseIf scommand.Contains("USBWATCHER(") Then
+                        sCheck = "USBWATCHER"
                     ElseIf scommand.Contains("USERDTMF(") Then
                         sCheck = "USERDTMF"
                     ElseIf scommand.Contains("ALLCHANNELSSTATUS(") Then

@@ -50,6 +50,40 @@ Public Class ucOnlinePlayer
         End Set
     End Property
 
+    ''' <summary>
+    ''' Plays a channel's raw PCM from sServer:iPort: its receiver feeds the playback thread, and the player
+    ''' window shows the buffer. A channel already playing is stopped first.
+    ''' </summary>
+    Public Sub StartOnlinePlay(ByVal sServer As String, ByVal iPort As Integer, ByVal nCardNum As Integer, ByVal nChannelNum As Integer)
+        Try
+            If m_play IsNot Nothing Then StopOnlinePlay()
+            m_Client = New clsChannelClient(iPort, sServer, CStr(nCardNum), CStr(nChannelNum))
+            m_play = New clsOnlinePlay(iPort, m_Client, OnlinePlayerForm.Handle)
+            m_Client.EnableConnection(True) = True
+            m_play.StartPlay()
+            OnlinePlayerForm.Show()
+            RaiseEvent OnStartOnlinePlay(sServer, nCardNum, nChannelNum, iPort)
+        Catch ex As Exception
+            RaiseEvent OnError(ex.Message & "StartOnlinePlay")
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Stops the receiver and the playback thread of the channel playing, and hides the player window.
+    ''' </summary>
+    Public Sub StopOnlinePlay()
+        Try
+            If m_play Is Nothing Then Return
+            m_Client.EnableConnection(True) = False
+            m_play.StopPlay()
+            m_play = Nothing
+            OnlinePlayerForm.Hide()
+            RaiseEvent OnStopOnlinePlay(m_Client.m_sServer, CInt(m_Client.m_sCard), CInt(m_Client.m_sChannel), m_Client.port)
+        Catch ex As Exception
+            RaiseEvent OnError(ex.Message & "StopOnlinePlay")
+        End Try
+    End Sub
+
 
 #End Region
 

@@ -400,7 +400,7 @@ Public Class Card
 
         End Set
     End Property
-    Private Sub picInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Friend Sub picInfo_Click(ByVal sender As Object, ByVal e As System.EventArgs)
         Try
             ' The card number is the label text without "CARD". A space stays in it, unlike in
             ' Cardnum.

@@ -711,6 +711,15 @@ Public Class clsChannelClient
 
         End Try
     End Sub
+    ''' <summary>
+    ''' Takes the channel off the signal view: it is no longer drawn and, unless it is fixed there, its stream is
+    ''' closed.
+    ''' </summary>
+    Public Sub DestroySignal(ByVal bFixed As Boolean, ByVal n As Integer)
+        m_bFixed = bFixed
+        m_bShow = False
+        If Not m_bFixed Then EnableConnection(m_bPCM, m_nType) = False
+    End Sub
     Public Function GetDCPath() As String
         Try
             Dim sPath As String = Application.StartupPath

@@ -328,6 +328,11 @@ CREATE TABLE [dbo].[OfflineChannel] (
 	[CallCenterCo] nvarchar(50) NULL,
 	[FaxDetection] bit NULL,
 	[SaveMode] int NULL,
+	[FaxDecoding] bit NULL,
+	[SlienceDetection] bit NULL,
+	[DeleteStars] bit NULL,
+	[MdcDetection] bit NULL,
+	[CheckDisConnected] bit NULL,
 	CONSTRAINT [PK_OfflineChannel] PRIMARY KEY ([TF_Id])
 )
 GO
