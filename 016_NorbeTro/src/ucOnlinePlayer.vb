@@ -58,7 +58,7 @@ Public Class ucOnlinePlayer
         Try
             If m_play IsNot Nothing Then StopOnlinePlay()
             m_Client = New clsChannelClient(iPort, sServer, CStr(nCardNum), CStr(nChannelNum))
-            m_play = New clsOnlinePlay(iPort, m_Client, OnlinePlayerForm.Handle)
+            m_play = New clsOnlinePlay(iPort, m_Client, Me.Handle)
             m_Client.EnableConnection(True) = True
             m_play.StartPlay()
             OnlinePlayerForm.Show()

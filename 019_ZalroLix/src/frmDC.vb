@@ -51,7 +51,7 @@ Public Class frmDC
 
     Private Sub frmSignal_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        m_bitmap = New Bitmap(Me.Width, Me.Height, PixelFormat.Format16bppRgb555)
+        m_bitmap = New Bitmap(Me.Width, Me.Height, PixelFormat.Format32bppRgb)
         m_g = Graphics.FromImage(m_bitmap)
 
         Me.SetStyle(ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or _
@@ -135,7 +135,7 @@ Public Class frmDC
                 ShowChannels()
 
                 e.Graphics.DrawImage(m_bitmap, 0, 30, Me.Width, Me.Height - 30)
-                m_bitmap = New Bitmap(Me.Width, Me.Height - 30, PixelFormat.Format16bppRgb555)
+                m_bitmap = New Bitmap(Me.Width, Me.Height - 30, PixelFormat.Format32bppRgb)
                 m_bitmap.MakeTransparent()
                 m_g = Graphics.FromImage(m_bitmap)
 

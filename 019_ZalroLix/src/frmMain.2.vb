@@ -434,15 +434,20 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Sets a check box's column for all the card's channels; an undecided box is taken as unchecked.
+    ''' Sets or clears a check box's column for all the card's channels.
     ''' </summary>
     Private Sub chkCard_Click(ByVal sender As Object, ByVal e As EventArgs) Handles chkFaxDetect.Click, chkFaxDecode.Click, chkSlienceDetection.Click, chkDeleteStar.Click, chkMDC.Click
         If _ActiveCard Is Nothing Then Return
         Dim chk As CheckBox = CType(sender, CheckBox)
-        If chk.CheckState = CheckState.Indeterminate Then chk.CheckState = CheckState.Unchecked
-        If Not Saved(m_db.UpdateCardCheckBoxes(_ActiveCard.CardId, CStr(chk.Tag), chk.Checked)) Then Return
+        ' A click sets the column for all channels, unless they all have it: then it clears it for all.
+        Dim bValue As Boolean = False
         For Each ch As Channel In _ActiveCard.arChannels
-            If ch.info IsNot Nothing Then ch.info.Value(CStr(chk.Tag)) = chk.Checked
+            If ch.info IsNot Nothing AndAlso Not Equals(ch.info.Value(CStr(chk.Tag)), True) Then bValue = True
+        Next
+        chk.CheckState = If(bValue, CheckState.Checked, CheckState.Unchecked)
+        If Not Saved(m_db.UpdateCardCheckBoxes(_ActiveCard.CardId, CStr(chk.Tag), bValue)) Then Return
+        For Each ch As Channel In _ActiveCard.arChannels
+            If ch.info IsNot Nothing Then ch.info.Value(CStr(chk.Tag)) = bValue
         Next
         AskRestart(m_OfflineRestartForm, m_bOfflineRestartIgnore, btnRestartOfflineprocess)
     End Sub
@@ -659,19 +664,18 @@ Partial Public Class frmMain
         If bwSericeController.IsBusy Then Return
         Dim item As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
         Dim owner As ToolStripDropDownItem = CType(item.OwnerItem, ToolStripDropDownItem)
-        If owner Is btnArchiveServerStatus Then
-            ServiceControllerChange.ServiceName = NorvivexArchiveService
-        ElseIf owner Is btnOfflineProcessStatus Then
-            ServiceControllerChange.ServiceName = NorvivexOfflineprocessService
-        Else
-            ServiceControllerChange.ServiceName = NorvivexCentralizerService
-        End If
-        bwSericeController.RunWorkerAsync({"start", "stop", "restart"}(owner.DropDownItems.IndexOf(item)))
+        Dim sService As String = NorvivexCentralizerService
+        If owner Is btnArchiveServerStatus Then sService = NorvivexArchiveService
+        If owner Is btnOfflineProcessStatus Then sService = NorvivexOfflineprocessService
+        Dim sAction As String = {"start", "stop", "restart"}(owner.DropDownItems.IndexOf(item))
+        AddLog(sService & ": " & sAction)
+        bwSericeController.RunWorkerAsync({sService, sAction})
     End Sub
 
     Private Sub bwSericeController_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwSericeController.DoWork
-        Dim sAction As String = CStr(e.Argument)
+        Dim sAction As String = CType(e.Argument, String())(1)
         bwSericeController.ReportProgress(1)
+        ServiceControllerChange.ServiceName = CType(e.Argument, String())(0)
         If sAction <> "start" Then
             ServiceControllerChange.Stop()
             ServiceControllerChange.WaitForStatus(ServiceControllerStatus.Stopped, TimeSpan.FromSeconds(30))
@@ -682,7 +686,7 @@ Partial Public Class frmMain
             ServiceControllerChange.WaitForStatus(ServiceControllerStatus.Running, TimeSpan.FromSeconds(30))
         End If
         bwSericeController.ReportProgress(10)
-        e.Result = sAction
+        e.Result = ServiceControllerChange.ServiceName & ": " & sAction & " done"
     End Sub
 
     Private Sub bwSericeController_ProgressChanged(ByVal sender As Object, ByVal e As System.ComponentModel.ProgressChangedEventArgs) Handles bwSericeController.ProgressChanged
@@ -692,11 +696,7 @@ Partial Public Class frmMain
 
     Private Sub bwSericeController_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwSericeController.RunWorkerCompleted
         pbService.Visible = False
-        If e.Error IsNot Nothing Then
-            AddLog(ServiceControllerChange.ServiceName & ": " & e.Error.Message)
-        Else
-            AddLog(ServiceControllerChange.ServiceName & ": " & CStr(e.Result) & " done")
-        End If
+        AddLog(If(e.Error Is Nothing, CStr(e.Result), e.Error.Message))
     End Sub
 
     ''' <summary>

@@ -35,7 +35,7 @@ Public Class frmSignal
     End Sub
 
     Private Sub frmSignal_Load(sender As Object, e As EventArgs) Handles Me.Load
-        m_bitmap = New Bitmap(Width, Height, System.Drawing.Imaging.PixelFormat.Format16bppRgb555)
+        m_bitmap = New Bitmap(Width, Height, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
         m_g = Graphics.FromImage(m_bitmap)
         SetStyle(ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint Or ControlStyles.ResizeRedraw Or ControlStyles.OptimizedDoubleBuffer, True)
         If Not (TopMost) Then
