@@ -217,16 +217,7 @@ Public Class ZalroLixTests
             Dim sig As frmSignal = Application.OpenForms.OfType(Of frmSignal).First()
             ' The stand-in's tone, and the line the view draws of it in its first colour.
             Assert.True(WaitFor(Function() ch.ChannelClient.m_arS.Max() > 4000))
-            Assert.True(WaitFor(Function()
-                                    Dim bmp As Bitmap = sig.m_bitmap
-                                    For x As Integer = 0 To bmp.Width - 1 Step 3
-                                        For y As Integer = 0 To bmp.Height - 1
-                                            Dim c As Color = bmp.GetPixel(x, y)
-                                            If c.B > 128 AndAlso c.R < 64 Then Return True
-                                        Next
-                                    Next
-                                    Return False
-                                End Function))
+            Assert.True(WaitFor(Function() Drawn(sig.m_bitmap)))
             sig.Close()
             Assert.Null(ch.ChannelClient)
         Finally
@@ -264,6 +255,118 @@ Public Class ZalroLixTests
             lv.ContextMenuStrip.Items("ClearAllToolStripMenuItem").PerformClick()
             Assert.Empty(lv.Items)
         Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+    Private Shared Function Drawn(ByVal bmp As Bitmap) As Boolean
+        ' A line in the view's first colour, blue.
+        For x As Integer = 0 To bmp.Width - 1 Step 3
+            For y As Integer = 0 To bmp.Height - 1
+                Dim c As Color = bmp.GetPixel(x, y)
+                If c.B > 128 AndAlso c.R < 64 Then Return True
+            Next
+        Next
+        Return False
+    End Function
+
+    <Fact>
+    Public Sub TheDcViewDrawsTheLevelsOfTheCardsChannel16Stream()
+        Dim f As frmMain = OpenConsole()
+        Try
+            SelectChannel(f, 2)
+            Click(Find(Of Button)(f, "btnShowDC"))
+            Dim dc As frmDC = Application.OpenForms.OfType(Of frmDC).First()
+            Dim ch16 As Channel = f.arRecorder("REC1").arCards("1").InitShowDC()
+            Assert.True(WaitFor(Function() ch16.ChannelClient.m_arS.Any(Function(v) v <> 0)))
+            Assert.True(WaitFor(Function() Drawn(dc.m_bitmap)))
+            dc.Close()
+            Assert.Null(ch16.ChannelClient)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub TheHdlcViewAndTheCardInfoShowTheCardsStreamAndStructure()
+        Dim f As frmMain = OpenConsole()
+        Try
+            Click(Find(Of Label)(f.arRecorder("REC1").arCards("1"), "lblCardNum"))
+            Click(Find(Of Button)(f, "btnCardInfo"))
+            Dim info As frmCardInfo = Application.OpenForms.OfType(Of frmCardInfo).First()
+            Assert.Equal("THW64 stand-in", Find(Of Label)(info, "lblModel").Text)
+            Assert.True(CInt(Find(Of Label)(info, "lblHDLC").Text) > 1)
+            info.Close()
+            Click(Find(Of Button)(f, "btnViewHDLC"))
+            Dim hdlc As frmViewHDLC = Application.OpenForms.OfType(Of frmViewHDLC).First()
+            ' Recording channel 7 and stopping it are signalled on the card's HDLC port.
+            Dim ch As Channel = SelectChannel(f, 7)
+            Click(Find(Of PictureBox)(f, "picStartSave"))
+            Assert.True(WaitFor(Function() ch.State = enmTHWObjects.ChannelOnHookBigRecording))
+            Click(Find(Of PictureBox)(f, "picStartSave"))
+            Assert.True(WaitFor(Function() Find(Of TextBox)(hdlc, "txtFrames").Text.Contains("STOPSAVE channel 7")))
+            Assert.Contains("STARTSAVE channel 7", Find(Of TextBox)(hdlc, "txtFrames").Text)
+            hdlc.Close()
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ARenamedRecorderAndItsArchiveStateReachOfflineRecordServers()
+        Dim f As frmMain = OpenConsole()
+        Try
+            Click(Find(Of TextBox)(f.arRecorder("REC1"), "txtServerName"))
+            Dim txt As TextBox = Find(Of TextBox)(f, "txtrecname")
+            txt.Text = "REC 9"
+            PressEnter(txt)
+            Assert.Equal("REC 9", m_Fixture.Scalar("SELECT ServerName FROM OfflineRecordServers WHERE ServerID = 1"))
+            Assert.True(f.arRecorder.Contains("REC9"))
+            txt.Text = "REC1"
+            PressEnter(txt)
+            Assert.True(f.arRecorder.Contains("REC1"))
+            ' The archive reads it: its restart is offered, and declined for good.
+            Dim cmb As ComboBox = Find(Of ComboBox)(f, "cmbIsActive")
+            Using OnDialog(Of frmRestartService)(Sub(dlg) dlg.DialogResult = DialogResult.Abort)
+                cmb.SelectedIndex = 2
+            End Using
+            Assert.Equal("0", m_Fixture.Scalar("SELECT IsActive FROM OfflineRecordServers WHERE ServerID = 1").ToString)
+            cmb.SelectedIndex = 1
+            Assert.Equal("1", m_Fixture.Scalar("SELECT IsActive FROM OfflineRecordServers WHERE ServerID = 1").ToString)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AChannelsSaveModeReachesTheRecorderAndItsFileTypeOfflineChannel()
+        Dim f As frmMain = OpenConsole()
+        Try
+            SelectChannel(f, 8)
+            Find(Of ComboBox)(f, "cmbchsavetype").SelectedIndex = 2
+            Dim uc As ZalreRio.ucZalreRio = Find(Of ZalreRio.ucZalreRio)(f, "UcZalreRio1")
+            Assert.Matches("\n8,\d,\d,2,", uc.AllChannelsStatus("REC1", "1").Replace(vbCr, ""))
+            Using OnDialog(Of frmRestartService)(Sub(dlg) dlg.DialogResult = DialogResult.Abort)
+                Find(Of ComboBox)(f, "cmbchfiletype").SelectedIndex = 2
+            End Using
+            Assert.Equal("6", m_Fixture.Scalar("SELECT OutputFileType FROM OfflineChannel WHERE ChannelID = 8").ToString)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ShowingTheActiveCardsLeavesOutAnInactiveCard()
+        Dim f As frmMain = OpenConsole()
+        Try
+            m_Fixture.Execute("UPDATE OfflineCard SET iActive = 0 WHERE CardID = 1")
+            Dim strip As StatusStrip = f.Controls.OfType(Of StatusStrip)().First()
+            Dim btn As ToolStripDropDownButton = CType(strip.Items("btnChannelShowing"), ToolStripDropDownButton)
+            btn.DropDownItems("btnShowActiveChannels").PerformClick()
+            Assert.True(WaitFor(Function() f.arRecorder("REC1").arCards.Count = 0))
+            btn.DropDownItems("btnShowAllChannels").PerformClick()
+            Assert.True(WaitFor(Function() Channel(f, 8).State = enmTHWObjects.ChannelOnHookBig))
+        Finally
+            m_Fixture.Execute("UPDATE OfflineCard SET iActive = 1 WHERE CardID = 1")
             CloseConsole(f)
         End Try
     End Sub
