@@ -29,6 +29,11 @@ namespace BRIREVEL
             const string m_cKey = "ENCRYPTION_KEY_PLACEHOLDER";
             static clsLog m_logger = new clsLog("BRIREVEL_LicenceClient", false);
 
+            static string WithoutGreeting(string strReply)
+            {
+                return strReply.Replace("New Client is connected", "").Replace("PACKET_FOR_CHECK_CONNECTION", "");
+            }
+
             /// <summary>
             /// Sends one request and gives the decrypted reply in strResponse.
             /// </summary>
@@ -45,9 +50,12 @@ namespace BRIREVEL
                     }
                     string strReply = "";
                     myTcpClient.SendMsgAndWaitForResponse(clsStringCipher.Encrypt(strRequest, m_cKey), ref strReply);
+                    // A server that answers later than SendMsgAndWaitForResponse reads is waited for a while longer.
+                    for (int i = 0; i < 3 && WithoutGreeting(strReply).Length == 0; i++)
+                        strReply += myTcpClient.ReceiveResponse(2000).Replace("\r", "").Replace("\n", "");
                     myTcpClient.Disconnect();
 
-                    strReply = strReply.Replace("New Client is connected", "").Replace("PACKET_FOR_CHECK_CONNECTION", "");
+                    strReply = WithoutGreeting(strReply);
                     strResponse = strReply.Length == 0 ? "" : clsStringCipher.Decrypt(strReply, m_cKey);
                     if (strResponse.Length == 0 || strResponse.ToLower().Contains("error"))
                     {

@@ -173,6 +173,32 @@ public class TFLicenceTests : IClassFixture<clsSqlServerFixture>, IDisposable
     }
 
     [Fact]
+    public void LicenceClient_WaitsForASlowServersReply()
+    {
+        var listener = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+        listener.Start();
+        var server = new System.Threading.Thread(() =>
+        {
+            using (var c = listener.AcceptTcpClient())
+            {
+                var stream = c.GetStream();
+                new System.IO.StreamReader(stream).ReadLine();
+                System.Threading.Thread.Sleep(3500);
+                byte[] reply = System.Text.Encoding.UTF8.GetBytes(MSIEncryption.clsStringCipher.Encrypt("error: refused late", "ENCRYPTION_KEY_PLACEHOLDER") + "\r\n");
+                stream.Write(reply, 0, reply.Length);
+                System.Threading.Thread.Sleep(500);
+            }
+        });
+        server.Start();
+        BRIREVEL.clsTcp.clsClient.m_iPort = ((System.Net.IPEndPoint)listener.LocalEndpoint).Port;
+        string strLog = "";
+        Assert.Equal(-1, BRIREVEL.clsTcp.clsClient.ExecuteNonQuery(m_strLocal, "delete from x", ref strLog));
+        Assert.Equal("Licence server: error: refused late", strLog);
+        server.Join();
+        listener.Stop();
+    }
+
+    [Fact]
     public void TorbeTor_AsksTheLicenceServer_AndGetsItsRefusal()
     {
         Type t = typeof(TorbeTor.LicenseManager);
