@@ -55,7 +55,7 @@ Partial Public Class frmPersonnelStrap
                 ' دستور باز کردن کيبرد فارسي
                 Dim P As String = "00000429"
                 ' Flag 1 activates the layout as well as loading it.
-                LoadKeyboardLayout(P, 1)
+                If Environment.OSVersion.Platform = PlatformID.Win32NT Then LoadKeyboardLayout(P, 1)
 
                 Fill_cmbYear()
 

@@ -136,11 +136,4 @@ Partial Public Class frmPersonnelStrap
     ''' This stays False until it is assigned, so any check on it denies the full path by default.
     ''' </summary>
     Private bFullaccess As Boolean
-
-    ''' <summary>
-    ''' This is the ANSI entry point, matching how a VB Declare marshals String arguments by
-    ''' default. The call returns zero when the layout cannot be loaded, so test the result before
-    ''' relying on the keyboard having changed.
-    ''' </summary>
-    Public Declare Function LoadKeyboardLayout Lib "user32" Alias "LoadKeyboardLayoutA" (ByRef pwszKLID As String, ByVal Flags As Integer) As Integer
 End Class

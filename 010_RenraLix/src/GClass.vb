@@ -115,6 +115,33 @@ Public Class TNeededSNHistoryItems
     Public iIOType As TIOType = TIOType.Facture
     Public iIOTypeID As Integer = -1
     Public strComment As String = ""
+    Public iStuffRetCount As Integer = 0
+End Class
+''' <summary>
+''' The direction of a row of a product's history (022's frmProductHistory).
+''' </summary>
+Public Enum TStatus
+    input = 0
+    output = 1
+    pack = 2
+    open = 3
+End Enum
+''' <summary>
+''' One row of a product's history: the document, its customer, type and number, the count moved.
+''' </summary>
+Public Class TNeededProductHistoryItem
+    Public bIsPre As Boolean = False
+    Public bIsDeleted As Boolean = False
+    Public strDate As String = ""
+    Public strCust As String = ""
+    Public strTransactType As String = ""
+    Public numberTransactType As String = ""
+    Public strIOType As String = ""
+    Public lCount As Long = 0
+    Public iAction As TAction
+    Public iStatus As TStatus
+    Public exprPay As String = ""
+    Public stuffRetCount As Boolean = False
 End Class
 
 ''' <summary>
@@ -123,4 +150,8 @@ End Class
 ''' </summary>
 Friend Module GVal
     Public g_DatabaseMng As clsDatabaseManager
+    ''' <summary>
+    ''' The signed-in user, filled by clsDatabaseManager.CheckUser.
+    ''' </summary>
+    Public g_User As New TUser
 End Module

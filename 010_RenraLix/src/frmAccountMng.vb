@@ -202,7 +202,7 @@ Public Class frmAccountMng
                 bfacture.bIsPreFacture = CBool(dsCPID.Tables(0).Rows(i)("IsPre"))
                 bfacture.dID = CDec(dsCPID.Tables(0).Rows(i)("FormID"))
                 bfacture.bIsDone = CBool(dsCPID.Tables(0).Rows(i)("IsDone"))
-                bfacture.lCPID = CLng(dsCPID.Tables(0).Rows(i)("PurchaserCPID"))
+                bfacture.lCPID = CLng(dsCPID.Tables(0).Rows(i)("SellerCPID"))
                 bfacture.dTotalPrice = CDec(dsCPID.Tables(0).Rows(i)("TotalPrice"))
 
                 GVal.g_DatabaseMng.Get_tblCompanyPerson_tblQuantine(neededTotalAccountItems, bfacture.lCPID)
@@ -223,7 +223,7 @@ Public Class frmAccountMng
                     bfacture.bIsDone = True 'free flag
                 End If
 
-                GVal.g_DatabaseMng.Set_IsDone("tblSTORE_SellFacture", bfacture.dID, bfacture.bIsDone)
+                GVal.g_DatabaseMng.Set_IsDone("tblSTORE_BuyFacture", bfacture.dID, bfacture.bIsDone)
             Next
 
         Catch ex As Exception
@@ -384,7 +384,7 @@ Public Class frmAccountMng
                 If bfacture.bIsPreFacture = False Then
                     bfacture.dID = CDec(dsCPID.Tables(0).Rows(i)("FormID"))
                     bfacture.bIsDone = CBool(dsCPID.Tables(0).Rows(i)("IsDone"))
-                    bfacture.lCPID = CLng(dsCPID.Tables(0).Rows(i)("PurchaserCPID"))
+                    bfacture.lCPID = CLng(dsCPID.Tables(0).Rows(i)("SellerCPID"))
                     bfacture.dTotalPrice = CDec(dsCPID.Tables(0).Rows(i)("TotalPrice"))
 
                     GVal.g_DatabaseMng.Get_tblCompanyPerson_tblQuantine(neededTotalAccountItems, bfacture.lCPID)
@@ -398,7 +398,7 @@ Public Class frmAccountMng
                     bfacture.bIsDone = True 'free flag
                 End If
 
-                GVal.g_DatabaseMng.Set_IsDone("tblSTORE_SellFacture", bfacture.dID, bfacture.bIsDone)
+                GVal.g_DatabaseMng.Set_IsDone("tblSTORE_BuyFacture", bfacture.dID, bfacture.bIsDone)
             Next
 
         Catch ex As Exception
@@ -639,7 +639,7 @@ Public Class frmAccountMng
 
     End Sub
 
-    Private Sub dGViewTotalAccount_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs)
+    Private Sub dGViewTotalAccount_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles dGViewTotalAccount.CellMouseDown
         If (e.RowIndex > -1) Then
             For i As Integer = 0 To dGViewTotalAccount.SelectedRows.Count - 1
                 dGViewTotalAccount.SelectedRows(0).Selected = False

@@ -12,7 +12,7 @@ Partial Public Class frmCompanyPerson
         txtName.Text = strContactName
         btnSearchCP_Click(Nothing, Nothing)
     End Sub
-    Private Sub frmCompanyPerson_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub frmCompanyPerson_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             briraTix = New clsLog("CydeLin", False, 0)
             Dim ShowV As New NorvivexShowVerion.Version
@@ -113,10 +113,10 @@ Partial Public Class frmCompanyPerson
             End If
         End Try
     End Sub
-    Private Sub frmCompanyPerson_KeyPress(sender As Object, e As KeyPressEventArgs)
+    Private Sub frmCompanyPerson_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
         Call a.Check_Text(e)
     End Sub
-    Private Sub frmCP_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs)
+    Private Sub frmCP_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Try
             Select Case e.KeyCode
                 Case Keys.Escape
@@ -163,7 +163,7 @@ Partial Public Class frmCompanyPerson
             bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\frmCP_KeyDown", "Sender:" & sender.ToString, "", 7, 0, "", True, 0)
         End Try
     End Sub
-    Private Sub frmCP_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub frmCP_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
 
         If bChange = True Then
             ' Only a DialogResult.No answer saves. The close is never cancelled, so with any other
@@ -225,10 +225,10 @@ Partial Public Class frmCompanyPerson
             bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\Clear_gCP", "", "", 7, 0, "", True, 0)
         End Try
     End Sub
-    Private Sub btnR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnR_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnR.Click
         Call Fill_Company()
     End Sub
-    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSave.Click
         Save_Mode()
     End Sub
 End Class

@@ -97,7 +97,7 @@ Partial Public Class frmCompanyPerson
         End Try
     End Sub
 
-    Private Sub btnSearchCP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnSearchCP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSearchCP.Click
         Dim sQuery As String = ""
         Dim sq2 As String = ""
         Try
@@ -275,11 +275,11 @@ Partial Public Class frmCompanyPerson
         End Try
     End Function
 
-    Private Sub chkAdvanceSearch_CheckedChanged(sender As Object, e As EventArgs)
+    Private Sub chkAdvanceSearch_CheckedChanged(sender As Object, e As EventArgs) Handles chkAdvanceSearch.CheckedChanged
         lblAdvanceSearch.Visible = chkAdvanceSearch.Checked
         txtAdvanceSearch.Visible = chkAdvanceSearch.Checked
     End Sub
-    Private Sub txtAdvanceSearch_KeyDown(sender As Object, e As KeyEventArgs)
+    Private Sub txtAdvanceSearch_KeyDown(sender As Object, e As KeyEventArgs) Handles txtAdvanceSearch.KeyDown
         If e.KeyCode = Keys.Enter Then
             btnSearchCP_Click(sender, e)
         End If

@@ -6,7 +6,7 @@ Imports System.ComponentModel
 Partial Public Class frmCompanyPerson
     Inherits System.Windows.Forms.Form
 
-    Private Sub chkQ_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub chkQ_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkQ.CheckedChanged
         Dim bSaveQ As Boolean = True
         Try
             If lblId.Text = "" Then
@@ -99,7 +99,7 @@ Partial Public Class frmCompanyPerson
     End Sub
 
     Public Delegate Sub m_evtShowCantactRecordEventHandler(ByVal strWhere As String)
-    Private Sub btnCallInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCallInfo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCallInfo.Click
         ' Listeners receive a filter that uses the alias "i". It is raised only once a company
         ' name is loaded.
         If txtName.Text.Length > 0 Then
@@ -107,11 +107,11 @@ Partial Public Class frmCompanyPerson
         End If
     End Sub
 
-    Private Sub btnListen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnListen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnListen.Click
         a.Show_AtachFile(iUserId, sConnect, dgWork)
     End Sub
 
-    Private Sub dgWork_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub dgWork_SelectionChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles dgWork.SelectionChanged
         Try
             If dgWork.SelectedRows.Count = 0 Then Return
 
@@ -263,7 +263,7 @@ Partial Public Class frmCompanyPerson
         End Try
     End Sub
 
-    Private Sub btnEmploy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnEmploy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEmploy.Click
         ' 0 is passed through unchanged; any other id is passed plus one. Example: 7 opens the
         ' form with 8.
         Dim frmE As New Norvivex4Employment.frmEmploy(sConnect, iUserId, sUserAccess, IIf(nEmployId.Value = 0, 0, nEmployId.Value + 1))
@@ -271,7 +271,7 @@ Partial Public Class frmCompanyPerson
         frmE.Show()
     End Sub
 
-    Private Sub btnCartablVoice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCartablVoice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCartablVoice.Click
         SaveFile()
     End Sub
 
@@ -296,7 +296,7 @@ Partial Public Class frmCompanyPerson
         End Try
     End Sub
 
-    Private Sub btnListenVoice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnListenVoice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnListenVoice.Click
         Try
             If lblATemp.Text = "" Then
                 ' Process.Start opens the file with its associated player. Errors are shown to the
@@ -311,35 +311,35 @@ Partial Public Class frmCompanyPerson
 
     End Sub
 
-    Private Sub btnClearPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnClearPath_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClearPath.Click
         lblA.Text = ""
         btnListenVoice.Enabled = False
     End Sub
 
-    Private Sub lblA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblA_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblA.Click
 
     End Sub
 
-    Private Sub cmbCJobGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbCJobGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCJobGroup.Click
         Fill_CJobGroup()
     End Sub
 
-    Private Sub cmbPJobTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbPJobTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbPJobTitle.Click
         Fill_PJobTitle()
     End Sub
 
-    Private Sub cmbCity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbCity_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCity.Click
         Fill_City()
     End Sub
 
-    Private Sub cmbCustLevel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbCustLevel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCustLevel.Click
         Fill_CustLevel()
     End Sub
 
-    Private Sub cmbC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cmbC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbC.Click
     End Sub
 
-    Private Sub btnVIPSupport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnVIPSupport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnVIPSupport.Click
         Dim sPointer As String = ""
         Dim sql As String = ""
 
@@ -366,7 +366,7 @@ Partial Public Class frmCompanyPerson
         frms.ShowDialog()
     End Sub
 
-    Private Sub btnLicenseMng_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnLicenseMng_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLicenseMng.Click
 
         Try
             Dim iCompanyId As Int32 = Convert.ToInt32(lblId.Text)
@@ -375,12 +375,12 @@ Partial Public Class frmCompanyPerson
         End Try
     End Sub
 
-    Private Sub btnCall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCall_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCall.Click
         Dim frmC As New frmCallInfo(sConnect, iUserId, Val(lblId.Text))
         frmC.ShowDialog()
     End Sub
 
-    Private Sub ToolStripMenuItemCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub ToolStripMenuItemCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemCopy.Click
         Dim sT As String = ""
         For Each iItem As DataGridViewRow In dgWork.SelectedRows
             ' Column 8 is txtDes, the same position that UpdateReplySave fills from field 8.
@@ -390,58 +390,58 @@ Partial Public Class frmCompanyPerson
         Clipboard.SetText(sT)
     End Sub
 
-    Private Sub gCP_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub gCP_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gCP.Enter
 
     End Sub
 
-    Private Sub lblNote_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblNote_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblNote.Click
 
     End Sub
 
-    Private Sub lblPersonnel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblPersonnel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblPersonnel.Click
 
     End Sub
 
-    Private Sub lblTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblTime_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblTime.Click
 
     End Sub
 
-    Private Sub grpSearch_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub grpSearch_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles grpSearch.Enter
 
     End Sub
 
-    Private Sub lblP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblP_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblP.Click
 
     End Sub
 
-    Private Sub lblCustNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblCustNo_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblCustNo.Click
 
     End Sub
 
-    Private Sub txtCustNo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txtCustNo_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtCustNo.TextChanged
 
     End Sub
 
-    Private Sub lblName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblName_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblName.Click
 
     End Sub
 
-    Private Sub lblCType_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblCType_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblCType.Click
 
     End Sub
 
-    Private Sub lblPJobTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lblPJobTitle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblPJobTitle.Click
 
     End Sub
 
 
-    Private Sub bwRefresh_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub bwRefresh_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwRefresh.DoWork
     End Sub
 
-    Private Sub bwOffLineCallInfo_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub bwOffLineCallInfo_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwOffLineCallInfo.DoWork
     End Sub
 
-    Private Sub btnFinance_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFinance_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFinance.Click
         ' The finance windows need a loaded company id and stop here without one.
         If lblId.Text = "" Then
             msg.ShowMessage(0, ".لطفاً ابتدا شرکت را انتخاب نمائید", "خطا", "تاًييد", "", " ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign)
@@ -454,7 +454,7 @@ Partial Public Class frmCompanyPerson
         frm.Show()
     End Sub
 
-    Private Sub btnRepFinance_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnRepFinance_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRepFinance.Click
         If lblId.Text = "" Then
             msg.ShowMessage(0, ".لطفاً ابتدا شرکت را انتخاب نمائید", "خطا", "تاًييد", "", " ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign)
             Return
@@ -463,11 +463,11 @@ Partial Public Class frmCompanyPerson
         d.MdiParent = Me.MdiParent
         d.Show()
     End Sub
-    Private Sub dgNo_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgNo_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgNo.CellContentClick
 
     End Sub
 
-    Private Sub btnFinanceDetail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFinanceDetail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFinanceDetail.Click
         If lblId.Text = "" Then
             msg.ShowMessage(0, ".لطفاً ابتدا شرکت را انتخاب نمائید", "خطا", "تاًييد", "", " ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign)
             Return
@@ -477,11 +477,11 @@ Partial Public Class frmCompanyPerson
         d.Show()
     End Sub
 
-    Private Sub dgWork_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgWork_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgWork.CellContentClick
 
     End Sub
 
-    Private Sub btnFactur_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnFactur_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFactur.Click
         Dim AD As New BravoVioClass.clsPersonnelAccess
         ' Without SellFacture access, no invoice form opens.
         If AD.Access(iUserId, sConnect, sUserAccess, "SellFacture", "فاکتور فروش") = False Then

@@ -9,13 +9,19 @@ namespace NordaVex
         static public string Pass= "<ENCRYPTED_PASSWORD>";
 
         [STAThread]
-        static void Main()
+        static void Main(string[] args)
         {
             Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
-            // Standalone run uses the built-in connection, fixed user ID 39955 and stored
-            // password.
-            FormStoreFacture frm = new FormStoreFacture(Con, 39955, Pass);
+            // Standalone run: the connection, the user's id and password come as arguments.
+            if (args.Length < 3)
+            {
+                Console.Error.WriteLine("usage: NordaVex.exe <connection string> <user id> <password>");
+                return;
+            }
+            Con = args[0];
+            Pass = args[2];
+            FormStoreFacture frm = new FormStoreFacture(Con, int.Parse(args[1]), Pass);
             // Skip Application.Run if the constructor already disposed the form.
             if (!frm.IsDisposed)
                 Application.Run(frm);

@@ -91,7 +91,7 @@ Public Class clsDatabaseManager
     ''' with IsDone = 0 and IsDeleted = 0 are returned.
     ''' </summary>
     Public Sub Get_tblBuyFacture(ByRef ds As DataSet)
-        Dim strSQL As String = " SELECT * FROM tblSTORE_SellFacture WHERE IsDone = 0 and IsDeleted = 0 "
+        Dim strSQL As String = " SELECT * FROM tblSTORE_BuyFacture WHERE IsDone = 0 and IsDeleted = 0 "
         Dim da As New SqlDataAdapter(strSQL, m_NorvivexCoConnection)
         Try
             da.Fill(ds)
@@ -526,6 +526,16 @@ Public Class clsDatabaseManager
     ''' Users holding an access row for form ID 207. The id column is a user ID, the same value
     ''' compared with QuarintineID in the balance queries.
     ''' </summary>
+    ''' <summary>
+    ''' The customers that have an owner (tblIMS_Quarantine), one row each; column 0 is the customer's id.
+    ''' </summary>
+    Public Sub GetCPIDOFCompanyPersonQuarantine(ByRef ds As DataSet)
+        Dim da As New SqlDataAdapter(" SELECT DISTINCT iCPId FROM tblIMS_Quarantine WHERE iCPId IS NOT NULL ", m_NorvivexCoConnection)
+        Try
+            da.Fill(ds)
+        Catch ex As Exception
+        End Try
+    End Sub
     Public Sub GetQuarintineList(ByRef ds As DataSet)
         Dim strSQL As String = _
         " SELECT " & _
@@ -1867,6 +1877,13 @@ Public Class clsDatabaseManager
         Try
             DAUserTest.Fill(DSUserPas)
             If DSUserPas.Tables(0).Rows.Count > 0 Then
+                ' The signed-in user of the forms: an Administrator (level 2) is their admin.
+                Dim dtUser As New DataTable
+                Dim daUser As New SqlDataAdapter("SELECT NickName, iLevel FROM [User] WHERE Id = @Id", frmProductMng.Con)
+                daUser.SelectCommand.Parameters.AddWithValue("@Id", strUserName)
+                daUser.Fill(dtUser)
+                g_User = New TUser With {.iUserID = strUserName, .strPassword = strPassword, .strUserName = "" & dtUser.Rows(0)("NickName"),
+                                         .strName = "" & dtUser.Rows(0)("NickName"), .bAdmin = Val("" & dtUser.Rows(0)("iLevel")) = 2}
                 Return True
             Else
                 Return False

@@ -25,6 +25,7 @@ Public Class frmProductMng
         Con = Connection
         Pass = Password
         User = UserID
+        globalform = Me
 
         ' The database manager must exist before CheckUser is called.
         g_DatabaseMng = New clsDatabaseManager

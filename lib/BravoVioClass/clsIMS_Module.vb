@@ -27,6 +27,30 @@ Public Class clsIMS_Module
     End Function
 
     ''' <summary>
+    ''' Fills two lists kept in step by index with the staff (tblIMS_Personnel): cmbName their names, cmbCd their ids.
+    ''' iSelect 0: the active staff without a login of the system, 1: the active staff with one, 2: former staff,
+    ''' 3: everyone. The one picked before stays picked when listed.
+    ''' </summary>
+    Public Sub Fill_User(ByVal iUserId As Integer, ByVal sConnect As String, ByVal iSelect As Integer, ByVal cmbName As ComboBox, ByVal cmbCd As ComboBox)
+        Dim sPrev As Object = cmbCd.SelectedItem
+        Dim sWhere As String = ""
+        Select Case iSelect
+            Case 0 : sWhere = " WHERE P.bActive = 1 AND ISNULL(P.chUserName, '') = ''"
+            Case 1 : sWhere = " WHERE P.bActive = 1 AND ISNULL(P.chUserName, '') <> ''"
+            Case 2 : sWhere = " WHERE P.bActive = 0"
+        End Select
+        cmbName.Items.Clear()
+        cmbCd.Items.Clear()
+        Dim s() As String = Split(New clsGenaral().GeneralQuery_asM(iUserId, sConnect, "SELECT P.iUserId AS M1, C.chName + ' ' + C.chPFName AS M2 " &
+                                  "FROM tblIMS_Personnel P INNER JOIN tblIMS_CompanyPerson C ON C.iId = P.iUserId" & sWhere & " ORDER BY C.chName", 2), "~")
+        For i As Integer = 0 To UBound(s) - 1
+            cmbCd.Items.Add(Split(s(i), "|")(0))
+            cmbName.Items.Add(Split(s(i), "|")(1))
+        Next
+        If sPrev IsNot Nothing Then cmbCd.SelectedItem = sPrev
+    End Sub
+
+    ''' <summary>
     ''' Fills the work grid (colImage then the 18 fields of clsWork.Load) from sResult and selects its first row.
     ''' A row with an addressee is green with image 1 when it opens a work item, cyan with image 3 when it is a
     ''' reply; others are white with image 0.

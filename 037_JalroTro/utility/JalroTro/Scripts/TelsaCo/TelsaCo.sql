@@ -1750,6 +1750,7 @@ CREATE TABLE [dbo].[tblIMS_Personnel] (
 	[iCompanyUnitCd] int NULL,
 	[iFixQNo] int NULL,
 	[iEndWDate] int NULL,
+	[iKartNo] int NULL,
 	CONSTRAINT [PK_tblIMS_Personnel] PRIMARY KEY ([iUserId])
 )
 GO
@@ -1773,14 +1774,14 @@ CREATE TABLE [dbo].[tblIMS_PersonnelInternalTel] (
 )
 GO
 
+-- tblIMS_Quarantine: a customer's owner; iQ is the ownership 020 writes (1 not a permanent customer, 2 permanent).
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Quarantine')
 CREATE TABLE [dbo].[tblIMS_Quarantine] (
-	[iQ] int IDENTITY(1,1) NOT NULL,
+	[iQ] int NULL,
 	[iCPId] int NULL,
 	[iPId] int NULL,
 	[iStartDatep] int NULL,
-	[iEndDatep] int NULL,
-	CONSTRAINT [PK_tblIMS_Quarantine] PRIMARY KEY ([iQ])
+	[iEndDatep] int NULL
 )
 GO
 
