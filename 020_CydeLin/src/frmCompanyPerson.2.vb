@@ -66,7 +66,7 @@ Partial Public Class frmCompanyPerson
 
             End If
             Me.Top = 0
-            LoadKeyboardLayout("00000429", 1)
+            If Environment.OSVersion.Platform = PlatformID.Win32NT Then LoadKeyboardLayout("00000429", 1)
 
             Call Fill_User(3)
             ' If the quarantine form id cannot be found, the button is disabled and the load

@@ -39,9 +39,10 @@ Public Class clsDatabaseManager
     ''' Drop tblSTORE_TotalAcount table from DB
     ''' </summary>
     Public Sub Drop_tblSTORE_TotalAcount()
-        ' Needs an open connection. A missing table or any other error is ignored.
+        ' A missing table or any other error is ignored.
         Dim iCmd As New SqlCommand
         iCmd.Connection = Me.m_NorvivexCoConnection
+        If m_NorvivexCoConnection.State = ConnectionState.Closed Then m_NorvivexCoConnection.Open()
 
         Dim strCommdText As String = " drop table [dbo].[tblSTORE_TotalAcount] "
         iCmd.CommandText = strCommdText
@@ -51,12 +52,14 @@ Public Class clsDatabaseManager
         End Try
     End Sub
     ''' <summary>
-    ''' Needs an open connection. The primary key is added only after CREATE TABLE succeeds. If the
-    ''' table already exists, both steps fail silently and the existing table is kept.
+    ''' Opens the connection if it is closed and leaves it open for the passes that follow. The primary key is added
+    ''' only after CREATE TABLE succeeds. If the table already exists, both steps fail silently and the existing table
+    ''' is kept.
     ''' </summary>
     Public Sub Create_tblSTORE_TotalAcount()
         Dim iCmd As New SqlCommand
         iCmd.Connection = Me.m_NorvivexCoConnection
+        If m_NorvivexCoConnection.State = ConnectionState.Closed Then m_NorvivexCoConnection.Open()
 
         Dim strCommdText As String = _
         " CREATE TABLE [dbo].[tblSTORE_TotalAcount] ( " & _

@@ -94,4 +94,152 @@ Public Class OfficeFormsTests
         cmbYear.SelectedItem = "1404"
         Assert.Equal(0, dgTime.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
     End Sub
+
+    ''' <summary>
+    ''' Shows the window's control c as the shown window has it (a grid selects its first row), without the window's Load.
+    ''' </summary>
+    Private Shared Function Shown(Of T As Control)(ByVal c As T) As T
+        Dim host As New Form
+        host.Controls.Add(c)
+        host.Show()
+        Return c
+    End Function
+
+    Private Shared Function Balances(ByVal frm As RenraLix.frmAccountMng) As Dictionary(Of String, String)
+        Return CType(Field(frm, "dGViewTotalAccount"), DataGridView).Rows.Cast(Of DataGridViewRow).ToDictionary(Function(r) r.Cells("ColCPName").Value.ToString(), Function(r) r.Cells("ColTotalAcount").Value.ToString())
+    End Function
+
+    <Fact>
+    Public Sub AccountMng_Rebuild_GivesTheBalanceOfSalesLessPayments_AndTheHistoryListsThem()
+        m_Sql.Execute("INSERT INTO tblIMS_Quarantine (iQ, iCPId, iPId) VALUES (1, 5, 1)")
+        m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, PurchaserCPID, TotalPrice, IsDone, IsDeleted, IsPre) VALUES (11, '2024-03-01', 5, 1000, 0, 0, 0)")
+        m_Sql.Execute("INSERT INTO tblSTORE_FinanceForm (FactureNO, FormDate, CPID, TotalCash, IsDone, IsDeleted, CallType) VALUES (12, '2024-03-02', 5, 300, 0, 0, 'Input')")
+        Dim frm As New RenraLix.frmAccountMng(m_Sql.Connect, 1, "pw")
+        Shown(CType(Field(frm, "dGViewTotalAccount"), DataGridView))
+        For Each c As String In {"chBoxTasfeh", "chBoxBedehkar", "chBoxBestankar"}
+            CType(Field(frm, c), CheckBox).Checked = True
+        Next
+        Run(frm, "GetCPIDOftblTotalAcount")
+        Assert.Equal("700", Balances(frm)("شرکت"))
+        Run(frm, "GetCPIDOftblTotalAcount")
+        Assert.Equal("700", Balances(frm)("شرکت"))
+
+        Dim dg As DataGridView = Field(frm, "dGViewTotalAccount")
+        dg.Rows.Cast(Of DataGridViewRow).First(Function(r) r.Cells("ColCPName").Value = "شرکت").Selected = True
+        Run(frm, "historyToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Dim h As Form = Application.OpenForms.Cast(Of Form).Single(Function(f) TypeOf f Is ObraRix.frmAccountHistory)
+        Dim rows = CType(h.Controls.Find("dgReport", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells(3).Value)).ToArray()
+        Assert.Equal({1000, -300}, rows)
+        Assert.Contains("شرکت نمونه", h.Text)
+    End Sub
+
+    <Fact>
+    Public Sub AccountMng_Load_CountsSalesUpAndPurchasesDown_AndTheFiltersSplitDebtorsFromCreditors()
+        m_Sql.Execute("INSERT INTO tblIMS_Quarantine (iQ, iCPId, iPId) VALUES (1, 6, 1)")
+        m_Sql.Execute("INSERT INTO tblIMS_Quarantine (iQ, iCPId, iPId) VALUES (1, 2, 1)")
+        m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, PurchaserCPID, TotalPrice, IsDone, IsDeleted, IsPre) VALUES (21, '2024-03-01', 2, 900, 0, 0, 0)")
+        m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, PurchaserCPID, TotalPrice, IsDone, IsDeleted, IsPre) VALUES (22, '2024-03-01', 2, 5000, 0, 0, 1)")
+        m_Sql.Execute("INSERT INTO tblSTORE_BuyFacture (FactureNO, FormDate, SellerCPID, TotalPrice, IsDone, IsDeleted, IsPre) VALUES (23, '2024-03-01', 6, 400, 0, 0, 0)")
+        m_Sql.Execute("INSERT INTO tblSTORE_FinanceForm (FactureNO, FormDate, CPID, TotalTransfer, IsDone, IsDeleted, CallType) VALUES (24, '2024-03-02', 6, 100, 0, 0, 'Output')")
+        Dim frm As New RenraLix.frmAccountMng(m_Sql.Connect, 1, "pw")
+        Shown(CType(Field(frm, "dGViewTotalAccount"), DataGridView))
+        CType(Field(frm, "TxtBoxMinVal"), TextBox).Text = "0"
+        For Each c As String In {"chBoxTasfeh", "chBoxBedehkar", "chBoxBestankar"}
+            CType(Field(frm, c), CheckBox).Checked = True
+        Next
+        Run(frm, "OnProcess")
+        Assert.Equal("900", Balances(frm)("سارا"))
+        Assert.Equal("-300", Balances(frm)("فروشگاه"))
+
+        CType(Field(frm, "chBoxBestankar"), CheckBox).Checked = False
+        Run(frm, "chBoxBestankar_Click", Nothing, EventArgs.Empty)
+        Assert.True(Balances(frm).ContainsKey("سارا"))
+        Assert.False(Balances(frm).ContainsKey("فروشگاه"))
+    End Sub
+
+    <Fact>
+    Public Sub ProductMng_Rebuild_GivesTheTotalsAfterABuyASellAndAPack_ThenAStockCountIsSavedAndShown()
+        m_Sql.Execute("INSERT INTO tblIMS_GroupComponentProduct (iId, iType, chName) VALUES (10, 3, N'دستگاه')")
+        For Each s As String In {"N'خرید', 5", "N'فروش', 2"}
+            m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, Title, IsDone, IsDeleted, IsPre) VALUES (31, '2024-03-01', " & s.Split(","c)(0) & ", 1, 0, 0)")
+            m_Sql.Execute("INSERT INTO tblSTORE_SellFacturesDetails (ParentFactureID, StuffID, StuffName, StuffCount, StuffRetCount, StuffSerialNO, IsDone, IsDeleted) " &
+                          "SELECT MAX(FormID), 10, N'دستگاه'," & s.Split(","c)(1) & ", 0, 'A1', 0, 0 FROM tblSTORE_SellFacture")
+        Next
+        m_Sql.Execute("INSERT INTO tblSTORE_PackForm (FactureNO, FormDate, IsDone, IsDeleted, PackSerialNO) VALUES (33, '2024-03-02', 0, 0, '700')")
+        m_Sql.Execute("INSERT INTO tblSTORE_PackFormDetails (ParentFormID, StuffID, StuffName, StuffCount, StuffSerialNO) SELECT MAX(FormID), 10, N'دستگاه', 2, 'A1' FROM tblSTORE_PackForm")
+        Dim frm As New DaldeVo.frmProductMng(m_Sql.Connect, 1, "pw")
+        Dim dg As DataGridView = Shown(CType(Field(frm, "dGViewTotalProduct"), DataGridView))
+        CType(Field(frm, "ChBoxComponent"), CheckBox).Checked = True
+        CType(Field(frm, "ChBoxProduct"), CheckBox).Checked = True
+        Run(frm, "GetStuffIdOftblTotalProduct")
+        Dim row As DataGridViewRow = dg.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("ColStuffID").Value) = 10)
+        Assert.Equal({3, 1, 2, 1}, {"ColTotalCount", "ColCountOfPack", "ColCountOfTotalInPack", "ColCountOFWithoutPack"}.Select(Function(c) CInt(row.Cells(c).Value)))
+        Assert.Equal(Color.LightSalmon, row.DefaultCellStyle.BackColor)
+
+        row.Selected = True
+        Run(frm, "CheckStoreToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Dim chk As DaldeVo.frmChackStore = Application.OpenForms.OfType(Of DaldeVo.frmChackStore).Single()
+        CType(Field(chk, "txtBoxWithoutPack"), TextBox).Text = "1"
+        CType(Field(chk, "TxtBoxPack"), TextBox).Text = "1"
+        CType(Field(chk, "btnOk"), Button).PerformClick()
+        Assert.Equal(1, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_CheckStore WHERE StuffID = 10 AND UserID = 1 AND UserName = 'ADMIN'")))
+        Assert.Equal(1, CType(Field(chk, "DGViewCheckStoreDetails"), DataGridView).Rows.Count)
+        Assert.Equal(Color.White, row.DefaultCellStyle.BackColor)
+
+        Run(frm, "ShowSNsToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Dim sns As DaldeVo.frmSerialNumbers = Application.OpenForms.OfType(Of DaldeVo.frmSerialNumbers).Single()
+        CType(sns.Controls.Find("lstPacks", True)(0), ListBox).SelectedItem = "700"
+        Assert.Equal("A1", CType(sns.Controls.Find("dgInPack", True)(0), DataGridView).Rows(0).Cells("StuffSerialNO").Value)
+    End Sub
+
+    <Fact>
+    Public Sub CompanyPerson_FindsAContactByHalfAName_ShowsIt_AndSavesAnEdit()
+        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Tables WHERE iId = 1) INSERT INTO tblIMS_Tables (iId, chEFormName) VALUES (1, 'bFullAccess')")
+        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_PersonnelAccess WHERE iUserId = 1) INSERT INTO tblIMS_PersonnelAccess (iUserId, iFormId, iAccess) VALUES (1, 1, 3)")
+        m_Sql.Execute("UPDATE tblIMS_CompanyPerson SET chTel1 = '021555', iUserId = 2 WHERE iId = 6")
+        Dim frm As New CydeLin.frmCompanyPerson(m_Sql.Connect, 1, "pw")
+        Assert.Empty(Dialogs(Sub() frm.Show()))
+        Dim txtName As TextBox = Field(frm, "txtName")
+        txtName.Text = "روشگا"
+        Assert.Empty(Dialogs(Sub() CType(Field(frm, "btnSearchCP"), Button).PerformClick()))
+        Assert.Equal(1, CType(Field(frm, "dgNo"), DataGridView).Rows.Count)
+        Assert.Equal({"فروشگاه", "آلفا", "021555", "6", "سارا کریمی"}, {"txtName", "txtPFName", "tTel1", "lblId", "lblPersonnel"}.Select(Function(c) CType(Field(frm, c), Control).Text))
+        Assert.Equal("فروشگاه آلفا", CType(Field(frm, "tv"), TreeView).Nodes(0).Nodes(0).Text)
+
+        CType(Field(frm, "txtMobile"), TextBox).Text = "09121234567"
+        Assert.Equal({"ذخیره"}, Dialogs(Sub() CType(Field(frm, "btnSave"), Button).PerformClick()))
+        Assert.Equal("09121234567", m_Sql.Scalar("SELECT chMobile FROM tblIMS_CompanyPerson WHERE iId = 6"))
+        Assert.Equal("فروشگاه", m_Sql.Scalar("SELECT chName FROM tblIMS_CompanyPerson WHERE iId = 6"))
+    End Sub
+
+    <Fact>
+    Public Sub MdiMainsMenus_CreateEachWindow_TheLicensedOnesCloseOnTheRefusal()
+        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Tables WHERE iId = 1) INSERT INTO tblIMS_Tables (iId, chEFormName) VALUES (1, 'bFullAccess')")
+        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_PersonnelAccess WHERE iUserId = 1) INSERT INTO tblIMS_PersonnelAccess (iUserId, iFormId, iAccess) VALUES (1, 1, 3)")
+        Dim m As Type = GetType(BravoVio.mdiMain).Assembly.GetType("BravoVio.mdlBravoVio")
+        m.GetField("iUserId").SetValue(Nothing, 1)
+        m.GetField("sConnect").SetValue(Nothing, m_Sql.Connect)
+        For Each f As String In {"chUserName", "sUserName", "sLatinUserName"}
+            m.GetField(f).SetValue(Nothing, "admin")
+        Next
+        m.GetField("chVersion").SetValue(Nothing, "13930415")
+        m.GetField("sUserPasswordDll").SetValue(Nothing, "pw")
+        Dim iBugs As Integer = CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_Bug WHERE bHistory = 0"))
+        Dim frm As New BravoVio.mdiMain
+        BravoVio.clsMain.g_mdi = frm
+        Dialogs(Sub() frm.Show())
+        Dim created As New List(Of String)
+        AddHandler frm.MdiChildActivate, Sub() If frm.ActiveMdiChild IsNot Nothing Then created.Add(frm.ActiveMdiChild.GetType().FullName)
+        For Each sItem As String In {"toolPersonnelStrap", "toolStoreAcount", "toolStoreProduct", "toolStoreDoc", "toolCompanyPerson"}
+            Dim item As ToolStripItem = frm.GetType().GetProperty(sItem, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
+            Dim seen As List(Of String) = Dialogs(Sub()
+                                                      item.PerformClick()
+                                                      For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(10) : Next
+                                                  End Sub)
+            Assert.All(seen, Sub(c) Assert.Equal("Licence", c))
+        Next
+        Assert.Equal({"EvlaNix.frmPersonnelStrap", "RenraLix.frmAccountMng", "DaldeVo.frmProductMng", "NordaVex.FormStoreFacture", "CydeLin.frmCompanyPerson"}, created.Distinct())
+        Assert.Equal({"NordaVex.FormStoreFacture", "CydeLin.frmCompanyPerson"}, frm.MdiChildren.Select(Function(c) c.GetType().FullName))
+        Assert.Equal(iBugs, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_Bug WHERE bHistory = 0")))
+    End Sub
 End Class
