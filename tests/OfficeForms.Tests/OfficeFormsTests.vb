@@ -15,6 +15,9 @@ Public Class OfficeFormsTests
         For Each s As String In {"1, N'علی', N'رضایی', 0, 0", "2, N'سارا', N'کریمی', 0, 0", "5, N'شرکت', N'نمونه', 1, 0", "6, N'فروشگاه', N'آلفا', 1, 0"}
             m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_CompanyPerson WHERE iId = " & s.Split(","c)(0) & ") INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, bC, bDelete) VALUES (" & s & ")")
         Next
+        For Each s As String In {"1, 'admin', 1, 5", "2, NULL, 1, 7"}
+            m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Personnel WHERE iUserId = " & s.Split(","c)(0) & ") INSERT INTO tblIMS_Personnel (iUserId, chUserName, bActive, iKartNo) VALUES (" & s & ")")
+        Next
         m_Sql.Execute("UPDATE [User] SET Password = 'pw' WHERE Id = 1")
     End Sub
 
@@ -61,8 +64,6 @@ Public Class OfficeFormsTests
     <Fact>
     Public Sub PersonnelStrap_TheThreeSelectors_RefillTheAttendanceForAnotherMonthAndEmployee()
         m_Sql.Execute("INSERT INTO tblIMS_Calendar (iYear, chDate) VALUES (1403, '1403/01/01')")
-        m_Sql.Execute("INSERT INTO tblIMS_Personnel (iUserId, chUserName, bActive, iKartNo) VALUES (1, 'admin', 1, 5)")
-        m_Sql.Execute("INSERT INTO tblIMS_Personnel (iUserId, chUserName, bActive, iKartNo) VALUES (2, NULL, 1, 7)")
         For Each s As String In {"5, '1403/01/05', '08:00'", "5, '1403/01/05', '16:30'", "5, '1403/02/03', '09:15'", "5, '1403/02/03', '17:00'", "5, '1403/02/04', '08:00'", "7, '1403/02/03', '07:45'"}
             m_Sql.Execute("INSERT INTO tblIMS_ClockRecord (iKartNo, chDate, chTime) VALUES (" & s & ")")
         Next
@@ -241,5 +242,33 @@ Public Class OfficeFormsTests
         Assert.Equal({"EvlaNix.frmPersonnelStrap", "RenraLix.frmAccountMng", "DaldeVo.frmProductMng", "NordaVex.FormStoreFacture", "CydeLin.frmCompanyPerson"}, created.Distinct())
         Assert.Equal({"NordaVex.FormStoreFacture", "CydeLin.frmCompanyPerson"}, frm.MdiChildren.Select(Function(c) c.GetType().FullName))
         Assert.Equal(iBugs, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_Bug WHERE bHistory = 0")))
+    End Sub
+
+    <Fact>
+    Public Sub CompanyPerson_PermanentOwnership_IsTakenByTheOwnerUpToTheOptionsLimit()
+        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Options WHERE iId = 1) INSERT INTO tblIMS_Options (iId, iMaxFixQNo, sQAdminUserId) VALUES (1, 1, '')")
+        m_Sql.Execute("UPDATE tblIMS_Personnel SET iFixQNo = 0 WHERE iUserId = 1")
+        For Each i As Integer In {7, 8}
+            m_Sql.Execute("INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, bC, bDelete) VALUES (" & i & ", N'مشتری', N'" & i & "', 1, 0)")
+            m_Sql.Execute("INSERT INTO tblIMS_Quarantine (iQ, iCPId, iPId) VALUES (1, " & i & ", 1)")
+        Next
+        Dim frm As New CydeLin.frmCompanyPerson(m_Sql.Connect, 1, "pw")
+        Dialogs(Sub() frm.Show())
+        Dim chkQ As CheckBox = Field(frm, "chkQ")
+        Run(frm, "Show_Contact", 7)
+        Assert.True(chkQ.Enabled)
+        Assert.Equal(1, Dialogs(Sub() chkQ.Checked = True).Count)
+        Assert.Equal(2, CInt(m_Sql.Scalar("SELECT iQ FROM tblIMS_Quarantine WHERE iCPId = 7")))
+        Assert.Equal(1, CInt(m_Sql.Scalar("SELECT iFixQNo FROM tblIMS_Personnel WHERE iUserId = 1")))
+
+        Run(frm, "Show_Contact", 8)
+        Assert.False(chkQ.Checked)
+        Assert.Equal(1, Dialogs(Sub() chkQ.Checked = True).Count)
+        Assert.Equal(1, CInt(m_Sql.Scalar("SELECT iQ FROM tblIMS_Quarantine WHERE iCPId = 8")))
+
+        Run(frm, "Show_Contact", 7)
+        Assert.True(chkQ.Checked)
+        Assert.Equal(1, Dialogs(Sub() chkQ.Checked = False).Count)
+        Assert.Equal(0, CInt(m_Sql.Scalar("SELECT iFixQNo FROM tblIMS_Personnel WHERE iUserId = 1")))
     End Sub
 End Class
