@@ -162,7 +162,7 @@ Public Class OfficeFormsTests
     Public Sub ProductMng_Rebuild_GivesTheTotalsAfterABuyASellAndAPack_ThenAStockCountIsSavedAndShown()
         m_Sql.Execute("INSERT INTO tblIMS_GroupComponentProduct (iId, iType, chName) VALUES (10, 3, N'دستگاه')")
         For Each s As String In {"N'خرید', 5", "N'فروش', 2"}
-            m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, Title, IsDone, IsDeleted, IsPre) VALUES (31, '2024-03-01', " & s.Split(","c)(0) & ", 1, 0, 0)")
+            m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, Title, IsDone, IsDeleted, IsPre, PurchaserCPID) VALUES (31, '2024-03-01', " & s.Split(","c)(0) & ", 1, 0, 0, 1)")
             m_Sql.Execute("INSERT INTO tblSTORE_SellFacturesDetails (ParentFactureID, StuffID, StuffName, StuffCount, StuffRetCount, StuffSerialNO, IsDone, IsDeleted) " &
                           "SELECT MAX(FormID), 10, N'دستگاه'," & s.Split(","c)(1) & ", 0, 'A1', 0, 0 FROM tblSTORE_SellFacture")
         Next
@@ -187,6 +187,9 @@ Public Class OfficeFormsTests
         Assert.Equal(1, CType(Field(chk, "DGViewCheckStoreDetails"), DataGridView).Rows.Count)
         Assert.Equal(Color.White, row.DefaultCellStyle.BackColor)
 
+        Run(frm, "historyToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Dim hist As DataGridView = Application.OpenForms.OfType(Of DaldeVo.frmProductHistory).Single().Controls.Find("dgViewHistory", True)(0)
+        Assert.Equal({"فاکتور خرید:5", "فاکتور فروش:3", "فرم بسته بندی:3", "انبار گردانی:"}, hist.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells("ColTransactType").Value & ":" & r.Cells("ColTotalCount").Value))
         Run(frm, "ShowSNsToolStripMenuItem_Click", Nothing, EventArgs.Empty)
         Dim sns As DaldeVo.frmSerialNumbers = Application.OpenForms.OfType(Of DaldeVo.frmSerialNumbers).Single()
         CType(sns.Controls.Find("lstPacks", True)(0), ListBox).SelectedItem = "700"
