@@ -240,9 +240,9 @@ namespace GarveRen
                 {
                     MessageBox.Show("امکان حذف وجود ندارد");
                 }
+                // The form closes after Yes, also after a failed delete; No leaves it open.
+                this.Close();
             }
-            // The form closes after Yes or No, and also after a failed delete.
-            this.Close();
         }
 }
 

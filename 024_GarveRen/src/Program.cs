@@ -9,11 +9,11 @@ namespace GarveRen
         /// The main entry point for the application.
         /// </summary>
         [STAThread]
-        static void Main()
+        static void Main(string[] args)
         {
-        string sConnectionString="server = sqlserver; uid = sa; pwd =YOUR_DB_PASSWORD; Database = NorvivexCo";
-        int iUsreID=39955;
-        string sPassword= "YOUR_ENCRYPTED_PASSWORD";
+        string sConnectionString=args[0];
+        int iUsreID=int.Parse(args[1]);
+        string sPassword= args[2];
                                                                                                              
           Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);

@@ -28,11 +28,11 @@ namespace TorriNia.Reports
             searchAdapter.Fill(this.MyForeignDataSet.Tables["CompanyPerson"]);
             foreach (DataRow row1 in this.MyForeignDataSet.Tables["CompanyPerson"].Rows)
             {
-                // A row becomes one combo entry: column 2 alone, or "column2 ¡ column3" when
-                // column 3 is non-empty. For example, "A" and "B" give "A ¡ B".
+                // A row becomes one combo entry: column 2 alone, or "column2 ، column3" when
+                // column 3 is non-empty. For example, "A" and "B" give "A ، B", which GetCPID splits.
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ¡ ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
                 }
                 else
                 {
@@ -55,7 +55,7 @@ namespace TorriNia.Reports
             {
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ¡ ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
                 }
                 else
                 {
@@ -94,12 +94,12 @@ namespace TorriNia.Reports
                 {
                     // The bound is strict, so rows whose Date equals the From date exactly are
                     // excluded.
-                    this.tblSTOREFinancialTransactsBindingSource.Filter = this.tblSTOREFinancialTransactsBindingSource.Filter + " AND (Date > '" + this.faDatePickerFrom.SelectedDateTime.ToShortDateString() + "')";
+                    this.tblSTOREFinancialTransactsBindingSource.Filter = this.tblSTOREFinancialTransactsBindingSource.Filter + " AND (Date > #" + this.faDatePickerFrom.SelectedDateTime.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) + "#)";
                 }
                 if (!this.faDatePickerTo.IsNull)
                 {
                     // Also strict, so rows whose Date equals the To date exactly are excluded.
-                    this.tblSTOREFinancialTransactsBindingSource.Filter = this.tblSTOREFinancialTransactsBindingSource.Filter + " AND (Date < '" + this.faDatePickerTo.SelectedDateTime.ToShortDateString() + "')";
+                    this.tblSTOREFinancialTransactsBindingSource.Filter = this.tblSTOREFinancialTransactsBindingSource.Filter + " AND (Date < #" + this.faDatePickerTo.SelectedDateTime.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture) + "#)";
                 }
                 if (this.comboBoxExCP.Text != "")
                 {
@@ -134,7 +134,7 @@ namespace TorriNia.Reports
             {
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ¡ ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
                 }
                 else
                 {

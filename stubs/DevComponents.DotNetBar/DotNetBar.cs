@@ -1,0 +1,163 @@
+// Stand-in for DevComponents DotNetBar (not served): the Office-style form, button, label, grid, combo, text box,
+// group panel and message box that 024 and 039 use, each a plain WinForms control with the members they set.
+using System.Drawing;
+using System.Windows.Forms;
+
+namespace DevComponents.DotNetBar
+{
+    public enum eButtonColor { Flat, Magenta, MagentaWithBackground, Office2007WithBackground, OrangeWithBackground, BlueWithBackground }
+    public enum eButtonTextAlignment { Left, Center, Right }
+    public enum eImagePosition { Left, Right }
+    public enum eDotNetBarStyle { Office2007 }
+    public enum eColorSchemePart { PanelBackground, PanelBackground2, PanelBorder, PanelText }
+    public enum eStyleBorderType { Solid }
+    public enum eCornerType { Rounded }
+    public enum eStyleTextAlignment { Near, Center }
+
+    /// <summary>The look of a panel or a text box's border; the suite's forms only set it.</summary>
+    public class ElementStyle
+    {
+        public eColorSchemePart BackColor2SchemePart { get; set; }
+        public eColorSchemePart BackColorSchemePart { get; set; }
+        public eColorSchemePart BorderColorSchemePart { get; set; }
+        public eColorSchemePart TextColorSchemePart { get; set; }
+        public int BackColorGradientAngle { get; set; }
+        public int BorderBottomWidth { get; set; }
+        public int BorderLeftWidth { get; set; }
+        public int BorderRightWidth { get; set; }
+        public int BorderTopWidth { get; set; }
+        public int CornerDiameter { get; set; }
+        public eStyleBorderType BorderBottom { get; set; }
+        public eStyleBorderType BorderLeft { get; set; }
+        public eStyleBorderType BorderRight { get; set; }
+        public eStyleBorderType BorderTop { get; set; }
+        public eCornerType CornerType { get; set; }
+        public eStyleTextAlignment TextAlignment { get; set; }
+        public eStyleTextAlignment TextLineAlignment { get; set; }
+        public string Class { get; set; }
+    }
+
+    public class Office2007Form : Form
+    {
+        public Font CaptionFont { get; set; }
+        public bool EnableGlass { get; set; }
+    }
+
+    public class ButtonX : Button
+    {
+        ToolTip m_ToolTip;
+        string m_strTooltip;
+
+        public eButtonColor ColorTable { get; set; }
+        public Size ImageFixedSize { get; set; }
+
+        public eButtonTextAlignment TextAlignment
+        {
+            get { return TextAlign == ContentAlignment.MiddleLeft ? eButtonTextAlignment.Left : TextAlign == ContentAlignment.MiddleRight ? eButtonTextAlignment.Right : eButtonTextAlignment.Center; }
+            set { TextAlign = value == eButtonTextAlignment.Left ? ContentAlignment.MiddleLeft : value == eButtonTextAlignment.Right ? ContentAlignment.MiddleRight : ContentAlignment.MiddleCenter; }
+        }
+
+        public eImagePosition ImagePosition
+        {
+            get { return TextImageRelation == TextImageRelation.TextBeforeImage ? eImagePosition.Right : eImagePosition.Left; }
+            set { TextImageRelation = value == eImagePosition.Right ? TextImageRelation.TextBeforeImage : TextImageRelation.ImageBeforeText; }
+        }
+
+        public string Tooltip
+        {
+            get { return m_strTooltip; }
+            set
+            {
+                m_strTooltip = value;
+                if (m_ToolTip == null) m_ToolTip = new ToolTip();
+                m_ToolTip.SetToolTip(this, value);
+            }
+        }
+
+        protected override void Dispose(bool disposing)
+        {
+            if (disposing && m_ToolTip != null) m_ToolTip.Dispose();
+            base.Dispose(disposing);
+        }
+    }
+
+    public class LabelX : Label
+    {
+    }
+
+    public static class MessageBoxEx
+    {
+        public static DialogResult Show(string text)
+        {
+            return MessageBox.Show(text);
+        }
+
+        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon)
+        {
+            return MessageBox.Show(text, caption, buttons, icon);
+        }
+    }
+}
+
+namespace DevComponents.DotNetBar.Controls
+{
+    public class DataGridViewX : DataGridView
+    {
+    }
+
+    /// <summary>The forms set DrawMode to OwnerDrawFixed with no DrawItem handler: the item's text is drawn here.</summary>
+    public class ComboBoxEx : ComboBox
+    {
+        protected override void OnDrawItem(DrawItemEventArgs e)
+        {
+            e.DrawBackground();
+            if (e.Index >= 0)
+                TextRenderer.DrawText(e.Graphics, GetItemText(Items[e.Index]), e.Font, e.Bounds, e.ForeColor,
+                    TextFormatFlags.VerticalCenter | (RightToLeft == RightToLeft.Yes ? TextFormatFlags.Right | TextFormatFlags.RightToLeft : TextFormatFlags.Left));
+            e.DrawFocusRectangle();
+            base.OnDrawItem(e);
+        }
+    }
+
+    /// <summary>A text box whose background takes FocusHighlightColor while it has the focus.</summary>
+    public class TextBoxX : TextBox
+    {
+        Color m_BackColor;
+
+        public ElementStyle Border { get; } = new ElementStyle();
+        public Color FocusHighlightColor { get; set; }
+
+        protected override void OnEnter(System.EventArgs e)
+        {
+            m_BackColor = BackColor;
+            if (!FocusHighlightColor.IsEmpty) BackColor = FocusHighlightColor;
+            base.OnEnter(e);
+        }
+
+        protected override void OnLeave(System.EventArgs e)
+        {
+            if (!FocusHighlightColor.IsEmpty) BackColor = m_BackColor;
+            base.OnLeave(e);
+        }
+    }
+
+    /// <summary>A captioned panel: a GroupBox, whose Text is the caption.</summary>
+    public class GroupPanel : GroupBox
+    {
+        public Color CanvasColor { get; set; }
+        public eDotNetBarStyle ColorSchemeStyle { get; set; }
+        public ElementStyle Style { get; } = new ElementStyle();
+    }
+}
+
+// 039 imports these two namespaces and uses none of their types; a namespace is seen from another assembly only
+// through a type in it.
+namespace DevComponents.DotNetBar.SuperGrid
+{
+    internal static class SuperGridNamespace { }
+}
+
+namespace DevComponents.DotNetBar.Rendering
+{
+    internal static class RenderingNamespace { }
+}
