@@ -13,6 +13,17 @@ namespace SqlServer
         public readonly object m_Lock = new object();
         const string EXT = ".sqlite";
 
+        readonly List<clsSession> m_listSessions = new List<clsSession>();
+
+        public void Enter(clsSession session) { lock (m_listSessions) m_listSessions.Add(session); }
+        public void Leave(clsSession session) { lock (m_listSessions) m_listSessions.Remove(session); }
+
+        /// <summary>Another session with an open transaction on this catalog file, or null.</summary>
+        public clsSession TransactionOn(string strFile, clsSession self)
+        {
+            lock (m_listSessions) return m_listSessions.FirstOrDefault(x => x != self && x.InTransaction && x.CatalogFile == strFile);
+        }
+
         public clsCatalogManager(string strFolder)
         {
             m_strFolder = Path.GetFullPath(strFolder);

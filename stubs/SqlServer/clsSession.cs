@@ -20,9 +20,17 @@ namespace SqlServer
         byte m_bDoneToken;
         public const string SERVER = "SQLSTANDIN";
 
-        public clsSession(clsCatalogManager catalogs) { m_Catalogs = catalogs; }
+        public clsSession(clsCatalogManager catalogs) { m_Catalogs = catalogs; catalogs.Enter(this); }
+
+        /// <summary>The client has gone: its open transaction, if any, is rolled back with its connection.</summary>
+        public void Close()
+        {
+            m_Catalogs.Leave(this);
+            if (m_db != null) lock (m_db) m_db.Dispose();
+        }
 
         public string Database { get { return m_strDatabase; } }
+        public string CatalogFile { get { return m_db?.m_strFile; } }
         public bool InTransaction { get { return m_db != null && m_db.InTransaction; } }
 
         public string Attach(string strCatalog)
@@ -274,18 +282,24 @@ namespace SqlServer
                         m_db.Execute("INSERT INTO temp.sysdatabases VALUES (@n, @i, @f, @d, 150)", new Dictionary<string, object> {
                             { "@n", strName }, { "@i", iId++ }, { "@f", m_Catalogs.PathOf(strName) }, { "@d", File.GetCreationTime(m_Catalogs.PathOf(strName)) } });
                 }
-                return m_db.Execute(strSql, m_dicParams);
+                // SQL Server locks rows, SQLite the whole file: while another session's transaction is open on this
+                // catalog, a statement outside a transaction runs inside it (it sees its rows, its identities, and
+                // writes to other tables go on instead of waiting for its end).
+                clsSqlite db = m_db;
+                clsSession owner = InTransaction || strSql.StartsWith("BEGIN", StringComparison.OrdinalIgnoreCase) ? null : m_Catalogs.TransactionOn(m_db.m_strFile, this);
+                if (owner != null) db = owner.m_db;
+                lock (db) return db.Execute(strSql, m_dicParams);
             }
             catch (clsSqliteException ex) { throw clsSqlError.From(ex.Message); }
         }
 
-        /// <summary>Runs one statement; lstText tells which result columns that SQLite declares no type for give text.</summary>
-        void Run1(string strSql, ushort curCmd, List<bool> lstText = null)
+        /// <summary>Runs one statement; lstText gives the type of the result columns that SQLite declares no type for (text, IDENT_CURRENT's numeric).</summary>
+        void Run1(string strSql, ushort curCmd, List<string> lstText = null)
         {
             clsResult r = Execute(strSql);
             if (lstText != null && lstText.Count == r.m_listDeclTypes.Count)
                 for (int i = 0; i < lstText.Count; i++)
-                    if (lstText[i] && r.m_listDeclTypes[i] == null) r.m_listDeclTypes[i] = "nvarchar(max)";
+                    if (lstText[i] != null && r.m_listDeclTypes[i] == null) r.m_listDeclTypes[i] = lstText[i];
             if (r.m_listNames.Count > 0)
             {
                 m_w.Result(r);

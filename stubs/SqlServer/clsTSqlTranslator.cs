@@ -299,10 +299,11 @@ namespace SqlServer
         }
 
         /// <summary>
-        /// Each item of a SELECT's list: true when it gives text (a string, strings joined by '+', a CASE of strings),
-        /// which SQLite declares no type for and an empty result can't show by its values.
+        /// Each item of a SELECT's list: "nvarchar(max)" when it gives text (a string, strings joined by '+', a CASE of
+        /// strings), which SQLite declares no type for and an empty result can't show by its values; IDENT_CURRENT's
+        /// numeric(38, 0); null for the others.
         /// </summary>
-        public static List<bool> TextColumns(List<clsToken> t)
+        public static List<string> TextColumns(List<clsToken> t)
         {
             int i = 1;
             if (i < t.Count && t[i].Is("DISTINCT")) i++;
@@ -311,11 +312,12 @@ namespace SqlServer
             for (; iEnd < t.Count && !(d == 0 && t[iEnd].Is("FROM")); iEnd++)
                 d += t[iEnd].IsOp("(") ? 1 : t[iEnd].IsOp(")") ? -1 : 0;
             HashSet<int> plus = StringPlus(t, i, iEnd);
-            List<bool> list = new List<bool>();
+            List<string> list = new List<string>();
             for (int c = Comma(t, i, iEnd); i < iEnd; i = c + 1, c = Comma(t, i, iEnd))
             {
                 int e = c - i > 2 && t[c - 2].Is("AS") ? c - 2 : c;
-                list.Add((e - i == 1 && t[i].m_eKind == eTok.Str) || plus.Any(p => p > i && p < e) || (StringCase(t, i, e) && t[e - 1].Is("END")));
+                bool bText = (e - i == 1 && t[i].m_eKind == eTok.Str) || plus.Any(p => p > i && p < e) || (StringCase(t, i, e) && t[e - 1].Is("END"));
+                list.Add(bText ? "nvarchar(max)" : t[i].Is("IDENT_CURRENT") ? "numeric(38, 0)" : null);    // IDENT_CURRENT gives numeric(38,0)
             }
             return list;
         }

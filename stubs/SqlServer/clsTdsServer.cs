@@ -113,6 +113,7 @@ namespace SqlServer
                 }
             }
             catch (Exception) { }   // the client has gone, or sent what the stand-in does not take: the connection ends
+            finally { session.Close(); }
         }
 
         static void PreLogin(clsTdsWriter w)

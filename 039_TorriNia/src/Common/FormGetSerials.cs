@@ -377,7 +377,9 @@ namespace TorriNia.Common
             Stuffs = dataGridViewXStuffs.Rows;
             Application.DoEvents();
             result = "OK";
-            this.Hide();
+            // Ends ShowDialog by its DialogResult, which hides the form (Mono leaves the other windows disabled when a
+            // modal form is only hidden).
+            this.DialogResult = DialogResult.OK;
         }
 
         /// <summary>

@@ -1679,13 +1679,14 @@ CREATE TABLE [dbo].[tblHW64Log] (
 )
 GO
 
+-- tblIMS_CompanyPerson: 039 reads by position: column 1 iId, 2 chName, 3 chPFName.
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_CompanyPerson')
 CREATE TABLE [dbo].[tblIMS_CompanyPerson] (
-	[iId] int NOT NULL,
 	[TF_Id] uniqueidentifier NULL,
-	[bC] bit NULL,
+	[iId] int NOT NULL,
 	[chName] nvarchar(255) NULL,
 	[chPFName] nvarchar(255) NULL,
+	[bC] bit NULL,
 	[iCId] int NULL,
 	[iCType] int NULL,
 	[iPJobTitleCd] int NULL,

@@ -1,0 +1,199 @@
+// 024 GarveRen's I/O types and 039 TorriNia's windows, opened from its main window as Program.Main starts it, on the
+// SQL stand-in's NorvivexCo catalog.
+using System;
+using System.Configuration;
+using System.Data;
+using System.Globalization;
+using System.Linq;
+using System.Threading;
+using System.Windows.Forms;
+using Xunit;
+
+namespace TorriNia.Tests
+{
+    public class StoreTests : IClassFixture<clsSqlFixture>, IDisposable
+    {
+        readonly clsSqlFixture m_Sql;
+
+        public StoreTests(clsSqlFixture sql)
+        {
+            m_Sql = sql;
+            SettingsBase settings = (SettingsBase)typeof(FormMain).Assembly.GetType("TorriNia.Properties.Settings").GetProperty("Default").GetValue(null);
+            settings["Norvivex_StoreConnectionString"] = m_Sql.Connect;
+            settings["Norvivex_ForeignConnectionString"] = m_Sql.Connect;
+        }
+
+        public void Dispose()
+        {
+            foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
+                f.Dispose();
+            Application.DoEvents();
+        }
+
+        FormMain NewMain()
+        {
+            FormMain frm = new FormMain();
+            frm.Show();
+            Application.DoEvents();
+            return frm;
+        }
+
+        static T Opened<T>(FormMain main, string strMenu) where T : Form
+        {
+            T[] before = Application.OpenForms.OfType<T>().ToArray();
+            clsReflect.Field<ToolStripMenuItem>(main, strMenu).PerformClick();
+            for (int i = 0; i < 5; i++) Application.DoEvents();
+            return Application.OpenForms.OfType<T>().Except(before).Single();
+        }
+
+        /// <summary>Runs act on the first shown window of type T that the call opens (a modal dialog).</summary>
+        static void OnDialog<T>(Action<T> act, Action call) where T : Form
+        {
+            System.Windows.Forms.Timer t = new System.Windows.Forms.Timer { Interval = 100 };
+            t.Tick += (s, e) =>
+            {
+                T f = Application.OpenForms.OfType<T>().FirstOrDefault(x => x.Visible);
+                if (f != null) { t.Stop(); act(f); }
+            };
+            t.Start();
+            try { call(); } finally { t.Dispose(); }
+        }
+
+        [Fact]
+        public void GarveRen_AddsAType_AndDeletesItOnlyAfterYes()
+        {
+            m_Sql.Execute("INSERT INTO [User] (Id, NickName, Password) VALUES (24, 'store', 'pw')");
+            GarveRen.FormStoreIOTypes frm = new GarveRen.FormStoreIOTypes(m_Sql.Connect, 24, "pw");
+            Assert.False(frm.IsDisposed);
+            IntPtr h1 = frm.Handle;
+            DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXIOType");
+            grid.Rows.Add(null, "رسید", true, false, null);
+            using (clsAnswerer ans = new clsAnswerer())
+                clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
+            Assert.Equal("True False", m_Sql.Scalar("SELECT [IO] FROM tblSTORE_DynamicStoreIO WHERE FType = N'رسيد'") + " " + m_Sql.Scalar("SELECT IsRelated FROM tblSTORE_DynamicStoreIO"));
+            int iId = Convert.ToInt32(m_Sql.Scalar("SELECT ID FROM tblSTORE_DynamicStoreIO WHERE FType = N'رسيد'"));
+
+            // The list as Load shows it behind the licence check.
+            GarveRen.FormStoreIOTypes frm2 = new GarveRen.FormStoreIOTypes(m_Sql.Connect, 24, "pw");
+            IntPtr h = frm2.Handle;
+            int iClosed = 0;
+            frm2.FormClosed += (s, e) => iClosed++;
+            grid = clsReflect.Field<DataGridView>(frm2, "dataGridViewXIOType");
+            grid.Rows.Add(iId, "رسيد", true, false, null);
+            grid.Rows[0].Selected = true;
+            using (new clsAnswerer(DialogResult.No))
+                clsReflect.Call(frm2, "buttonXDelete_Click", null, EventArgs.Empty);
+            Assert.Equal(0, iClosed);
+            Assert.Equal(1, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicStoreIO")));
+            using (new clsAnswerer(DialogResult.Yes))
+                clsReflect.Call(frm2, "buttonXDelete_Click", null, EventArgs.Empty);
+            Assert.Equal(1, iClosed);
+            Assert.Equal(0, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicStoreIO")));
+
+            using (clsAnswerer ans = new clsAnswerer())
+            {
+                Assert.True(new GarveRen.FormStoreIOTypes(m_Sql.Connect, 24, "wrong").IsDisposed);
+                Assert.Contains("Incorrect", ans.m_listTexts.Single());
+            }
+        }
+
+        [Fact]
+        public void BankEditor_SavesANewBank_AndDeletesIt()
+        {
+            FormMain main = NewMain();
+            BasicInfo.FormDynamicBank frm = Opened<BasicInfo.FormDynamicBank>(main, "menuBank");
+            // Mono's grid commits its blank new-row line as a row once the current cell leaves it: the row is added to the
+            // table as a user's typing would add it, with that line off.
+            DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXBank");
+            grid.AllowUserToAddRows = false;
+            DataTable dt = clsReflect.Field<DataSet>(frm, "norvivex_StoreDataSet").Tables["tblSTORE_DynamicBank"];
+            dt.Rows.Add(null, "ملت");
+            using (clsAnswerer ans = new clsAnswerer())
+            {
+                clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
+                Assert.Contains("Save Finished", ans.m_listTexts.Single());
+            }
+            Assert.Equal("ملت", m_Sql.Scalar("SELECT BankName FROM tblSTORE_DynamicBank"));
+
+            grid.CurrentCell = grid.Rows[0].Cells[1];
+            using (new clsAnswerer(DialogResult.Yes))
+                clsReflect.Call(frm, "buttonXDelete_Click", null, EventArgs.Empty);
+            Assert.Equal(0, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicBank")));
+        }
+
+        [Fact]
+        public void Packing_SavesTwoPickedItemsInOneForm_FindsItByNumber_AndDeletesItWithItsItems()
+        {
+            m_Sql.Execute("INSERT INTO tblSTORE_DynamicStores (StoreName) VALUES (N'مرکزی')");
+            m_Sql.Execute("INSERT INTO tblIMS_GroupComponentProduct (iId, chName, iType, iMaxDiscount) VALUES (31, N'مودم', 3, 0)");
+            m_Sql.Execute("INSERT INTO tblIMS_GroupComponentProduct (iId, chName, iType, iMaxDiscount) VALUES (32, N'کابل', 1, 0)");
+            FormMain main = NewMain();
+            main.userName = "anbar";
+            Pack.FormPacking frm = Opened<Pack.FormPacking>(main, "menuPacking");
+            Assert.Equal("1", clsReflect.Field<TextBox>(frm, "textBoxXFactureNO").Text);
+
+            OnDialog<Common.FormGetSerials>(gs =>
+            {
+                foreach (string[] item in new[] { new[] { "مودم", "31", "SN-1" }, new[] { "کابل", "32", "SN-2" } })
+                {
+                    DataGridViewRow r = gs.dataGridViewXStuffs.Rows[gs.dataGridViewXStuffs.Rows.Add(1)];
+                    r.Cells["ColumnXStuffName"].Value = item[0];
+                    r.Cells["ColumnXStuffID"].Value = item[1];
+                    r.Cells["ColumnXSerialNO"].Value = item[2];
+                    r.Cells["ColumnXHasSerial"].Value = true;
+                    r.Cells["ColumnXCount"].Value = "1";
+                    r.Cells["ColumnXStoreName"].Value = "مرکزی";
+                }
+                clsReflect.Call(gs, "buttonXOK_Click", null, EventArgs.Empty);
+            }, () => clsReflect.Call(frm, "buttonXGridEdit_Click", null, EventArgs.Empty));
+            Assert.Equal(2, clsReflect.Field<DataGridView>(frm, "dataGridViewXStuffs").Rows.Count);
+
+            clsReflect.Field<TextBox>(frm, "textBoxXBoxSerialNO").Text = "BOX-1";
+            using (clsAnswerer ans = new clsAnswerer())
+            {
+                clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
+                Assert.Contains("Success", string.Join("|", ans.m_listTexts));
+            }
+            object oFormId = m_Sql.Scalar("SELECT FormID FROM tblSTORE_PackForm WHERE FactureNO = 1 AND PackSerialNO = 'BOX-1' AND CreatorName = 'anbar'");
+            Assert.Equal("مودم,کابل", string.Join(",", Enumerable.Range(0, 2).Select(i => m_Sql.Scalar("SELECT StuffName FROM tblSTORE_PackFormDetails WHERE ParentFormID = " + oFormId + " AND StuffID = " + (31 + i)))));
+            Assert.Equal(1m, Convert.ToDecimal(m_Sql.Scalar("SELECT LastNO FROM tblSTORE_iniFactures WHERE FactureName = 'Pack'")));
+
+            Pack.FormPacking frm2 = Opened<Pack.FormPacking>(main, "menuPacking");
+            Assert.Equal("2", clsReflect.Field<TextBox>(frm2, "textBoxXFactureNO").Text);
+            clsReflect.Field<TextBox>(frm2, "textBoxXFactureNO").Text = "1";
+            frm2.buttonXFactureNOSearch_Click(null, EventArgs.Empty);
+            DataGridView grid = clsReflect.Field<DataGridView>(frm2, "dataGridViewXStuffs");
+            Assert.Equal(new[] { "SN-1", "SN-2" }, grid.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["ColumnXSerialNO"].Value.ToString()).OrderBy(s => s));
+            Assert.Equal("BOX-1", clsReflect.Field<TextBox>(frm2, "textBoxXBoxSerialNO").Text);
+
+            using (new clsAnswerer(DialogResult.Yes))
+                clsReflect.Call(frm2, "buttonXDelete_Click", null, EventArgs.Empty);
+            Assert.Equal(0, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_PackForm")));
+            Assert.Equal(0, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_PackFormDetails")));
+        }
+
+        [Fact]
+        public void FinanceHistory_FiltersByAPersonWithASecondName_AndByDate()
+        {
+            m_Sql.Execute("INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName) VALUES (7, N'رضا', N'احمدی')");
+            m_Sql.Execute("INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName) VALUES (8, N'رضا', N'')");
+            m_Sql.Execute("INSERT INTO tblSTORE_FinancialTransacts (FactureNO, Type, Date, CPID, Debtor) VALUES (11, N'فروش', '2024-03-10', 7, 500)");
+            m_Sql.Execute("INSERT INTO tblSTORE_FinancialTransacts (FactureNO, Type, Date, CPID, Debtor) VALUES (12, N'فروش', '2024-06-01', 7, 600)");
+            m_Sql.Execute("INSERT INTO tblSTORE_FinancialTransacts (FactureNO, Type, Date, CPID, Debtor) VALUES (13, N'فروش', '2024-03-12', 8, 700)");
+            FormMain main = NewMain();
+            Reports.FormFinanceHistoryReport frm = Opened<Reports.FormFinanceHistoryReport>(main, "menuFinanceHistory");
+            ComboBox cp = clsReflect.Field<ComboBox>(frm, "comboBoxExCP");
+            Assert.Contains("رضا ، احمدی", cp.Items.Cast<string>());
+
+            cp.Text = "رضا ، احمدی";
+            clsReflect.Field<FarsiLibrary.Win.Controls.FADatePicker>(frm, "faDatePickerFrom").SelectedDateTime = new DateTime(2024, 3, 1);
+            clsReflect.Field<FarsiLibrary.Win.Controls.FADatePicker>(frm, "faDatePickerTo").SelectedDateTime = new DateTime(2024, 4, 1);
+            CultureInfo culture = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("fa-IR");
+            try { clsReflect.Call(frm, "buttonXSearch_Click", null, EventArgs.Empty); }
+            finally { Thread.CurrentThread.CurrentCulture = culture; }
+            BindingSource bs = clsReflect.Field<BindingSource>(frm, "tblSTOREFinancialTransactsBindingSource");
+            Assert.Equal(new[] { 11m }, bs.Cast<DataRowView>().Select(r => (decimal)r["FactureNO"]));
+        }
+    }
+}
