@@ -51,7 +51,7 @@ namespace TFUITable
             m_listColumn = m_TF.GetAllColumn(strTableTFId, true);
             ReadData();
         }
-        void ReadData()
+        internal void ReadData()
         {
             string strsql = CreateQuery();
             SqlDataAdapter apt = new SqlDataAdapter(strsql, m_strConnectionString);

@@ -238,7 +238,9 @@ namespace TFUITable
         /// </summary>
         ~clsExportToExcel()
         {
-            m_frmWait.Close();
+            // The finaliser runs on its own thread: the window is closed on its own.
+            if (m_frmWait.IsHandleCreated)
+                m_frmWait.BeginInvoke(new MethodInvoker(m_frmWait.Close));
         }
 
         /// <param name="listColumn">list of columns to export to excel</param>
@@ -270,85 +272,59 @@ namespace TFUITable
         /// <param name="iCount">how many rows we will export from data table</param>
         private bool thJob_ExportDataTable(List<clsColumn> listColumn, DataTable dt, string strExcelPath, int iStartIndex, int iCount)
         {
-            Microsoft.Office.Interop.Excel.Application excelApp = new Microsoft.Office.Interop.Excel.Application();
-            Microsoft.Office.Interop.Excel.Workbook excelWorkBook = null;
-            Microsoft.Office.Interop.Excel.Worksheet excelWorkSheet = null;
-
-            //there is no excel installed error
-            if (excelApp == null)
-            {
-                SetLogEvent("Excel app is not instlled", false);
-                return false;
-            }
-
             try
             {
-                excelApp.Visible = false;
-                excelWorkBook = excelApp.Workbooks.Add();
-                // Excel collections and cells are 1-based, so this is the first sheet of the new
-                // workbook.
-                excelWorkSheet = excelWorkBook.Sheets[1];
-
-                Microsoft.Office.Interop.Excel.Range excelCells = excelWorkSheet.UsedRange;
-                SetLogEvent("Rows count : " + iCount.ToString(), true);
-
-                int iColumnIndex = 1;
-
-                //add columns to excel work sheet
-                //i used for loop to access columns from datatable
-                //j used for loop to access all rows inside each column from data table
-                for (int i = 0; i < listColumn.Count; i++)
+                // The workbook is written with ClosedXML (Excel itself can't be had here) as the .xlsx at strExcelPath.
+                using (ClosedXML.Excel.XLWorkbook excelWorkBook = new ClosedXML.Excel.XLWorkbook())
                 {
-                    if (listColumn[i].m_bShowInTableByUser)
-                    {
-                        // Row 1 holds the header for the shown columns, and data starts at row 2.
-                        // Columns are numbered only over shown columns, so there are no gaps.
-                        excelCells.Cells[1, iColumnIndex] = listColumn[i].m_strName;
-                        excelWorkSheet.Range[excelWorkSheet.Cells[1, iColumnIndex], excelWorkSheet.Cells[1, iColumnIndex]].Interior.Color = System.Drawing.Color.Green;
-                        excelWorkSheet.Range[excelWorkSheet.Cells[1, iColumnIndex], excelWorkSheet.Cells[1, iColumnIndex]].Font.Color = System.Drawing.Color.White;
-                        iColumnIndex++;
-                    }
-                }
+                    ClosedXML.Excel.IXLWorksheet excelWorkSheet = excelWorkBook.Worksheets.Add("Sheet1");
+                    SetLogEvent("Rows count : " + iCount.ToString(), true);
 
-                //add rows to work sheet
-                int iRowIndex = 2;
-                // Rows iStartIndex through iStartIndex + iCount - 1 of dt are exported. If that
-                // range goes past dt.Rows.Count, an exception is thrown, logged by the catch
-                // below, and false is returned without saving.
-                for (int j = iStartIndex; j < iStartIndex + iCount; j++)
-                {
-                    iColumnIndex = 1;
+                    int iColumnIndex = 1;
+
+                    //add columns to excel work sheet
+                    //i used for loop to access columns from datatable
+                    //j used for loop to access all rows inside each column from data table
                     for (int i = 0; i < listColumn.Count; i++)
                     {
                         if (listColumn[i].m_bShowInTableByUser)
                         {
-                            // DBNull becomes an empty cell. Values are looked up by column name,
-                            // so each shown column's m_strName must exist in dt.
-                            string strCellValue = dt.Rows[j][listColumn[i].m_strName] == DBNull.Value ? "" : dt.Rows[j][listColumn[i].m_strName].ToString();
-                            excelCells.Cells[iRowIndex, iColumnIndex] = strCellValue;
+                            // Row 1 holds the header for the shown columns, and data starts at row 2.
+                            // Columns are numbered only over shown columns, so there are no gaps.
+                            excelWorkSheet.Cell(1, iColumnIndex).SetValue(listColumn[i].m_strName);
+                            excelWorkSheet.Cell(1, iColumnIndex).Style.Fill.BackgroundColor = ClosedXML.Excel.XLColor.Green;
+                            excelWorkSheet.Cell(1, iColumnIndex).Style.Font.FontColor = ClosedXML.Excel.XLColor.White;
                             iColumnIndex++;
                         }
                     }
-                    iRowIndex++;
-                    // The reported row number is one-based.
-                    SetLogEvent("Export Row " + (j + 1).ToString(), true);
+
+                    //add rows to work sheet
+                    int iRowIndex = 2;
+                    // Rows iStartIndex through iStartIndex + iCount - 1 of dt are exported. If that
+                    // range goes past dt.Rows.Count, an exception is thrown, logged by the catch
+                    // below, and false is returned without saving.
+                    for (int j = iStartIndex; j < iStartIndex + iCount; j++)
+                    {
+                        iColumnIndex = 1;
+                        for (int i = 0; i < listColumn.Count; i++)
+                        {
+                            if (listColumn[i].m_bShowInTableByUser)
+                            {
+                                // DBNull becomes an empty cell. Values are looked up by column name,
+                                // so each shown column's m_strName must exist in dt.
+                                string strCellValue = dt.Rows[j][listColumn[i].m_strName] == DBNull.Value ? "" : dt.Rows[j][listColumn[i].m_strName].ToString();
+                                excelWorkSheet.Cell(iRowIndex, iColumnIndex).SetValue(strCellValue);
+                                iColumnIndex++;
+                            }
+                        }
+                        iRowIndex++;
+                        // The reported row number is one-based.
+                        SetLogEvent("Export Row " + (j + 1).ToString(), true);
+                    }
+
+                    excelWorkBook.SaveAs(strExcelPath);
+                    SetLogEvent("Save excel file in " + strExcelPath, true);
                 }
-
-                // This saves as an .xlsx workbook at strExcelPath.
-                excelWorkBook.SaveAs(strExcelPath, Microsoft.Office.Interop.Excel.XlFileFormat.xlOpenXMLWorkbook, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing); 
-                SetLogEvent("Save excel file in " + strExcelPath, true);
-
-                //release resources
-                bool bSuccess = true;
-                // The worksheet is released before the workbook is closed, and Excel quits before
-                // the workbook and application objects are released. The result of bSuccess is not
-                // used in the return value.
-                bSuccess &= ReleaseObject(excelWorkSheet);
-                excelWorkBook.Close(true, Type.Missing, Type.Missing);
-                excelApp.Application.Quit();
-                bSuccess &= ReleaseObject(excelWorkBook);
-                bSuccess &= ReleaseObject(excelApp);
-
             }
             catch (Exception ex)
             {

@@ -2696,3 +2696,121 @@ CREATE TABLE [dbo].[tblIMS_ClockRecord] (
 	CONSTRAINT [PK_tblIMS_ClockRecord] PRIMARY KEY ([iId])
 )
 GO
+
+-- Issue 16 (042 TFUITable): the VIP support table that 006 and 020 open (e07eb834...), the update report that 006 opens
+-- (d9db8566...), and their metadata: each table and column a framework row (its name), the table's columns, UI names,
+-- key, hidden, order and type properties, and the foreign key to the contacts (tblIMS_CompanyPerson, described too).
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'TF_VIPSupport')
+CREATE TABLE [dbo].[TF_VIPSupport] (
+	[TF_Id] uniqueidentifier NOT NULL DEFAULT (newid()),
+	[CompanyPersonPointer] uniqueidentifier NULL,
+	[StartDate] datetime NULL,
+	[EndDate] datetime NULL,
+	[Description] nvarchar(max) NULL,
+	CONSTRAINT [PK_TF_VIPSupport] PRIMARY KEY ([TF_Id])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'TF_UpdateReport')
+CREATE TABLE [dbo].[TF_UpdateReport] (
+	[TF_Id] uniqueidentifier NOT NULL DEFAULT (newid()),
+	[CompanyPersonPointer] uniqueidentifier NULL,
+	[UpdateDate] datetime NULL,
+	[Version] nvarchar(50) NULL,
+	[Description] nvarchar(max) NULL,
+	CONSTRAINT [PK_TF_UpdateReport] PRIMARY KEY ([TF_Id])
+)
+GO
+
+IF NOT EXISTS (SELECT * FROM [dbo].[TF_Table] WHERE [TF_Id] = 'e07eb834-0ef4-4d97-bf84-12c71090fb32')
+BEGIN
+INSERT INTO [dbo].[TF_Table] ([TF_Id], [tf_tablename]) VALUES ('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', N'tblIMS_CompanyPerson'), ('e07eb834-0ef4-4d97-bf84-12c71090fb32', N'TF_VIPSupport'), ('d9db8566-7a85-4da5-9c8c-a7ab3c3332ef', N'TF_UpdateReport')
+INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('0448a1c8-cc7c-574e-a39c-b6fad19e1f66', N'uniqueidentifier', 0),
+	('5887547f-3199-51e0-8ae6-1af05072d84d', N'int', 0),
+	('c277fd07-5b99-5857-aabd-a916a4c7a077', N'nvarchar', 0),
+	('2e1baa83-9faa-567c-9a92-0b39b62cce28', N'datetime', 0),
+	('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', N'tblIMS_CompanyPerson', 0),
+	('e07eb834-0ef4-4d97-bf84-12c71090fb32', N'TF_VIPSupport', 0),
+	('d9db8566-7a85-4da5-9c8c-a7ab3c3332ef', N'TF_UpdateReport', 0),
+	('37a429bf-d621-52d5-9416-f345007a9800', N'TF_Id', 0),
+	('f0691cef-ce67-5cbe-b235-0c1aa1845cf9', N'iId', 0),
+	('32d419d4-9744-54a0-a8d8-e48812dd8186', N'chName', 0),
+	('48bbedc0-2044-5200-907a-79c449f07d02', N'chPFName', 0),
+	('1dcd66b3-562d-5fda-9cce-bc58aec1cea1', N'chTel1', 0),
+	('465111cd-329e-5f18-b580-13ff4d34583a', N'chMobile', 0),
+	('3b16cece-c6c9-5387-ac00-fb9bbe1d874b', N'TF_Id', 0),
+	('6154dc4f-f629-533d-b6a8-a4d20ecc9378', N'CompanyPersonPointer', 0),
+	('b09e46cc-3e12-5f2e-9808-99615d6b16c1', N'StartDate', 0),
+	('cd3dec4f-77eb-55ad-b4be-106d67bf8a2c', N'EndDate', 0),
+	('c3d8590b-c990-5605-b500-ac84b87885c8', N'Description', 0),
+	('1e551700-46b8-5eb7-a8fb-e6b261e07278', N'TF_Id', 0),
+	('0aea2a3f-264f-5e69-8229-e13269f691ea', N'CompanyPersonPointer', 0),
+	('3a4fcdee-f4cd-5fa3-812f-1f3eee539391', N'UpdateDate', 0),
+	('814b2f43-64ec-5b8d-9592-9592549dd00c', N'Version', 0),
+	('bc02768c-b916-5848-bd1b-fc4e4116ff50', N'Description', 0)
+INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'اشخاص و شرکت ها'),
+	('e07eb834-0ef4-4d97-bf84-12c71090fb32', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'پشتیبانی ویژه'),
+	('d9db8566-7a85-4da5-9c8c-a7ab3c3332ef', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'گزارش به روز رسانی'),
+	('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '37a429bf-d621-52d5-9416-f345007a9800', N''),
+	('37a429bf-d621-52d5-9416-f345007a9800', NULL, '0448a1c8-cc7c-574e-a39c-b6fad19e1f66', N''),
+	('37a429bf-d621-52d5-9416-f345007a9800', NULL, 'f0d888a4-968b-4027-bf47-8c28a93b1abd', N''),
+	('37a429bf-d621-52d5-9416-f345007a9800', NULL, 'a55203a2-fec7-42da-97fd-2f430b86be9e', N''),
+	('37a429bf-d621-52d5-9416-f345007a9800', NULL, 'b3c6cc3b-fb57-4999-a06d-d1bb3454857e', N''),
+	('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', '5c49e033-53ae-4a9b-8751-a6709846e2f4', 'f0691cef-ce67-5cbe-b235-0c1aa1845cf9', N''),
+	('f0691cef-ce67-5cbe-b235-0c1aa1845cf9', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'کد'),
+	('f0691cef-ce67-5cbe-b235-0c1aa1845cf9', NULL, '5887547f-3199-51e0-8ae6-1af05072d84d', N''),
+	('f0691cef-ce67-5cbe-b235-0c1aa1845cf9', NULL, 'a66b935f-e96f-4f99-bea3-8f8d11e7c28e', N''),
+	('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '32d419d4-9744-54a0-a8d8-e48812dd8186', N''),
+	('32d419d4-9744-54a0-a8d8-e48812dd8186', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'نام'),
+	('32d419d4-9744-54a0-a8d8-e48812dd8186', NULL, 'c277fd07-5b99-5857-aabd-a916a4c7a077', N''),
+	('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '48bbedc0-2044-5200-907a-79c449f07d02', N''),
+	('48bbedc0-2044-5200-907a-79c449f07d02', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'نام خانوادگی'),
+	('48bbedc0-2044-5200-907a-79c449f07d02', NULL, 'c277fd07-5b99-5857-aabd-a916a4c7a077', N''),
+	('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '1dcd66b3-562d-5fda-9cce-bc58aec1cea1', N''),
+	('1dcd66b3-562d-5fda-9cce-bc58aec1cea1', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'تلفن'),
+	('1dcd66b3-562d-5fda-9cce-bc58aec1cea1', NULL, 'c277fd07-5b99-5857-aabd-a916a4c7a077', N''),
+	('b0448f7c-9060-5e1e-a42e-3b70df3b3b49', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '465111cd-329e-5f18-b580-13ff4d34583a', N''),
+	('465111cd-329e-5f18-b580-13ff4d34583a', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'موبایل'),
+	('465111cd-329e-5f18-b580-13ff4d34583a', NULL, 'c277fd07-5b99-5857-aabd-a916a4c7a077', N''),
+	('e07eb834-0ef4-4d97-bf84-12c71090fb32', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '3b16cece-c6c9-5387-ac00-fb9bbe1d874b', N''),
+	('3b16cece-c6c9-5387-ac00-fb9bbe1d874b', NULL, '0448a1c8-cc7c-574e-a39c-b6fad19e1f66', N''),
+	('3b16cece-c6c9-5387-ac00-fb9bbe1d874b', NULL, 'f0d888a4-968b-4027-bf47-8c28a93b1abd', N''),
+	('3b16cece-c6c9-5387-ac00-fb9bbe1d874b', NULL, 'a55203a2-fec7-42da-97fd-2f430b86be9e', N''),
+	('3b16cece-c6c9-5387-ac00-fb9bbe1d874b', NULL, 'b3c6cc3b-fb57-4999-a06d-d1bb3454857e', N''),
+	('e07eb834-0ef4-4d97-bf84-12c71090fb32', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '6154dc4f-f629-533d-b6a8-a4d20ecc9378', N''),
+	('6154dc4f-f629-533d-b6a8-a4d20ecc9378', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'مشتری'),
+	('6154dc4f-f629-533d-b6a8-a4d20ecc9378', NULL, '0448a1c8-cc7c-574e-a39c-b6fad19e1f66', N''),
+	('6154dc4f-f629-533d-b6a8-a4d20ecc9378', 'f140aa61-f803-404f-a88f-efd6fed8e67f', '37a429bf-d621-52d5-9416-f345007a9800', N''),
+	('6154dc4f-f629-533d-b6a8-a4d20ecc9378', '50fb95ae-eacb-48ff-a853-d21134229f2c', '32d419d4-9744-54a0-a8d8-e48812dd8186', N''),
+	('e07eb834-0ef4-4d97-bf84-12c71090fb32', '5c49e033-53ae-4a9b-8751-a6709846e2f4', 'b09e46cc-3e12-5f2e-9808-99615d6b16c1', N''),
+	('b09e46cc-3e12-5f2e-9808-99615d6b16c1', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'شروع'),
+	('b09e46cc-3e12-5f2e-9808-99615d6b16c1', NULL, '2e1baa83-9faa-567c-9a92-0b39b62cce28', N''),
+	('b09e46cc-3e12-5f2e-9808-99615d6b16c1', NULL, 'a66b935f-e96f-4f99-bea3-8f8d11e7c28e', N''),
+	('e07eb834-0ef4-4d97-bf84-12c71090fb32', '5c49e033-53ae-4a9b-8751-a6709846e2f4', 'cd3dec4f-77eb-55ad-b4be-106d67bf8a2c', N''),
+	('cd3dec4f-77eb-55ad-b4be-106d67bf8a2c', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'پایان'),
+	('cd3dec4f-77eb-55ad-b4be-106d67bf8a2c', NULL, '2e1baa83-9faa-567c-9a92-0b39b62cce28', N''),
+	('e07eb834-0ef4-4d97-bf84-12c71090fb32', '5c49e033-53ae-4a9b-8751-a6709846e2f4', 'c3d8590b-c990-5605-b500-ac84b87885c8', N''),
+	('c3d8590b-c990-5605-b500-ac84b87885c8', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'توضیحات'),
+	('c3d8590b-c990-5605-b500-ac84b87885c8', NULL, 'c277fd07-5b99-5857-aabd-a916a4c7a077', N''),
+	('d9db8566-7a85-4da5-9c8c-a7ab3c3332ef', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '1e551700-46b8-5eb7-a8fb-e6b261e07278', N''),
+	('1e551700-46b8-5eb7-a8fb-e6b261e07278', NULL, '0448a1c8-cc7c-574e-a39c-b6fad19e1f66', N''),
+	('1e551700-46b8-5eb7-a8fb-e6b261e07278', NULL, 'f0d888a4-968b-4027-bf47-8c28a93b1abd', N''),
+	('1e551700-46b8-5eb7-a8fb-e6b261e07278', NULL, 'a55203a2-fec7-42da-97fd-2f430b86be9e', N''),
+	('1e551700-46b8-5eb7-a8fb-e6b261e07278', NULL, 'b3c6cc3b-fb57-4999-a06d-d1bb3454857e', N''),
+	('d9db8566-7a85-4da5-9c8c-a7ab3c3332ef', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '0aea2a3f-264f-5e69-8229-e13269f691ea', N''),
+	('0aea2a3f-264f-5e69-8229-e13269f691ea', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'مشتری'),
+	('0aea2a3f-264f-5e69-8229-e13269f691ea', NULL, '0448a1c8-cc7c-574e-a39c-b6fad19e1f66', N''),
+	('0aea2a3f-264f-5e69-8229-e13269f691ea', 'f140aa61-f803-404f-a88f-efd6fed8e67f', '37a429bf-d621-52d5-9416-f345007a9800', N''),
+	('0aea2a3f-264f-5e69-8229-e13269f691ea', '50fb95ae-eacb-48ff-a853-d21134229f2c', '32d419d4-9744-54a0-a8d8-e48812dd8186', N''),
+	('d9db8566-7a85-4da5-9c8c-a7ab3c3332ef', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '3a4fcdee-f4cd-5fa3-812f-1f3eee539391', N''),
+	('3a4fcdee-f4cd-5fa3-812f-1f3eee539391', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'تاریخ'),
+	('3a4fcdee-f4cd-5fa3-812f-1f3eee539391', NULL, '2e1baa83-9faa-567c-9a92-0b39b62cce28', N''),
+	('3a4fcdee-f4cd-5fa3-812f-1f3eee539391', NULL, 'a66b935f-e96f-4f99-bea3-8f8d11e7c28e', N''),
+	('d9db8566-7a85-4da5-9c8c-a7ab3c3332ef', '5c49e033-53ae-4a9b-8751-a6709846e2f4', '814b2f43-64ec-5b8d-9592-9592549dd00c', N''),
+	('814b2f43-64ec-5b8d-9592-9592549dd00c', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'نسخه'),
+	('814b2f43-64ec-5b8d-9592-9592549dd00c', NULL, 'c277fd07-5b99-5857-aabd-a916a4c7a077', N''),
+	('d9db8566-7a85-4da5-9c8c-a7ab3c3332ef', '5c49e033-53ae-4a9b-8751-a6709846e2f4', 'bc02768c-b916-5848-bd1b-fc4e4116ff50', N''),
+	('bc02768c-b916-5848-bd1b-fc4e4116ff50', '2821fc02-abea-4eac-ae5f-5469d30fb604', NULL, N'توضیحات'),
+	('bc02768c-b916-5848-bd1b-fc4e4116ff50', NULL, 'c277fd07-5b99-5857-aabd-a916a4c7a077', N'')
+END
+GO
