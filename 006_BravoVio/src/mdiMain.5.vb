@@ -370,8 +370,8 @@ Partial Public Class mdiMain
         Dim NorvivexClock As New NorvivexPalizClock.clsMain
         NorvivexClock.MainFunc(sConnect, Me)
     End Sub
-    Private Sub btnTorriNia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim chPath = System.Environment.CurrentDirectory + "\TorriNia\"
+    Private Sub btnTorriNia_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnTorriNia.Click
+        Dim chPath = IO.Path.Combine(System.Environment.CurrentDirectory, "TorriNia") + IO.Path.DirectorySeparatorChar
         Dim objConfig = New TorriNiaConfig.CXmlStruct.XmlConfigurationStruct
         If TorriNiaConfig.CXmlStruct.Read(chPath, objConfig) Then
             ' Both connection strings are overwritten only when the config holds exactly two
