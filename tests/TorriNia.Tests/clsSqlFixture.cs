@@ -33,11 +33,9 @@ namespace TorriNia.Tests
             m_Process = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(strRoot, "bin", "SqlServer.exe") + "\" -port " + iPort + " -data \"" + m_strData +
                 "\" -script \"" + strScript + "\" -catalog NorvivexCo") { UseShellExecute = false, RedirectStandardOutput = true });
             Connect = "Data Source=127.0.0.1," + iPort + ";Initial Catalog=NorvivexCo;User Id=sa;Password=sa;";
-            for (int i = 0; i < 300; i++)
-            {
-                try { Scalar("SELECT COUNT(*) FROM tblIMS_CompanyPerson"); break; }
-                catch (Exception) { Thread.Sleep(100); }
-            }
+            // The stand-in says when it has run the script.
+            for (string strLine = ""; strLine != null && !strLine.StartsWith("Ran "); )
+                strLine = m_Process.StandardOutput.ReadLine();
         }
 
         public int Execute(string strSql)
