@@ -234,7 +234,7 @@ Public Class OfficeFormsTests
         Dialogs(Sub() frm.Show())
         Dim created As New List(Of String)
         AddHandler frm.MdiChildActivate, Sub() If frm.ActiveMdiChild IsNot Nothing Then created.Add(frm.ActiveMdiChild.GetType().FullName)
-        For Each sItem As String In {"toolPersonnelStrap", "toolStoreAcount", "toolStoreProduct", "toolStoreDoc", "toolCompanyPerson"}
+        For Each sItem As String In {"toolPersonnelStrap", "toolStoreAcount", "toolStoreProduct", "toolStoreDoc", "toolCompanyPerson", "انواعاسنادانبارToolStripMenuItem"}
             Dim item As ToolStripItem = frm.GetType().GetProperty(sItem, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
             Dim seen As List(Of String) = Dialogs(Sub()
                                                       item.PerformClick()
@@ -242,8 +242,13 @@ Public Class OfficeFormsTests
                                                   End Sub)
             Assert.All(seen, Sub(c) Assert.Equal("Licence", c))
         Next
-        Assert.Equal({"EvlaNix.frmPersonnelStrap", "RenraLix.frmAccountMng", "DaldeVo.frmProductMng", "NordaVex.FormStoreFacture", "CydeLin.frmCompanyPerson"}, created.Distinct())
+        Assert.Equal({"EvlaNix.frmPersonnelStrap", "RenraLix.frmAccountMng", "DaldeVo.frmProductMng", "NordaVex.FormStoreFacture", "CydeLin.frmCompanyPerson", "GarveRen.FormStoreIOTypes"}, created.Distinct())
         Assert.Equal({"NordaVex.FormStoreFacture", "CydeLin.frmCompanyPerson"}, frm.MdiChildren.Select(Function(c) c.GetType().FullName))
+        ' The table viewer of 042 opens modally on its tables.
+        For Each sItem As String In {"supportreportVIPToolStripMenuItem", "UpdateReportToolStripMenuItem"}
+            Dim item As ToolStripItem = frm.GetType().GetProperty(sItem, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
+            Assert.Equal({"جدول"}, Dialogs(Sub() item.PerformClick()))
+        Next
         Assert.Equal(iBugs, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_Bug WHERE bHistory = 0")))
     End Sub
 
