@@ -53,26 +53,6 @@ Public Class BravoVioTests
         Return frm.Controls.Find(sName, False)(0)
     End Function
 
-    ''' <summary>
-    ''' Runs the call while a timer closes every modal window it opens; returns those windows' captions.
-    ''' </summary>
-    Private Shared Function ClosingDialogs(ByVal call1 As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                   If f.Visible AndAlso f.Modal Then seen.Add(f.Text) : f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            call1()
-        Finally
-            t.Dispose()
-        End Try
-        Return seen
-    End Function
-
     Private Function Today() As String
         Return New BravoVioClass.clsSQL().SQLDateP(1, m_Sql.Connect)
     End Function

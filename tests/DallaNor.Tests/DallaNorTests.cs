@@ -4,7 +4,6 @@ using System;
 using System.Collections.Generic;
 using System.Data.SqlClient;
 using System.Diagnostics;
-using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
@@ -18,36 +17,17 @@ namespace DallaNor.Tests
 {
     public class DallaNorTests : IDisposable
     {
-        readonly Process m_Process;
-        readonly string m_strData = Path.Combine(Path.GetTempPath(), "DallaNor.Tests." + Guid.NewGuid().ToString("N"));
-        readonly int m_iPort;
+        readonly MSITelsaCoDBMng.Tests.clsSqlServerFixture m_Sql = new MSITelsaCoDBMng.Tests.clsSqlServerFixture();
 
         public DallaNorTests()
         {
-            string strRoot = AppDomain.CurrentDomain.BaseDirectory;
-            while (!File.Exists(Path.Combine(strRoot, "Directory.Build.props"))) strRoot = Path.GetDirectoryName(strRoot.TrimEnd('/'));
-            TcpListener l = new TcpListener(IPAddress.Loopback, 0);
-            l.Start(); m_iPort = ((IPEndPoint)l.LocalEndpoint).Port; l.Stop();
-            string strScript = Path.Combine(strRoot, "bin", "utility", "JalroTro", "Scripts", "TelsaCo", "TelsaCo.sql");
-            m_Process = Process.Start(new ProcessStartInfo("mono", "\"" + Path.Combine(strRoot, "bin", "SqlServer.exe") + "\" -port " + m_iPort + " -data \"" + m_strData
-                + "\" -script \"" + strScript + "\" -catalog NorvivexCo -catalog NorvivexCo_v0") { UseShellExecute = false, RedirectStandardOutput = true });
-            // The stand-in listens once both catalogs are made.
-            for (int i = 0; i < 600 && !Listening(); i++) Thread.Sleep(100);
+            m_Sql.CreateCatalog("NorvivexCo");
+            m_Sql.CreateCatalog("NorvivexCo_v0");
         }
 
-        bool Listening()
-        {
-            try { using (new TcpClient("127.0.0.1", m_iPort)) return true; }
-            catch (SocketException) { return false; }
-        }
+        public void Dispose() { m_Sql.Dispose(); }
 
-        public void Dispose()
-        {
-            try { m_Process.Kill(); m_Process.WaitForExit(5000); } catch { }
-            try { Directory.Delete(m_strData, true); } catch { }
-        }
-
-        string Cs(string strCatalog) { return "Data Source=127.0.0.1," + m_iPort + ";Initial Catalog=" + strCatalog + ";User Id=sa;Password=sa;Pooling=false"; }
+        string Cs(string strCatalog) { return m_Sql.ConnectionString(strCatalog); }
 
         List<string> Rows(string strCatalog, string strSql)
         {

@@ -1,5 +1,5 @@
 // Starts the SQL Server stand-in (bin/SqlServer.exe) on a free port with an empty data folder, creates the
-// TelsaCo catalog and runs 037's TelsaCo.sql on it the way 037 does (split on "GO").
+// TelsaCo catalog (and others on request) and runs 037's TelsaCo.sql on it the way 037 does (split on "GO").
 using System;
 using System.Data.SqlClient;
 using System.Diagnostics;
@@ -35,8 +35,14 @@ namespace MSITelsaCoDBMng.Tests
                 try { using (TcpClient c = new TcpClient("127.0.0.1", m_iPort)) break; }
                 catch (SocketException) { Thread.Sleep(100); }
             }
-            Execute(ConnectionString("master"), "CREATE DATABASE [TelsaCo]");
-            Errors = RunScript(ConnectionString("TelsaCo"));
+            Errors = CreateCatalog("TelsaCo");
+        }
+
+        /// <summary>Creates a catalog and runs the script on it; returns the errors of its batches, as <see cref="Errors"/>.</summary>
+        public string CreateCatalog(string strCatalog)
+        {
+            Execute(ConnectionString("master"), "CREATE DATABASE [" + strCatalog + "]");
+            return RunScript(ConnectionString(strCatalog));
         }
 
         /// <summary>The errors of the script's batches, one line each ("" when every batch ran).</summary>

@@ -41,26 +41,6 @@ Public Class OfficeFormsTests
         o.GetType().GetMethods(BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).First(Function(m) m.Name = sName AndAlso m.GetParameters().Length = args.Length).Invoke(o, args)
     End Sub
 
-    ''' <summary>
-    ''' Runs the call while a timer closes every modal window it opens; returns those windows' captions.
-    ''' </summary>
-    Private Shared Function Dialogs(ByVal call1 As Action) As List(Of String)
-        Dim seen As New List(Of String)
-        Dim t As New Timer With {.Interval = 100}
-        AddHandler t.Tick, Sub()
-                               For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                   If f.Visible AndAlso f.Modal Then seen.Add(f.Text) : f.Close()
-                               Next
-                           End Sub
-        t.Start()
-        Try
-            call1()
-        Finally
-            t.Dispose()
-        End Try
-        Return seen
-    End Function
-
     <Fact>
     Public Sub PersonnelStrap_TheThreeSelectors_RefillTheAttendanceForAnotherMonthAndEmployee()
         m_Sql.Execute("INSERT INTO tblIMS_Calendar (iYear, chDate) VALUES (1403, '1403/01/01')")
@@ -202,16 +182,16 @@ Public Class OfficeFormsTests
         m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_PersonnelAccess WHERE iUserId = 1) INSERT INTO tblIMS_PersonnelAccess (iUserId, iFormId, iAccess) VALUES (1, 1, 3)")
         m_Sql.Execute("UPDATE tblIMS_CompanyPerson SET chTel1 = '021555', iUserId = 2 WHERE iId = 6")
         Dim frm As New CydeLin.frmCompanyPerson(m_Sql.Connect, 1, "pw")
-        Assert.Empty(Dialogs(Sub() frm.Show()))
+        Assert.Empty(ClosingDialogs(Sub() frm.Show()))
         Dim txtName As TextBox = Field(frm, "txtName")
         txtName.Text = "روشگا"
-        Assert.Empty(Dialogs(Sub() CType(Field(frm, "btnSearchCP"), Button).PerformClick()))
+        Assert.Empty(ClosingDialogs(Sub() CType(Field(frm, "btnSearchCP"), Button).PerformClick()))
         Assert.Equal(1, CType(Field(frm, "dgNo"), DataGridView).Rows.Count)
         Assert.Equal({"فروشگاه", "آلفا", "021555", "6", "سارا کریمی"}, {"txtName", "txtPFName", "tTel1", "lblId", "lblPersonnel"}.Select(Function(c) CType(Field(frm, c), Control).Text))
         Assert.Equal("فروشگاه آلفا", CType(Field(frm, "tv"), TreeView).Nodes(0).Nodes(0).Text)
 
         CType(Field(frm, "txtMobile"), TextBox).Text = "09121234567"
-        Assert.Equal({"ذخیره"}, Dialogs(Sub() CType(Field(frm, "btnSave"), Button).PerformClick()))
+        Assert.Equal({"ذخیره"}, ClosingDialogs(Sub() CType(Field(frm, "btnSave"), Button).PerformClick()))
         Assert.Equal("09121234567", m_Sql.Scalar("SELECT chMobile FROM tblIMS_CompanyPerson WHERE iId = 6"))
         Assert.Equal("فروشگاه", m_Sql.Scalar("SELECT chName FROM tblIMS_CompanyPerson WHERE iId = 6"))
     End Sub
@@ -231,12 +211,12 @@ Public Class OfficeFormsTests
         Dim iBugs As Integer = CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_Bug WHERE bHistory = 0"))
         Dim frm As New BravoVio.mdiMain
         BravoVio.clsMain.g_mdi = frm
-        Dialogs(Sub() frm.Show())
+        ClosingDialogs(Sub() frm.Show())
         Dim created As New List(Of String)
         AddHandler frm.MdiChildActivate, Sub() If frm.ActiveMdiChild IsNot Nothing Then created.Add(frm.ActiveMdiChild.GetType().FullName)
         For Each sItem As String In {"toolPersonnelStrap", "toolStoreAcount", "toolStoreProduct", "toolStoreDoc", "toolCompanyPerson", "انواعاسنادانبارToolStripMenuItem"}
             Dim item As ToolStripItem = frm.GetType().GetProperty(sItem, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
-            Dim seen As List(Of String) = Dialogs(Sub()
+            Dim seen As List(Of String) = ClosingDialogs(Sub()
                                                       item.PerformClick()
                                                       For i As Integer = 1 To 20 : Application.DoEvents() : Threading.Thread.Sleep(10) : Next
                                                   End Sub)
@@ -247,7 +227,7 @@ Public Class OfficeFormsTests
         ' The table viewer of 042 opens modally on its tables.
         For Each sItem As String In {"supportreportVIPToolStripMenuItem", "UpdateReportToolStripMenuItem"}
             Dim item As ToolStripItem = frm.GetType().GetProperty(sItem, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(frm)
-            Assert.Equal({"جدول"}, Dialogs(Sub() item.PerformClick()))
+            Assert.Equal({"جدول"}, ClosingDialogs(Sub() item.PerformClick()))
         Next
         Assert.Equal(iBugs, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_Bug WHERE bHistory = 0")))
     End Sub
@@ -261,22 +241,22 @@ Public Class OfficeFormsTests
             m_Sql.Execute("INSERT INTO tblIMS_Quarantine (iQ, iCPId, iPId) VALUES (1, " & i & ", 1)")
         Next
         Dim frm As New CydeLin.frmCompanyPerson(m_Sql.Connect, 1, "pw")
-        Dialogs(Sub() frm.Show())
+        ClosingDialogs(Sub() frm.Show())
         Dim chkQ As CheckBox = Field(frm, "chkQ")
         Run(frm, "Show_Contact", 7)
         Assert.True(chkQ.Enabled)
-        Assert.Equal(1, Dialogs(Sub() chkQ.Checked = True).Count)
+        Assert.Equal(1, ClosingDialogs(Sub() chkQ.Checked = True).Count)
         Assert.Equal(2, CInt(m_Sql.Scalar("SELECT iQ FROM tblIMS_Quarantine WHERE iCPId = 7")))
         Assert.Equal(1, CInt(m_Sql.Scalar("SELECT iFixQNo FROM tblIMS_Personnel WHERE iUserId = 1")))
 
         Run(frm, "Show_Contact", 8)
         Assert.False(chkQ.Checked)
-        Assert.Equal(1, Dialogs(Sub() chkQ.Checked = True).Count)
+        Assert.Equal(1, ClosingDialogs(Sub() chkQ.Checked = True).Count)
         Assert.Equal(1, CInt(m_Sql.Scalar("SELECT iQ FROM tblIMS_Quarantine WHERE iCPId = 8")))
 
         Run(frm, "Show_Contact", 7)
         Assert.True(chkQ.Checked)
-        Assert.Equal(1, Dialogs(Sub() chkQ.Checked = False).Count)
+        Assert.Equal(1, ClosingDialogs(Sub() chkQ.Checked = False).Count)
         Assert.Equal(0, CInt(m_Sql.Scalar("SELECT iFixQNo FROM tblIMS_Personnel WHERE iUserId = 1")))
     End Sub
 End Class
