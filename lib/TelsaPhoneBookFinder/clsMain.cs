@@ -18,7 +18,9 @@ namespace TelsaPhoneBookFinder
 
     public class clsMain
     {
-        static readonly string[] m_arrTelColumns = { "chTel1", "chTel2", "chTel3", "chTel4", "chTel5", "chTel6", "chTel7", "chTel8", "chTel9", "chTel10" };
+        static readonly string[] m_arrColumns = { "chTel1", "chTel2", "chTel3", "chTel4", "chTel5", "chTel6", "chTel7", "chTel8", "chTel9", "chTel10", "chMobile", "chFax" };
+        static readonly string m_strSql = "SELECT iId, chName, chPFName, " + string.Join(", ", m_arrColumns) + " FROM tblIMS_CompanyPerson WHERE "
+            + string.Join(" OR ", m_arrColumns.Select(c => "REPLACE(REPLACE(" + c + ", ' ', ''), '-', '') LIKE @Tail"));
 
         static string Digits(string strNumber)
         {
@@ -45,19 +47,16 @@ namespace TelsaPhoneBookFinder
             if (strDigits.Length == 0) { strErrorDescription = "No number"; return false; }
             // The stored numbers are matched on their last digits; the full comparison is made on the rows found.
             string strTail = strDigits.Length > 7 ? strDigits.Substring(strDigits.Length - 7) : strDigits;
-            string[] arrColumns = m_arrTelColumns.Concat(new[] { "chMobile", "chFax" }).ToArray();
-            string strSql = "SELECT iId, chName, chPFName, " + string.Join(", ", arrColumns) + " FROM tblIMS_CompanyPerson WHERE "
-                + string.Join(" OR ", arrColumns.Select(c => "REPLACE(REPLACE(" + c + ", ' ', ''), '-', '') LIKE @Tail"));
             try
             {
                 using (SqlConnection con = new SqlConnection(strConnectionString))
-                using (SqlCommand cmd = new SqlCommand(strSql, con))
+                using (SqlCommand cmd = new SqlCommand(m_strSql, con))
                 {
                     cmd.Parameters.AddWithValue("@Tail", "%" + strTail);
                     con.Open();
                     using (SqlDataReader reader = cmd.ExecuteReader())
                         while (reader.Read())
-                            foreach (string strColumn in arrColumns)
+                            foreach (string strColumn in m_arrColumns)
                             {
                                 int iMatch = Percent(strDigits, Digits(reader[strColumn] as string));
                                 if (iMatch <= iPercent) continue;
