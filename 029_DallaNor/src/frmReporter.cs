@@ -170,7 +170,8 @@ namespace DallaNor
 
         /// <summary>
         /// Runs on the worker thread. Only e_0 has conversion steps. A failure outside the per-table
-        /// steps is reported in red; the Close button is shown in every case.
+        /// steps is reported in red. The form is built with ControlBox off and btnClose hidden, so
+        /// showing the button at the end, in every case, is the only way the user can close it.
         /// </summary>
         private void ReversionFunc()
         {
@@ -267,11 +268,6 @@ namespace DallaNor
             iTableIndex++;
 
             AddReport("Finish.", eReportResult.eGreen);
-
-            // The form is built with ControlBox off and btnClose hidden, so showing the button
-            // here is the only way the user can close the form. It happens only after all steps
-            // have returned.
-            SetEnable(this.btnClose, true); 
         }
 
         /// <summary>
