@@ -70,14 +70,15 @@ namespace SqlServer
                 + "CASE WHEN " + strBase + " IN ('decimal', 'numeric') THEN CASE WHEN instr(p.type, '(') > 0 THEN CAST(substr(p.type, instr(p.type, '(') + 1) AS INTEGER) ELSE 18 END END AS NUMERIC_PRECISION, "
                 + "CASE WHEN " + strBase + " IN ('decimal', 'numeric') THEN CASE WHEN instr(p.type, ',') > 0 THEN CAST(substr(p.type, instr(p.type, ',') + 1) AS INTEGER) ELSE 0 END END AS NUMERIC_SCALE"
                 + " FROM main.sqlite_master m JOIN pragma_table_info(m.name) p WHERE m.type = 'table' AND m.name NOT LIKE 'sqlite%'");
-            // Keys, named as the schema script names them: PK_<table>, FK_<table>_<referenced table>.
+            // Keys: PK_<table>; a foreign key under the name its table's CREATE TABLE text gives it, else FK_<table>_<referenced table>.
+            m_db.CreateFunction("foreign_key_name_", 2, a => ForeignKeyName((string)a[0], (string)a[1]));
             string strTables = " FROM main.sqlite_master m JOIN ";
             string strWhere = " WHERE m.type = 'table' AND m.name NOT LIKE 'sqlite%'";
             Sql("CREATE TEMP VIEW key_columns_ AS SELECT 'PK_' || m.name COLLATE NOCASE AS CONSTRAINT_NAME, m.name COLLATE NOCASE AS TABLE_NAME, p.name COLLATE NOCASE AS COLUMN_NAME, p.pk AS ORDINAL_POSITION, 'PRIMARY KEY' AS CONSTRAINT_TYPE, NULL AS REFERENCED_TABLE, NULL AS UPDATE_RULE, NULL AS DELETE_RULE"
                 + strTables + "pragma_table_info(m.name) p" + strWhere + " AND p.pk > 0 UNION ALL "
                 // A primary key added by ALTER TABLE stands as the unique index of its constraint name (AlterTable).
                 + "SELECT i.name, m.name, c.name, c.seqno + 1, 'PRIMARY KEY', NULL, NULL, NULL" + strTables + "pragma_index_list(m.name) i JOIN pragma_index_info(i.name) c" + strWhere + " AND i.origin = 'c' AND i.name LIKE 'PK%' UNION ALL "
-                + "SELECT 'FK_' || m.name || '_' || f.\"table\", m.name, f.\"from\", f.seq + 1, 'FOREIGN KEY', f.\"table\", f.on_update, f.on_delete" + strTables + "pragma_foreign_key_list(m.name) f" + strWhere);
+                + "SELECT coalesce(foreign_key_name_(m.sql, f.\"from\"), 'FK_' || m.name || '_' || f.\"table\"), m.name, f.\"from\", f.seq + 1, 'FOREIGN KEY', f.\"table\", f.on_update, f.on_delete" + strTables + "pragma_foreign_key_list(m.name) f" + strWhere);
             string strCatalog = strCat + " AS CONSTRAINT_CATALOG, 'dbo' AS CONSTRAINT_SCHEMA, CONSTRAINT_NAME, " + strCat + " AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, TABLE_NAME";
             Sql("CREATE TEMP VIEW INFORMATION_SCHEMA_KEY_COLUMN_USAGE AS SELECT " + strCatalog + ", COLUMN_NAME, ORDINAL_POSITION FROM key_columns_");
             Sql("CREATE TEMP VIEW INFORMATION_SCHEMA_TABLE_CONSTRAINTS AS SELECT DISTINCT " + strCatalog + ", CONSTRAINT_TYPE FROM key_columns_");
@@ -87,6 +88,16 @@ namespace SqlServer
             if (m_db.Scalar("SELECT name FROM main.sqlite_master WHERE name = 'sqlitefunctions'") != null)
                 foreach (object[] row in Execute("SELECT definition FROM main.sqlitefunctions").m_listRows)
                     Register(new clsScalarFunction(clsTSqlTranslator.Tokenize((string)row[0])));
+        }
+
+        /// <summary>The name of the CONSTRAINT [name] FOREIGN KEY (..) in strSql that holds column strColumn; null when none names it.</summary>
+        static object ForeignKeyName(string strSql, string strColumn)
+        {
+            List<clsToken> t = clsTSqlTranslator.Tokenize(strSql);
+            for (int i = 0; i + 4 < t.Count; i++)
+                if (t[i].Is("CONSTRAINT") && t[i + 2].Is("FOREIGN") && t.GetRange(i + 5, clsTSqlTranslator.Close(t, i + 4) - i - 6).Any(x => string.Equals(x.m_strText, strColumn, StringComparison.OrdinalIgnoreCase)))
+                    return t[i + 1].m_strText;
+            return null;
         }
 
         // ---------------- scalar functions ----------------
@@ -337,7 +348,19 @@ namespace SqlServer
                 }
                 if (strKind == "FOREIGN" && Convert.ToInt64(m_db.Scalar("SELECT count(*) FROM key_columns_ WHERE CONSTRAINT_NAME = @n", new Dictionary<string, object> { { "@n", t[i + 2].m_strText } })) > 0)
                     throw new clsSqlError(2714, "There is already an object named '" + t[i + 2].m_strText + "' in the database.");
-                Done(0, 0, false);    // FOREIGN KEY / DEFAULT .. FOR: SQLite takes these only in CREATE TABLE
+                if (strKind == "FOREIGN")
+                {
+                    // SQLite takes a foreign key only in CREATE TABLE: it goes into the table's CREATE TABLE text; WITH CHECK (the
+                    // default) then refuses it while a row names no parent.
+                    string strOld = TableSql(strTable);
+                    SetTableSql(strTable, strOld.Substring(0, strOld.LastIndexOf(')')) + ", " + clsTSqlTranslator.ForeignKey(t, i + 3, "CONSTRAINT " + clsTSqlTranslator.Quote(t[i + 2].m_strText) + " ", this) + ")");
+                    if (Word(t, i - 1) != "NOCHECK" && Execute("SELECT * FROM pragma_foreign_key_check(" + clsTSqlTranslator.Lit(strTable.Trim('"')) + ")").m_listRows.Count > 0)
+                    {
+                        SetTableSql(strTable, strOld);
+                        throw new clsSqlError(547, "The ALTER TABLE statement conflicted with the FOREIGN KEY constraint \"" + t[i + 2].m_strText + "\".");
+                    }
+                }
+                Done(0, 0, false);    // DEFAULT .. FOR: SQLite takes a default only in CREATE TABLE
                 return;
             }
             if (strVerb == "ADD")
@@ -372,8 +395,7 @@ namespace SqlServer
         {
             bool bIdentity; string strName;
             string strDef = clsTSqlTranslator.ColumnDef(c, this, true, out bIdentity, out strName);
-            string strSql = Execute("SELECT sql FROM main.sqlite_master WHERE type = 'table' AND name = " + clsTSqlTranslator.Lit(strTable.Trim('"')) + " COLLATE NOCASE").m_listRows.Select(r => r[0] as string).FirstOrDefault();
-            if (strSql == null) throw new clsSqlError(4902, "Cannot find the object " + strTable + " because it does not exist or you do not have permissions.");
+            string strSql = TableSql(strTable);
             List<clsToken> tk = clsTSqlTranslator.Tokenize(strSql);
             int iOpen = tk.FindIndex(x => x.IsOp("("));
             List<string> defs = new List<string>();
@@ -390,7 +412,20 @@ namespace SqlServer
                 else defs.Add(string.Join(" ", d.Select(x => x.m_eKind == eTok.Name ? clsTSqlTranslator.Quote(x.m_strText) : x.m_eKind == eTok.Str ? clsTSqlTranslator.Lit(x.m_strText) : x.m_strText)));
             }
             if (!bFound) throw new clsSqlError(4924, "ALTER TABLE ALTER COLUMN failed because column '" + strName + "' does not exist in table '" + strTable.Trim('"') + "'.");
-            string strNew = strSql.Substring(0, strSql.IndexOf('(')) + "(" + string.Join(", ", defs) + ")";
+            SetTableSql(strTable, strSql.Substring(0, strSql.IndexOf('(')) + "(" + string.Join(", ", defs) + ")");
+            Done(0, 0, false);
+        }
+
+        string TableSql(string strTable)
+        {
+            string strSql = Execute("SELECT sql FROM main.sqlite_master WHERE type = 'table' AND name = " + clsTSqlTranslator.Lit(strTable.Trim('"')) + " COLLATE NOCASE").m_listRows.Select(r => r[0] as string).FirstOrDefault();
+            if (strSql == null) throw new clsSqlError(4902, "Cannot find the object " + strTable + " because it does not exist or you do not have permissions.");
+            return strSql;
+        }
+
+        /// <summary>Puts strNew in place of the table's CREATE TABLE text; its rows stay as they are.</summary>
+        void SetTableSql(string strTable, string strNew)
+        {
             long lVersion = Convert.ToInt64(Execute("PRAGMA schema_version").m_listRows[0][0]);
             Sql("PRAGMA writable_schema = ON");
             try
@@ -399,7 +434,6 @@ namespace SqlServer
                 Sql("PRAGMA schema_version = " + (lVersion + 1));
             }
             finally { Sql("PRAGMA writable_schema = OFF"); }
-            Done(0, 0, false);
         }
     }
 }

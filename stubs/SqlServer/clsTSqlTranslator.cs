@@ -649,25 +649,29 @@ namespace SqlServer
                     defs.Add(strConstraint + (c[j].Is("PRIMARY") && strIdentity == null ? "PRIMARY KEY" : "UNIQUE") + " (" + string.Join(", ", cols) + ")");
                 }
                 else if (c[j].Is("FOREIGN"))
-                {
-                    int p = j; while (p < c.Count && !c[p].IsOp("(")) p++;
-                    List<string> cols = Columns(c, p);
-                    int r = p; while (r < c.Count && !c[r].Is("REFERENCES")) r++;
-                    int e = r + 1;
-                    string strRefTable = ObjectName(Dotted(c, ref e), names);
-                    List<string> refCols = e < c.Count && c[e].IsOp("(") ? Columns(c, e) : new List<string>();
-                    if (e < c.Count && c[e].IsOp("(")) e = Close(c, e);
-                    StringBuilder sb = new StringBuilder(strConstraint + "FOREIGN KEY (" + string.Join(", ", cols) + ") REFERENCES " + strRefTable);
-                    if (refCols.Count > 0) sb.Append(" (" + string.Join(", ", refCols) + ")");
-                    for (; e + 2 < c.Count + 1 && e < c.Count; e++)
-                        if (c[e].Is("ON") && e + 2 < c.Count && (c[e + 1].Is("DELETE") || c[e + 1].Is("UPDATE")))
-                            sb.Append(" ON " + c[e + 1].Upper + " " + (c[e + 2].Is("NO") ? "NO ACTION" : c[e + 2].Is("SET") ? "SET " + c[e + 3].Upper : c[e + 2].Upper));
-                    defs.Add(sb.ToString());
-                }
+                    defs.Add(ForeignKey(c, j, strConstraint, names));
                 else if (c[j].Is("CHECK"))
                     defs.Add(strConstraint + "CHECK " + Translate(c, j + 1, c.Count, names));
             }
             return "CREATE TABLE " + strTable + " (" + string.Join(", ", defs) + ")";
+        }
+
+        /// <summary>A table's FOREIGN KEY (..) REFERENCES t (..) [ON ..] constraint starting at c[j] (CREATE TABLE, ALTER TABLE ADD CONSTRAINT).</summary>
+        public static string ForeignKey(List<clsToken> c, int j, string strConstraint, INames names)
+        {
+            int p = j; while (p < c.Count && !c[p].IsOp("(")) p++;
+            List<string> cols = Columns(c, p);
+            int r = p; while (r < c.Count && !c[r].Is("REFERENCES")) r++;
+            int e = r + 1;
+            string strRefTable = ObjectName(Dotted(c, ref e), names);
+            List<string> refCols = e < c.Count && c[e].IsOp("(") ? Columns(c, e) : new List<string>();
+            if (e < c.Count && c[e].IsOp("(")) e = Close(c, e);
+            StringBuilder sb = new StringBuilder(strConstraint + "FOREIGN KEY (" + string.Join(", ", cols) + ") REFERENCES " + strRefTable);
+            if (refCols.Count > 0) sb.Append(" (" + string.Join(", ", refCols) + ")");
+            for (; e + 2 < c.Count + 1 && e < c.Count; e++)
+                if (c[e].Is("ON") && e + 2 < c.Count && (c[e + 1].Is("DELETE") || c[e + 1].Is("UPDATE")))
+                    sb.Append(" ON " + c[e + 1].Upper + " " + (c[e + 2].Is("NO") ? "NO ACTION" : c[e + 2].Is("SET") ? "SET " + c[e + 3].Upper : c[e + 2].Upper));
+            return sb.ToString();
         }
     }
 }

@@ -3,6 +3,7 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using System.IO;
+using System.Linq;
 using Xunit;
 
 namespace SqlServer.Tests
@@ -203,6 +204,27 @@ CREATE TABLE [dbo].[User] (
                 Assert.True(File.Exists(dt.Rows[0]["filename"].ToString()));
                 clsServerFixture.Exec(c, "Drop Database NorvivexCo_v0_");
                 Assert.Equal(0, Convert.ToInt32(clsServerFixture.Scalar(c, "select count(*) from sysdatabases where name = 'NorvivexCo_v0_'")));
+            }
+        }
+
+        [Fact]
+        public void AlterTableAddsANamedForeignKeyKeepingTheRows()
+        {
+            using (SqlConnection c = m_f.Open("TelsaCo"))
+            {
+                int iId = Convert.ToInt32(clsServerFixture.Scalar(c, "INSERT INTO [User] (NickName) VALUES ('fk') SELECT @@IDENTITY"));
+                clsServerFixture.Exec(c, "CREATE TABLE [dbo].[Note] ([iCd] int NOT NULL, [iUserCd] int NULL)");
+                clsServerFixture.Exec(c, "INSERT INTO [Note] VALUES (1, 999999)");
+                string strAdd = "ALTER TABLE [dbo].[Note] WITH CHECK ADD CONSTRAINT [FK_Note_Writer] FOREIGN KEY ([iUserCd]) REFERENCES [dbo].[User] ([Id])";
+                Assert.Equal(547, Assert.Throws<SqlException>(() => clsServerFixture.Exec(c, strAdd)).Number);    // a row names no user
+                clsServerFixture.Exec(c, "UPDATE [Note] SET iUserCd = " + iId);
+                clsServerFixture.Exec(c, strAdd);
+                Assert.Equal(iId, Convert.ToInt32(clsServerFixture.Scalar(c, "SELECT iUserCd FROM [Note] WHERE iCd = 1")));
+                Assert.Equal(547, Assert.Throws<SqlException>(() => clsServerFixture.Exec(c, "INSERT INTO [Note] VALUES (2, 999999)")).Number);
+                Assert.Equal(2714, Assert.Throws<SqlException>(() => clsServerFixture.Exec(c, strAdd)).Number);
+                Microsoft.SqlServer.Management.Smo.Table tbl = new Microsoft.SqlServer.Management.Smo.Server(new Microsoft.SqlServer.Management.Common.ServerConnection(c))
+                    .Databases["TelsaCo"].Tables.First(x => x.Name == "Note");
+                Assert.Equal(strAdd, MSISQL.clsGenerateScript.GenerateAlterTableAddFKScript_FromSMO(tbl));    // the views name it as it was given
             }
         }
 
