@@ -72,7 +72,7 @@ namespace DallaNor.Tests
         public void MergesV0ColumnsTablesAndRowsWithNewIds()
         {
             Rows("NorvivexCo_v0", "ALTER TABLE tblIMS_City ADD chOld nvarchar(40) NULL");
-            Rows("NorvivexCo_v0", "CREATE TABLE tblOldThing (iId int NOT NULL, chDes nvarchar(50) NULL, nPrice decimal(18,2) NULL, CONSTRAINT PK_tblOldThing PRIMARY KEY (iId))");
+            Rows("NorvivexCo_v0", "CREATE TABLE tblOldThing (iId int NOT NULL, chDes nvarchar(50) NULL, nPrice decimal(18,2) NULL, iCityCd int NULL, CONSTRAINT PK_tblOldThing PRIMARY KEY (iId), CONSTRAINT FK_OldThing_City FOREIGN KEY (iCityCd) REFERENCES tblIMS_City (iCd))");
             Rows("NorvivexCo_v0", "INSERT INTO tblIMS_City (iCd, chDes) VALUES (1, 'Tehran'), (2, 'Shiraz')");
             Rows("NorvivexCo_v0", "INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, iCId, iCityCd, bC, chTel1) VALUES (10, 'Acme', '', 0, 2, 1, '021 555'), (11, 'Ahmadi', 'Ali', 10, 1, 0, NULL), (12, '', '', 0, 1, 0, NULL)");
             Rows("NorvivexCo_v0", "INSERT INTO SecurityCartable (CartableName, Virtual, creator) VALUES ('Sales', 1, '1'), ('Fax', 0, '1')");
@@ -84,9 +84,10 @@ namespace DallaNor.Tests
             Assert.Contains("2 The Table tblOldThing is created successfully.", report);
             Assert.DoesNotContain(report, s => s.StartsWith("0 "));
             Assert.Equal(new[] { "chOld" }, Rows("NorvivexCo", "SELECT COLUMN_NAME FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = 'tblIMS_City' AND COLUMN_NAME = 'chOld'"));
-            Assert.Equal(new[] { "iId|int|NO||", "chDes|nvarchar|YES||", "nPrice|decimal|YES|18|2" },
+            Assert.Equal(new[] { "iId|int|NO||", "chDes|nvarchar|YES||", "nPrice|decimal|YES|18|2", "iCityCd|int|YES||" },
                 Rows("NorvivexCo", "SELECT COLUMN_NAME, DATA_TYPE, IS_NULLABLE, NUMERIC_PRECISION, NUMERIC_SCALE FROM INFORMATION_SCHEMA.COLUMNS WHERE TABLE_NAME = 'tblOldThing' ORDER BY ORDINAL_POSITION"));
-            Assert.Equal(new[] { "PK_tblOldThing|PRIMARY KEY" }, Rows("NorvivexCo", "SELECT CONSTRAINT_NAME, CONSTRAINT_TYPE FROM INFORMATION_SCHEMA.TABLE_CONSTRAINTS WHERE TABLE_NAME = 'tblOldThing'"));
+            Assert.Equal(new[] { "FK_OldThing_City|FOREIGN KEY", "PK_tblOldThing|PRIMARY KEY" }, Rows("NorvivexCo", "SELECT CONSTRAINT_NAME, CONSTRAINT_TYPE FROM INFORMATION_SCHEMA.TABLE_CONSTRAINTS WHERE TABLE_NAME = 'tblOldThing' ORDER BY CONSTRAINT_NAME"));
+            Assert.Equal(547, Assert.Throws<SqlException>(() => Rows("NorvivexCo", "INSERT INTO tblOldThing (iId, iCityCd) VALUES (1, 99)")).Number);
             // Tehran is there already: only Shiraz comes over, with the next code.
             Assert.Equal(new[] { "5|Tehran", "6|Shiraz" }, Rows("NorvivexCo", "SELECT iCd, chDes FROM tblIMS_City ORDER BY iCd"));
             // New ids from 1; the parent and the cities remapped; the nameless row is left.
