@@ -351,7 +351,7 @@ namespace SqlServer
                 if (strKind == "FOREIGN")
                 {
                     // SQLite takes a foreign key only in CREATE TABLE: it goes into the table's CREATE TABLE text; WITH CHECK (the
-                    // default) then refuses it while a row names no parent.
+                    // default) then refuses it while a row names no parent (a SELECT: the PRAGMA statement would not see the new key yet).
                     string strOld = TableSql(strTable);
                     SetTableSql(strTable, strOld.Substring(0, strOld.LastIndexOf(')')) + ", " + clsTSqlTranslator.ForeignKey(t, i + 3, "CONSTRAINT " + clsTSqlTranslator.Quote(t[i + 2].m_strText) + " ", this) + ")");
                     if (Word(t, i - 1) != "NOCHECK" && Execute("SELECT * FROM pragma_foreign_key_check(" + clsTSqlTranslator.Lit(strTable.Trim('"')) + ")").m_listRows.Count > 0)
