@@ -41,6 +41,7 @@ Partial Public Class frmSetting
 
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
+        m_NormalSize = Me.Size
 
         ' Add any initialization after the InitializeComponent() call.
         m_dStartTime = Date.UtcNow

@@ -92,8 +92,9 @@ Partial Public Class frmSetting
 
     Private Sub ChkAdvanced_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ChkAdvanced.CheckedChanged
         If ChkAdvanced.Checked Then
-            ' 839 pixels wide shows the advanced panel and 470 hides it. The height stays 568.
-            Me.Size = New System.Drawing.Size(839, 568)
+            ' 839/470 of the normal width shows the advanced panel and the normal width hides it.
+            ' The height stays.
+            Me.Size = New System.Drawing.Size(m_NormalSize.Width * 839 / 470, m_NormalSize.Height)
             ' Any iLanguage containing "English" gets English captions; every other value gets the
             ' Persian ones.
             If UcSettingManagement1.m_db.iLanguage.Contains(English) Then
@@ -102,7 +103,7 @@ Partial Public Class frmSetting
                 ChkAdvanced.Text = "<< معمولی"
             End If
         Else
-            Me.Size = New System.Drawing.Size(470, 568)
+            Me.Size = m_NormalSize
             If UcSettingManagement1.m_db.iLanguage.Contains(English) Then
                 ChkAdvanced.Text = "Advanced>>"
             Else

@@ -428,6 +428,10 @@ Partial Public Class frmSetting
                 dgvOfflineRecordServer.Columns(6).Visible = False
                 dgvOfflineRecordServer.Columns.Insert(6, colIsActive)
                 colIsActive.DisplayIndex = 5
+                ' The new row is offered once the grid is bound (the designer leaves it off): Mono's
+                ' grid takes a current new row of the unbound grid for a row being added and then
+                ' shows the last server as the new row.
+                dgvOfflineRecordServer.AllowUserToAddRows = True
                 colIsActive.Items.Clear()
 
                 ' Both languages add the items in the same order, so item positions mean the
@@ -458,7 +462,7 @@ Partial Public Class frmSetting
 
     Private Sub TabControl1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tcMainSetting.SelectedIndexChanged
         Try
-            Me.Size = New Size(470, 568)
+            Me.Size = m_NormalSize
         Catch ex As Exception
         End Try
         ' Tabs are matched by caption, so two tabs with the same text would take the first

@@ -328,9 +328,8 @@ Reget:
             If Not dgvOfflineRecordServer.Rows(e.RowIndex).IsNewRow Then
                 Dim dt As DataTable = m_ArchiveServerHelper.dtOfflineRecordServer.Tables(0)
                 Me.dgvOfflineRecordServer.BindingContext(dt).EndCurrentEdit()
-                ' Column 6 holds the display text of IsActive. Its position in colIsActive.Items
-                ' is what gets stored. Because a For loop leaves i at Count when nothing matches,
-                ' text not found in a list of 2 items stores 2.
+                ' Column 6 (colIsActive) holds the text picked for IsActive; its position in
+                ' colIsActive.Items is what gets stored. With nothing picked the state stays.
                 Dim v As String = dgvOfflineRecordServer.Rows(e.RowIndex).Cells(6).Value
                 Dim i As Integer = 0
                 For i = 0 To colIsActive.Items.Count - 1
@@ -338,7 +337,7 @@ Reget:
                 Next
                 ' The grid row index is used as the table row index, so this relies on the grid
                 ' showing dt.Rows in the same order.
-                dt.Rows(e.RowIndex).Item("IsActive") = i
+                If v IsNot Nothing Then dt.Rows(e.RowIndex).Item("IsActive") = i
                 m_ArchiveServerHelper.daOfflineRecordServer.Update(dt)
                 m_bRestartArchiveServer = True
                 If ApplyButton.Enabled = False Then ApplyButton.Enabled = True

@@ -2906,6 +2906,7 @@ Partial Class frmSetting
         '
         'dgvOfflineRecordServer
         '
+        Me.dgvOfflineRecordServer.AllowUserToAddRows = False
         Me.dgvOfflineRecordServer.AllowUserToOrderColumns = True
         Me.dgvOfflineRecordServer.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgvOfflineRecordServer.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colstatus, Me.colIsActive})

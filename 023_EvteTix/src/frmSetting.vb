@@ -105,6 +105,12 @@ Partial Public Class frmSetting
     Dim m_dStartTime As DateTime
 
     ''' <summary>
+    ''' The dialog's size as laid out by InitializeComponent, after fonts have scaled it; the tabs
+    ''' and the normal view return to it.
+    ''' </summary>
+    Dim m_NormalSize As Size
+
+    ''' <summary>
     ''' Both references stay Nothing until a form is created. A form opened with Show is disposed
     ''' when it closes, so showing it again through the same reference throws
     ''' ObjectDisposedException. A form opened with ShowDialog is only hidden.
