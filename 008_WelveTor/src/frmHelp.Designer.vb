@@ -290,7 +290,7 @@ Partial Class frmHelp
         '
         Me.lblMotorolaUsermanual.Location = New System.Drawing.Point(13, 275)
         Me.lblMotorolaUsermanual.Name = "lblMotorolaUsermanual"
-        Me.lblMotorolaUsermanual.Size = New System.Drawing.Size(264, 13)
+        Me.lblMotorolaUsermanual.Size = New System.Drawing.Size(264, 15)
         Me.lblMotorolaUsermanual.TabIndex = 24
         Me.lblMotorolaUsermanual.TabStop = True
         Me.lblMotorolaUsermanual.Tag = "MotorolaUsermanual.pdf"
@@ -312,7 +312,7 @@ Partial Class frmHelp
         '
         Me.lblRS232Cable.Location = New System.Drawing.Point(13, 258)
         Me.lblRS232Cable.Name = "lblRS232Cable"
-        Me.lblRS232Cable.Size = New System.Drawing.Size(264, 13)
+        Me.lblRS232Cable.Size = New System.Drawing.Size(264, 15)
         Me.lblRS232Cable.TabIndex = 24
         Me.lblRS232Cable.TabStop = True
         Me.lblRS232Cable.Tag = "RS232Cable.tif"
@@ -322,7 +322,7 @@ Partial Class frmHelp
         '
         Me.lblNorvivexHome.Location = New System.Drawing.Point(13, 243)
         Me.lblNorvivexHome.Name = "lblNorvivexHome"
-        Me.lblNorvivexHome.Size = New System.Drawing.Size(264, 13)
+        Me.lblNorvivexHome.Size = New System.Drawing.Size(264, 15)
         Me.lblNorvivexHome.TabIndex = 25
         Me.lblNorvivexHome.TabStop = True
         Me.lblNorvivexHome.Tag = "vendor.example"

@@ -44,7 +44,8 @@ Public Class frmHelp
                 lblg.Visible = False
                 lblGPortHelp.Visible = False
             Else
-                Me.Size = m_AccessedSize
+                ' The width stays the layout's, so the colour legend is whole.
+                Me.Height = m_AccessedSize.Height
             End If
 
         Catch ex As Exception
@@ -88,7 +89,8 @@ Public Class frmHelp
             ' The file name comes from the clicked link's Tag, so every link using this handler
             ' needs a Tag naming a file under utility/help.
             sFile = IO.Path.Combine(Application.StartupPath, "utility", "help", sender.Tag)
-            System.Diagnostics.Process.Start(sFile)
+            ' Mono's shell execute does not pass a document on to the desktop's opener; xdg-open is.
+            If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", """" & sFile & """") Else System.Diagnostics.Process.Start(sFile)
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
         End Try
