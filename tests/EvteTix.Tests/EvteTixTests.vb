@@ -240,6 +240,39 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
+    Public Sub RecorderServers_AreAllShown_TakeAClickAndAnEdit_AndKeepTheirState()
+        m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (51, 'RA', '127.0.0.1', 1), (52, 'RB', '127.0.0.1', 2), (53, 'RC', '127.0.0.1', 0)")
+        Dim f As frmSetting = OpenSetting()
+        Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpEnterprise")
+        Dim dgv As DataGridView = Find(Of DataGridView)(f, "dgvOfflineRecordServer")
+        Assert.True(WaitFor(Function() dgv.DataSource IsNot Nothing AndAlso Not Busy(f)))
+        Dim servers As List(Of DataGridViewRow) = dgv.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).ToList()
+        Assert.Equal(CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineRecordServers]")), servers.Count)
+        Assert.True(dgv.Rows(dgv.Rows.Count - 1).IsNewRow)
+        Dim rc As DataGridViewRow = servers.First(Function(r) r.Cells("ServerName").Value.ToString = "RC")
+
+        ' A click on the server's name, as the mouse gives it, then a new name typed.
+        Dim cell As Rectangle = dgv.GetCellDisplayRectangle(dgv.Columns("ServerName").Index, rc.Index, False)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, cell.X + cell.Width \ 2, cell.Y + cell.Height \ 2, 0)
+        For Each sEvent As String In {"OnMouseDown", "OnMouseUp"}
+            GetType(DataGridView).GetMethod(sEvent, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, {e})
+        Next
+        Assert.Same(rc.Cells("ServerName"), dgv.CurrentCell)
+        dgv.BeginEdit(True)
+        dgv.EditingControl.Text = "RC2"
+        dgv.EndEdit()
+        Assert.Equal("RC2", m_db.Execute("SELECT [ServerName] FROM [OfflineRecordServers] WHERE [ServerID] = 53"))
+        Assert.Equal(0, CInt(m_db.Execute("SELECT [IsActive] FROM [OfflineRecordServers] WHERE [ServerID] = 53")))
+
+        ' A state picked is stored.
+        dgv.CurrentCell = rc.Cells("colIsActive")
+        dgv.BeginEdit(True)
+        CType(dgv.EditingControl, ComboBox).SelectedIndex = 2
+        dgv.EndEdit()
+        Assert.Equal(2, CInt(m_db.Execute("SELECT [IsActive] FROM [OfflineRecordServers] WHERE [ServerID] = 53")))
+    End Sub
+
+    <Fact>
     Public Sub Help_ShowsTheRecordServers_GreenWhenOnTheNetwork()
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (40, 'RECON', '127.0.0.1', 1)")
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (41, 'RECOFF', '127.0.0.1', 2)")
