@@ -151,7 +151,7 @@ namespace TelsaFaxDetection
         private bool UpdateCallInfo(string strCallInfoId, string strFaxId, int iFaxStatus, string strComment, ref string strLog)
         {
             // FaxID and Comment are appended only when non-empty; Comment gets a "Fax : " prefix.
-            string strSql = "update [dbo].[OfflineCallInfo] set IsFax=" + iFaxStatus.ToString() + (strFaxId.Length == 0 ? "" : ", FaxID='" + EscapeSql(strFaxId)) + (strComment.Length == 0 ? "" : "', Comment='Fax : " + EscapeSql(strComment) + "'") +
+            string strSql = "update [dbo].[OfflineCallInfo] set IsFax=" + iFaxStatus.ToString() + (strFaxId.Length == 0 ? "" : ", FaxID='" + EscapeSql(strFaxId) + "'") + (strComment.Length == 0 ? "" : ", Comment='Fax : " + EscapeSql(strComment) + "'") +
                 " where TF_Id='" + EscapeSql(strCallInfoId) + "'";
 
             return clsGeneralTools.ExecuteCommand(m_strConnectionString, strSql, ref strLog, "");

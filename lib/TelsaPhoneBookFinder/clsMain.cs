@@ -1,6 +1,6 @@
 // TelsaPhoneBookFinder (missing from the first commit), written from its callers 002 and 009: finds a dialled or
-// calling number in the suite's phone book, the contacts of tblIMS_CompanyPerson (telephones, mobile, fax, as
-// 027's clsPlayedLog matches them), with how much of the number matched and which kind of number it is.
+// calling number in the suite's phone book, the contacts of tblIMS_CompanyPerson not deleted (telephones, mobile,
+// fax, as 027's clsPlayedLog matches them), with how much of the number matched and which kind of number it is.
 using System;
 using System.Data.SqlClient;
 using System.Linq;
@@ -19,8 +19,8 @@ namespace TelsaPhoneBookFinder
     public class clsMain
     {
         static readonly string[] m_arrColumns = { "chTel1", "chTel2", "chTel3", "chTel4", "chTel5", "chTel6", "chTel7", "chTel8", "chTel9", "chTel10", "chMobile", "chFax" };
-        static readonly string m_strSql = "SELECT iId, chName, chPFName, " + string.Join(", ", m_arrColumns) + " FROM tblIMS_CompanyPerson WHERE "
-            + string.Join(" OR ", m_arrColumns.Select(c => "REPLACE(REPLACE(" + c + ", ' ', ''), '-', '') LIKE @Tail"));
+        static readonly string m_strSql = "SELECT iId, chName, chPFName, " + string.Join(", ", m_arrColumns) + " FROM tblIMS_CompanyPerson WHERE ISNULL(bDelete, 0) = 0 AND ("
+            + string.Join(" OR ", m_arrColumns.Select(c => "REPLACE(REPLACE(" + c + ", ' ', ''), '-', '') LIKE @Tail")) + ")";
 
         static string Digits(string strNumber)
         {

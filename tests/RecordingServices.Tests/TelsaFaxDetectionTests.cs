@@ -107,4 +107,25 @@ public class TelsaFaxDetectionTests : IClassFixture<clsSqlServerFixture>, IDispo
         Assert.Equal(-1, Convert.ToInt32(Column(strUnset, "IsFax")));
         Assert.Equal(1, Convert.ToInt32(m_Sql.Scalar(m_strCs, "SELECT COUNT(*) FROM [dbo].[OfflineFax]")));
     }
+
+    [Fact]
+    public void AFaxWithNoProtocolText_IsMarkedWithItsOneOfflineFaxRow()
+    {
+        // What the loop stores for a detector's answer of one page and an empty protocol.
+        string strId = Call(1, 1, "fax"), strFaxId = Guid.NewGuid().ToString();
+        Type sql = typeof(FaxService).Assembly.GetType("TelsaFaxDetection.clsSql");
+        object[] arrArgs = { strId, 1, strFaxId, 1, "", "" };
+        try
+        {
+            Assert.True((bool)sql.GetMethod("SetIsFax").Invoke(Activator.CreateInstance(sql, m_strCs), arrArgs), (string)arrArgs[5]);
+            Assert.Equal(1, Convert.ToInt32(Column(strId, "IsFax")));
+            Assert.Equal(strFaxId, Column(strId, "FaxID").ToString());
+            Assert.Equal(1, Convert.ToInt32(m_Sql.Scalar(m_strCs, "SELECT COUNT(*) FROM [dbo].[OfflineFax] WHERE [FaxID] = '" + strFaxId + "'")));
+        }
+        finally
+        {
+            m_Sql.Execute(m_strCs, "DELETE FROM [dbo].[OfflineFax] WHERE [FaxID] = @Id", "@Id", strFaxId);
+            m_Sql.Execute(m_strCs, "DELETE FROM [dbo].[OfflineCallInfo] WHERE [TF_Id] = @Id", "@Id", strId);
+        }
+    }
 }

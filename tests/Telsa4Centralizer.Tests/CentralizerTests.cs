@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Concurrent;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.Threading;
@@ -105,6 +106,45 @@ namespace Telsa4Centralizer.Tests
                 Thread.Sleep(1000);
                 Assert.DoesNotContain(received, s => s.Contains("| Save |"));
             }
+        }
+
+        [Fact]
+        public void Centralizer_ReadsTheRecordersCardAlarm()
+        {
+            // The Alarm packet of 032's card check, as its CAlarm ticks it.
+            List<CDataStructure> listAlarm = null;
+            CAlarm alarm = new CAlarm();
+            alarm.m_evtTick += l => listAlarm = l;
+            alarm.SetStatus(CAlarm.eFlag.Alarm);
+            alarm.Close();
+            string strLog = Path.Combine(m_F.m_Sql.m_strRoot, "bin", "Log", "Telsa4Centralizer", "TCP_Client");
+            Func<int> errors = () => Directory.GetFiles(strLog, "*", SearchOption.AllDirectories)
+                .Sum(f => File.ReadAllLines(f).Count(s => s.Contains("Convert DataList to Binary, Alarm")));
+            int iBefore = errors();
+            ConcurrentQueue<string> received = new ConcurrentQueue<string>();
+            using (clsTcpClient popup = new clsTcpClient("127.0.0.1", 3022, ""))
+            {
+                popup.m_eventReceived += received.Enqueue;
+                Assert.True(WaitFor(() => popup.IsConnected));
+                Thread.Sleep(300);
+                m_F.m_Recorder.SendMsgToAllAuthenticationClient(m_F.Packet(108, ulong.MaxValue, -1, listAlarm.ToArray()));
+                // A packet relayed after it: the alarm has been read by then.
+                string strStop = m_F.Packet(100, 1, 2, new CDataStructure("RingStatus", "0", "Stop"), new CDataStructure("CallType", "0"), new CDataStructure("Color", "0"));
+                m_F.m_Recorder.SendMsgToAllAuthenticationClient(strStop);
+                Assert.True(WaitFor(() => received.Contains(m_cHeader + strStop)));
+            }
+            Thread.Sleep(2000);
+            Assert.Equal(iBefore, errors());
+        }
+
+        [Fact]
+        public void PhoneBook_LeavesOutDeletedContacts()
+        {
+            m_F.Sql("INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, chTel1, bDelete) VALUES (43, 'Reza', 'Karimi', '021 5566 7788', 1)");
+            string strError = "", strName = "";
+            int iId = 0, iPercent = 0;
+            TelsaPhoneBookFinder.enumPhoneType eType = TelsaPhoneBookFinder.enumPhoneType.VOIP;
+            Assert.False(new TelsaPhoneBookFinder.clsMain().Find(m_F.m_strConnection, "02155667788", ref strError, ref iId, ref strName, ref iPercent, ref eType), strName + strError);
         }
 
         [Fact]

@@ -164,8 +164,8 @@ namespace WelneNex.Tests
                 int iChannels = m_Fixture.m_Service.GetDeviceList().Sum(d => d.DeviceInfo.ReadVoiceChannelCount);
                 Assert.NotNull(client.Ask("Card:- | Service:- | TelsaRecorder | AllChannelCount | ?", s => s.EndsWith("| AllChannelCount | ChannelCount: " + iChannels)));
                 Assert.NotNull(client.Ask(m_cCard + " | Channel:- | TelsaRecorder | UsbInfo | ?", s => s.EndsWith("| UsbInfo | PipeCount: 3 | UsbId: 1")));
-                // Time: the day, both calendars' dates, the time and whether today is a holiday (the shipped calendar has none).
-                Assert.NotNull(client.Ask("Card:- | Service:- | TelsaRecorder | Time | ?", s => s.Contains("| Time | DayOfWeek: ") && s.Contains("| Year: " + DateTime.Now.Year) && s.EndsWith("| Holiday: No")));
+                // Time: today's weekday, both calendars' dates, the time and whether today is a holiday (the shipped calendar has none).
+                Assert.NotNull(client.Ask("Card:- | Service:- | TelsaRecorder | Time | ?", s => s.Contains("| Time | DayOfWeek: " + DateTime.Now.DayOfWeek + " |") && s.Contains("| Year: " + DateTime.Now.Year) && s.EndsWith("| Holiday: No")));
                 client.Send("Card:- | Service:- | TelsaRecorder | ServiceDebug | AddIOPacketCounter: On");
                 Assert.NotNull(client.Ask("Card:- | Service:- | TelsaRecorder | ServiceDebug | ?", s => s.EndsWith("| ServiceDebug | AddIOPacketCounter: On")));
                 client.Send("Card:- | Service:- | TelsaRecorder | ServiceDebug | AddIOPacketCounter: Off");
