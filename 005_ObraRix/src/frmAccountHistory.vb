@@ -14,7 +14,8 @@ Public Class frmAccountHistory
                    ") X ORDER BY X.FormDate")
         m_Params("@CPID") = CInt(Val(sCPId))
         Try
-            Text &= " " & New BravoVioClass.clsGenaral().GeneralQuery_asM(iUserId, sConnect, "SELECT chName + ' ' + chPFName AS M FROM tblIMS_CompanyPerson WHERE iId = " & CInt(Val(sCPId)))
+            Dim sName As String = New BravoVioClass.clsGenaral().GeneralQuery_asM(iUserId, sConnect, "SELECT chName + ' ' + chPFName AS M FROM tblIMS_CompanyPerson WHERE iId = " & CInt(Val(sCPId)))
+            If sName <> "Z1" AndAlso sName <> "Error" Then Text &= " " & sName
             LoadReport()
         Catch ex As Exception
             bug.Save(iUserId, sConnect, My.User.Name, "frmAccountHistory\New", "sCPId:" & sCPId, sSql, 7, 0, ex.Message, True, 0)

@@ -9,7 +9,7 @@ Namespace Norvivex4GeneralCdDes
         Inherits NorvivexModules.frmTableEditor
 
         Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sUserAccess As String, ByVal sKey As String)
-            MyBase.New(sConnect, iUserId, Caption(sKey), "tblIMS_" & sKey, "iCd", False, "iCd:کد,chDes:شرح")
+            MyBase.New(sConnect, iUserId, Caption(sKey), "tblIMS_" & sKey, "iCd", False, "iCd:کد,chDes:شرح", sUserAccess, "frm" & sKey)
             LoadTable()
         End Sub
 

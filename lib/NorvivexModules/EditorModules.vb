@@ -12,7 +12,7 @@ Namespace Norvivex3IMSSystemOptions
                        "iId:ردیف,iMaxFixQNo:حداکثر مالکیت دائم,sQAdminUserId:مدیران مالکیت,iQDays:روزهای مالکیت,chCompanyName:نام شرکت,chCompanyTel:تلفن شرکت," &
                        "chCompanyAddress:آدرس شرکت,chCompanyWebSite:سایت شرکت,chLate:دیرکرد صبح,iLateNo:تعداد دیرکرد,chEnd:پایان کار,chParticular:روز ویژه," &
                        "iKartSub:کسر نزدن کارت,iLateSub:کسر دیرکرد,iWorkRepSub:کسر گزارش کار,iWorkHour:ساعت کار ماهانه,iWorkHourSub:کسر ساعت کار," &
-                       "iInsuranceHour:ساعت بیمه,iInsurancePrice:مبلغ بیمه")
+                       "iInsuranceHour:ساعت بیمه,iInsurancePrice:مبلغ بیمه", sUserAccess)
             LoadTable()
         End Sub
     End Class
@@ -52,7 +52,7 @@ Namespace Norvivex3Debug
         Inherits NorvivexModules.frmTableEditor
 
         Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sUserAccess As String)
-            MyBase.New(sConnect, iUserId, "فرم پشتیبانی", "tblIMS_Debug", "iId", True, "iId:شماره,iCPId:شماره شرکت/شخص,chDate:تاریخ,chDes:مشکل,chAnswer:پاسخ,bDone:انجام شد")
+            MyBase.New(sConnect, iUserId, "فرم پشتیبانی", "tblIMS_Debug", "iId", True, "iId:شماره,iCPId:شماره شرکت/شخص,chDate:تاریخ,chDes:مشکل,chAnswer:پاسخ,bDone:انجام شد", sUserAccess)
             m_Default("iUserId") = iUserId
             m_Default("chDate") = PersianToday()
             LoadTable()
@@ -69,7 +69,7 @@ Namespace Norvivex3ProductDef
 
         Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sUserAccess As String)
             MyBase.New(sConnect, iUserId, "معرفی محصولات", "tblIMS_GroupComponentProduct", "iId", False,
-                       "iId:کد,iGroupCd:گروه,chName:نام,iType:نوع,chUnit:واحد,iPrice:قیمت,iMinCount:حداقل موجودی,iMaxDiscount:حداکثر تخفیف,chDes:شرح")
+                       "iId:کد,iGroupCd:گروه,chName:نام,iType:نوع,chUnit:واحد,iPrice:قیمت,iMinCount:حداقل موجودی,iMaxDiscount:حداکثر تخفیف,chDes:شرح", sUserAccess)
             LoadTable()
         End Sub
     End Class
@@ -85,7 +85,7 @@ Namespace Norvivex4Employment
 
         Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sUserAccess As String, ByVal iId As Integer)
             MyBase.New(sConnect, iUserId, If(iId = -1, "فرم استخدام", "بررسی فرم استخدام"), "tblIMS_Employment", "iId", True,
-                       "iId:شماره,chName:نام,chPFName:نام خانوادگی,chBirthDate:تاریخ تولد,chTel:تلفن,chEducation:تحصیلات,chJob:شغل درخواستی,chDate:تاریخ,chDes:توضیحات,iState:وضعیت")
+                       "iId:شماره,chName:نام,chPFName:نام خانوادگی,chBirthDate:تاریخ تولد,chTel:تلفن,chEducation:تحصیلات,chJob:شغل درخواستی,chDate:تاریخ,chDes:توضیحات,iState:وضعیت", sUserAccess, If(iId = -1, "frmEmploy1", "frmEmploy2"))
             m_Default("chDate") = PersianToday()
             m_Default("iState") = 0
             LoadTable()
@@ -106,7 +106,7 @@ Namespace Norvivex3Personnel
 
         Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sUserAccess As String)
             MyBase.New(sConnect, iUserId, "پرسنل شرکت", "tblIMS_Personnel", "iUserId", False,
-                       "iUserId:شماره شخص,chUserName:نام کاربری,bActive:فعال,iCompanyUnitCd:واحد,iFixQNo:مالکیت دائم,iEndWDate:تاریخ پایان کار")
+                       "iUserId:شماره شخص,chUserName:نام کاربری,bActive:فعال,iCompanyUnitCd:واحد,iFixQNo:مالکیت دائم,iEndWDate:تاریخ پایان کار", sUserAccess)
             LoadTable()
         End Sub
     End Class
@@ -120,7 +120,7 @@ Namespace Norvivex3Calendar
         Inherits NorvivexModules.frmTableEditor
 
         Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sUserAccess As String)
-            MyBase.New(sConnect, iUserId, "مناسبت های سال", "tblIMS_Calendar", "iId", True, "iId:ردیف,iYear:سال,chDate:تاریخ,bholiday:تعطیل,chDes:مناسبت")
+            MyBase.New(sConnect, iUserId, "مناسبت های سال", "tblIMS_Calendar", "iId", True, "iId:ردیف,iYear:سال,chDate:تاریخ,bholiday:تعطیل,chDes:مناسبت", sUserAccess)
             LoadTable()
         End Sub
     End Class

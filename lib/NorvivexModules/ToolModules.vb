@@ -115,6 +115,7 @@ Namespace Norvivex3DBManagement
             pnlButtons.Controls.Add(btnBackup)
             txtFile.BringToFront()
             txtFile.Text = IO.Path.Combine(IO.Path.GetTempPath(), New SqlConnectionStringBuilder(sConnect).InitialCatalog & ".bak")
+            btnBackup.Enabled = NorvivexModules.frmTableEditor.FullAccess(sUserAccess, "frmDBManagement")
             LoadReport()
         End Sub
 

@@ -25,9 +25,11 @@ Namespace NorvivexModules
         ''' <summary>
         ''' sColumns lists the columns shown, "name:header,name:header"; sKey is the key column (an IDENTITY one when
         ''' bIdentity, else the next number is given to new rows that leave it blank). The subclass fills m_Fixed and
-        ''' m_Default and then calls LoadTable.
+        ''' m_Default and then calls LoadTable. A user whose rights (sUserAccess) give neither full access nor the form
+        ''' sFormKey (the class's name when not given) sees the rows and adds, edits and deletes none.
         ''' </summary>
-        Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sCaption As String, ByVal sTable As String, ByVal sKey As String, ByVal bIdentity As Boolean, ByVal sColumns As String)
+        Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sCaption As String, ByVal sTable As String, ByVal sKey As String, ByVal bIdentity As Boolean, ByVal sColumns As String,
+                       Optional ByVal sUserAccess As String = Nothing, Optional ByVal sFormKey As String = Nothing)
             Me.sConnect = sConnect
             Me.iUserId = iUserId
             Me.sTable = sTable
@@ -36,7 +38,18 @@ Namespace NorvivexModules
             Me.sColumns = sColumns
             InitializeComponent()
             Text = sCaption
+            If Not FullAccess(sUserAccess, If(sFormKey, Me.GetType().Name)) Then
+                dgTable.ReadOnly = True : dgTable.AllowUserToAddRows = False : dgTable.AllowUserToDeleteRows = False : btnSave.Enabled = False
+            End If
         End Sub
+
+        ''' <summary>
+        ''' True when the user's rights give full access ("~bFullAccess|3") or the form sFormKey ("~sFormKey|"), as the office
+        ''' forms read them; a window given no rights (Nothing) is not limited.
+        ''' </summary>
+        Public Shared Function FullAccess(ByVal sUserAccess As String, ByVal sFormKey As String) As Boolean
+            Return sUserAccess Is Nothing OrElse InStr(sUserAccess, "~bFullAccess|3") <> 0 OrElse InStr(sUserAccess, "~" & sFormKey & "|") <> 0
+        End Function
 
         Private Sub InitializeComponent()
             dgTable = New DataGridView With {.Name = "dgTable", .Dock = DockStyle.Fill, .AllowUserToAddRows = True, .AllowUserToDeleteRows = True,
@@ -86,11 +99,18 @@ Namespace NorvivexModules
                 da.Fill(dt)
             End Using
             dgTable.DataSource = dt
+        End Sub
+
+        ''' <summary>
+        ''' The columns' captions and the identity column's ReadOnly, set whenever the grid builds its columns (Mono builds
+        ''' them again when the window is shown).
+        ''' </summary>
+        Private Sub dgTable_DataBindingComplete(ByVal sender As Object, ByVal e As DataGridViewBindingCompleteEventArgs) Handles dgTable.DataBindingComplete
             For Each c As String In sColumns.Split(","c)
                 Dim p() As String = c.Split(":"c)
-                If p.Length > 1 Then dgTable.Columns(p(0).Trim()).HeaderText = p(1)
+                If p.Length > 1 AndAlso dgTable.Columns.Contains(p(0).Trim()) Then dgTable.Columns(p(0).Trim()).HeaderText = p(1)
             Next
-            If bIdentity Then dgTable.Columns(sKey).ReadOnly = True
+            If bIdentity AndAlso dgTable.Columns.Contains(sKey) Then dgTable.Columns(sKey).ReadOnly = True
         End Sub
 
         ''' <summary>

@@ -1,5 +1,6 @@
 ' Norvivex4GeneralTree.frmTree: a text kept as a tree of sections (tblIMS_<name>: iId, iParentId, chDes), such as the
-' company's bylaw. The key names the table and the mode: "frmByLaw1" shows tblIMS_ByLaw, "frmByLaw2" edits it.
+' company's bylaw. The key names the table and the mode: "frmByLaw1" shows tblIMS_ByLaw, "frmByLaw2" edits it (with full access or
+' that form's right).
 Imports System.Data.SqlClient
 
 Namespace Norvivex4GeneralTree
@@ -21,7 +22,7 @@ Namespace Norvivex4GeneralTree
             Me.sConnect = sConnect
             Me.iUserId = iUserId
             sTable = "tblIMS_" & sKey.Substring(3).TrimEnd("0123456789".ToCharArray())
-            Dim bEdit As Boolean = sKey.EndsWith("2")
+            Dim bEdit As Boolean = sKey.EndsWith("2") AndAlso NorvivexModules.frmTableEditor.FullAccess(sUserAccess, sKey)
             tvTree = New TreeView With {.Name = "tvTree", .Dock = DockStyle.Left, .Width = 260, .HideSelection = False}
             txtDes = New TextBox With {.Name = "txtDes", .Dock = DockStyle.Fill, .Multiline = True, .ScrollBars = ScrollBars.Vertical, .ReadOnly = Not bEdit}
             btnNew = New Button With {.Name = "btnNew", .Text = "جدید", .Dock = DockStyle.Right}

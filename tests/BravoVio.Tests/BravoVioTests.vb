@@ -12,7 +12,6 @@ Public Class BravoVioTests
 
     Public Sub New(ByVal sql As clsSqlFixture)
         m_Sql = sql
-        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_CompanyPerson WHERE iId = 1) INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, bDelete) VALUES (1, N'علی', N'رضایی', 0)")
         m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_CompanyPerson WHERE iId = 2) INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, bDelete) VALUES (2, N'سارا', N'کریمی', 0)")
         m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_CompanyPerson WHERE iId = 5) INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, bDelete) VALUES (5, N'شرکت', N'نمونه', 0)")
         m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Tables WHERE iId = 1) INSERT INTO tblIMS_Tables (iId, chEFormName) VALUES (1, 'bFullAccess')")
@@ -29,9 +28,9 @@ Public Class BravoVioTests
     ''' <summary>
     ''' What clsMain.Main does after the licence check: the user's globals, g_mdi made and shown.
     ''' </summary>
-    Private Function NewMain() As BravoVio.mdiMain
+    Private Function NewMain(Optional ByVal iUser As Integer = 1) As BravoVio.mdiMain
         Dim m As Type = GetType(BravoVio.mdiMain).Assembly.GetType("BravoVio.mdlBravoVio")
-        m.GetField("iUserId").SetValue(Nothing, 1)
+        m.GetField("iUserId").SetValue(Nothing, iUser)
         m.GetField("sConnect").SetValue(Nothing, m_Sql.Connect)
         m.GetField("chUserName").SetValue(Nothing, New BravoVioClass.clsGenaral().GeneralQuery_asM(1, m_Sql.Connect, "select chName + ' ' + chPFName M from tblIMS_CompanyPerson where iId=1"))
         m.GetField("sUserName").SetValue(Nothing, "admin")
@@ -120,7 +119,7 @@ Public Class BravoVioTests
 
     <Fact>
     Public Sub CodeDescriptionList_AddsEditsAndDeletesARow()
-        Dim frm As New Norvivex4GeneralCdDes.frm2(m_Sql.Connect, 1, "", "City")
+        Dim frm As New Norvivex4GeneralCdDes.frm2(m_Sql.Connect, 1, "~frmCity|1", "City")
         frm.Show()
         Dim dt As DataTable = CType(CType(frm.Controls.Find("dgTable", True)(0), DataGridView).DataSource, DataTable)
         Dim btnSave As Button = CType(frm.Controls.Find("btnSave", True)(0), Button)
@@ -138,6 +137,36 @@ Public Class BravoVioTests
         dt.Rows(0).Delete()
         btnSave.PerformClick()
         Assert.Equal(0, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_City")))
+    End Sub
+
+    Private Shared Function Grid(ByVal frm As Form) As DataGridView
+        Return CType(frm.ActiveMdiChild.Controls.Find("dgTable", True)(0), DataGridView)
+    End Function
+
+    <Fact>
+    Public Sub Modules_OfAUserWithoutTheirRight_ListButAddEditAndDeleteNothing_NorBackUp()
+        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Tables WHERE iId = 2) INSERT INTO tblIMS_Tables (iId, chEFormName) VALUES (2, 'frmCity')")
+        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_PersonnelAccess WHERE iUserId = 2) INSERT INTO tblIMS_PersonnelAccess (iUserId, iFormId, iAccess) VALUES (2, 2, 1)")
+        Dim frm As BravoVio.mdiMain = NewMain(2)
+        Item(frm, "toolCity").PerformClick()
+        Assert.Equal({True, True, False}, {Grid(frm).AllowUserToAddRows, Grid(frm).AllowUserToDeleteRows, Grid(frm).ReadOnly})
+        Item(frm, "toolProvince").PerformClick()
+        Assert.Equal({False, False, True}, {Grid(frm).AllowUserToAddRows, Grid(frm).AllowUserToDeleteRows, Grid(frm).ReadOnly})
+        Assert.False(frm.ActiveMdiChild.Controls.Find("btnSave", True)(0).Enabled)
+        Item(frm, "toolDBManage").PerformClick()
+        Assert.False(frm.ActiveMdiChild.Controls.Find("btnBackup", True)(0).Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub Editors_ShownInTheMainWindow_KeepTheirCaptionsAndReadOnlyIdentity()
+        Dim frm As BravoVio.mdiMain = NewMain()
+        Item(frm, "toolCity").PerformClick()
+        Application.DoEvents()
+        Assert.Equal({"کد", "شرح"}, Grid(frm).Columns.Cast(Of DataGridViewColumn).Select(Function(c) c.HeaderText))
+        Item(frm, "toolCalendar").PerformClick()
+        Application.DoEvents()
+        Assert.Equal("ردیف", Grid(frm).Columns("iId").HeaderText)
+        Assert.True(Grid(frm).Columns("iId").ReadOnly)
     End Sub
 
     <Fact>
@@ -166,10 +195,10 @@ Public Class BravoVioTests
     <Fact>
     Public Sub BravoVioClass_ReturnConventions()
         Dim g As New BravoVioClass.clsGenaral
-        Assert.Equal("علی رضایی", g.GeneralQuery_asM(1, m_Sql.Connect, "select chName + ' ' + chPFName M from tblIMS_CompanyPerson where iId=1"))
+        Assert.Equal("ADMIN ", g.GeneralQuery_asM(1, m_Sql.Connect, "select chName + ' ' + chPFName M from tblIMS_CompanyPerson where iId=1"))
         Assert.Equal("Z1", g.GeneralQuery_asM(1, m_Sql.Connect, "select chName M from tblIMS_CompanyPerson where iId=-7"))
         Assert.Equal("1~2~5~", g.GeneralQuery_asM(1, m_Sql.Connect, "select iId M1 from tblIMS_CompanyPerson where iId in (1,2,5) order by iId", -1))
-        Assert.Equal("1|علی~2|سارا~", g.GeneralQuery_asM(1, m_Sql.Connect, "select iId M1, chName M2 from tblIMS_CompanyPerson where iId in (1,2) order by iId", 2))
+        Assert.Equal("1|ADMIN~2|سارا~", g.GeneralQuery_asM(1, m_Sql.Connect, "select iId M1, chName M2 from tblIMS_CompanyPerson where iId in (1,2) order by iId", 2))
         Dim iBugs As Integer = BugCount()
         Assert.Equal("Error", g.GeneralQuery_asM(1, m_Sql.Connect, "select M from tblNoSuchTable"))
         Assert.Equal(iBugs + 1, BugCount())

@@ -12,7 +12,7 @@ Public Class OfficeFormsTests
 
     Public Sub New(ByVal sql As clsSqlFixture)
         m_Sql = sql
-        For Each s As String In {"1, N'علی', N'رضایی', 0, 0", "2, N'سارا', N'کریمی', 0, 0", "5, N'شرکت', N'نمونه', 1, 0", "6, N'فروشگاه', N'آلفا', 1, 0"}
+        For Each s As String In {"2, N'سارا', N'کریمی', 0, 0", "5, N'شرکت', N'نمونه', 1, 0", "6, N'فروشگاه', N'آلفا', 1, 0"}
             m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_CompanyPerson WHERE iId = " & s.Split(","c)(0) & ") INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, bC, bDelete) VALUES (" & s & ")")
         Next
         For Each s As String In {"1, 'admin', 1, 5", "2, NULL, 1, 7"}
@@ -55,7 +55,7 @@ Public Class OfficeFormsTests
         cmbMonth.SelectedIndex = 0
         cmbPSelect.SelectedIndex = 1
         CType(Field(frm, "cmbUCd"), ComboBox).SelectedItem = "1"
-        Assert.Equal("علی رضایی", cmbU.SelectedItem)
+        Assert.Equal("ADMIN ", cmbU.SelectedItem)
         Assert.Equal("5", CType(Field(frm, "txtKartNumber"), TextBox).Text)
         Assert.Equal(1, dgTime.Rows.Cast(Of DataGridViewRow).Count(Function(r) Not r.IsNewRow))
         Assert.Equal({"1403/01/05", "08:00", "16:30", "8:30"}, {"chDate", "chIn", "chOut", "chDef"}.Select(Function(c) dgTime.Rows(0).Cells(c).Value.ToString()))
@@ -112,6 +112,7 @@ Public Class OfficeFormsTests
         Dim rows = CType(h.Controls.Find("dgReport", True)(0), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CInt(r.Cells(3).Value)).ToArray()
         Assert.Equal({1000, -300}, rows)
         Assert.Contains("شرکت نمونه", h.Text)
+        Assert.Equal("گردش حساب", New ObraRix.frmAccountHistory(m_Sql.Connect, 1, "pw", "999").Text)
     End Sub
 
     <Fact>

@@ -2456,6 +2456,10 @@ GO
 IF NOT EXISTS (SELECT * FROM [dbo].[User] WHERE [Id] = 1)
 INSERT INTO [dbo].[User] ([Id], [NickName], [Password], [iLevel]) VALUES (1, N'ADMIN', NULL, 2)
 GO
+-- ADMIN's person row: the office programs find a user's name and the owner of a customer (tblIMS_Quarantine.iPId) by it.
+IF NOT EXISTS (SELECT * FROM [dbo].[tblIMS_CompanyPerson] WHERE [iId] = 1)
+INSERT INTO [dbo].[tblIMS_CompanyPerson] ([iId], [chName], [chPFName], [bC], [iUserId], [bDelete]) VALUES (1, N'ADMIN', N'', 0, 1, 0)
+GO
 
 -- Issue 9 (037 JalroTro): the alarms of TelsaAlarm.clsMain.NewAlarm, and the helper programs JalroTro starts.
 -- TF_Alarm: an alarm to the user: its kind, the program that raised it, the text, a parameter and the action of its Run button.
