@@ -74,7 +74,7 @@ namespace DallaNor.Tests
             Rows("NorvivexCo_v0", "ALTER TABLE tblIMS_City ADD chOld nvarchar(40) NULL");
             Rows("NorvivexCo_v0", "CREATE TABLE tblOldThing (iId int NOT NULL, chDes nvarchar(50) NULL, nPrice decimal(18,2) NULL, CONSTRAINT PK_tblOldThing PRIMARY KEY (iId))");
             Rows("NorvivexCo_v0", "INSERT INTO tblIMS_City (iCd, chDes) VALUES (1, 'Tehran'), (2, 'Shiraz')");
-            Rows("NorvivexCo_v0", "INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, iCId, iCityCd, bC, chTel1) VALUES (10, 'Acme', '', 0, 2, 1, '021 555'), (11, 'Ahmadi', 'Ali', 10, 1, 0, NULL), (12, '', '', 0, 1, 0, NULL)");
+            Rows("NorvivexCo_v0", "DELETE FROM tblIMS_CompanyPerson; INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, iCId, iCityCd, bC, chTel1) VALUES (10, 'Acme', '', 0, 2, 1, '021 555'), (11, 'Ahmadi', 'Ali', 10, 1, 0, NULL), (12, '', '', 0, 1, 0, NULL)");
             Rows("NorvivexCo_v0", "INSERT INTO SecurityCartable (CartableName, Virtual, creator) VALUES ('Sales', 1, '1'), ('Fax', 0, '1')");
             Rows("NorvivexCo", "INSERT INTO tblIMS_City (iCd, chDes) VALUES (5, 'Tehran')");
 
@@ -89,8 +89,8 @@ namespace DallaNor.Tests
             Assert.Equal(new[] { "PK_tblOldThing|PRIMARY KEY" }, Rows("NorvivexCo", "SELECT CONSTRAINT_NAME, CONSTRAINT_TYPE FROM INFORMATION_SCHEMA.TABLE_CONSTRAINTS WHERE TABLE_NAME = 'tblOldThing'"));
             // Tehran is there already: only Shiraz comes over, with the next code.
             Assert.Equal(new[] { "5|Tehran", "6|Shiraz" }, Rows("NorvivexCo", "SELECT iCd, chDes FROM tblIMS_City ORDER BY iCd"));
-            // New ids from 1; the parent and the cities remapped; the nameless row is left.
-            Assert.Equal(new[] { "1|Acme|0|6|021 555", "2|Ahmadi|1|5|" }, Rows("NorvivexCo", "SELECT iId, chName, iCId, iCityCd, chTel1 FROM tblIMS_CompanyPerson ORDER BY iId"));
+            // New ids after ADMIN's row; the parent and the cities remapped; the nameless row is left.
+            Assert.Equal(new[] { "1|ADMIN|||", "2|Acme|0|6|021 555", "3|Ahmadi|2|5|" }, Rows("NorvivexCo", "SELECT iId, chName, iCId, iCityCd, chTel1 FROM tblIMS_CompanyPerson ORDER BY iId"));
             Assert.Equal(new[] { "Sales|True" }, Rows("NorvivexCo", "SELECT CartableName, Virtual FROM SecurityCartable"));
         }
 
