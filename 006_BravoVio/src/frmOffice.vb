@@ -21,7 +21,7 @@ Public Class frmInternalTel
     Inherits NorvivexModules.frmTableEditor
 
     Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sUserAccess As String)
-        MyBase.New(sConnect, iUserId, "داخلی پرسنل", "tblIMS_PersonnelInternalTel", "iId", True, "iId:ردیف,iUserId:شماره شخص,chTel:داخلی")
+        MyBase.New(sConnect, iUserId, "داخلی پرسنل", "tblIMS_PersonnelInternalTel", "iId", True, "iId:ردیف,iUserId:شماره شخص,chTel:داخلی", sUserAccess)
         LoadTable()
     End Sub
 End Class
@@ -47,7 +47,7 @@ Public Class frmMeeting
     Inherits NorvivexModules.frmTableEditor
 
     Public Sub New(ByVal sConnect As String, ByVal iUserId As Integer, ByVal sUserAccess As String)
-        MyBase.New(sConnect, iUserId, "تعیین مدت زمان جلسه", "tblIMS_Meeting", "iId", True, "iId:ردیف,iCPId:شماره شرکت/شخص,chDate:تاریخ,chStartTime:شروع,iMinutes:مدت (دقیقه),chDes:شرح")
+        MyBase.New(sConnect, iUserId, "تعیین مدت زمان جلسه", "tblIMS_Meeting", "iId", True, "iId:ردیف,iCPId:شماره شرکت/شخص,chDate:تاریخ,chStartTime:شروع,iMinutes:مدت (دقیقه),chDes:شرح", sUserAccess)
         m_Default("iUserId") = iUserId
         m_Default("chDate") = PersianToday()
         LoadTable()
