@@ -15,9 +15,8 @@ Public Class OfficeFormsTests
         For Each s As String In {"2, N'سارا', N'کریمی', 0, 0", "5, N'شرکت', N'نمونه', 1, 0", "6, N'فروشگاه', N'آلفا', 1, 0"}
             m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_CompanyPerson WHERE iId = " & s.Split(","c)(0) & ") INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, bC, bDelete) VALUES (" & s & ")")
         Next
-        For Each s As String In {"1, 'admin', 1, 5", "2, NULL, 1, 7"}
-            m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Personnel WHERE iUserId = " & s.Split(","c)(0) & ") INSERT INTO tblIMS_Personnel (iUserId, chUserName, bActive, iKartNo) VALUES (" & s & ")")
-        Next
+        m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Personnel WHERE iUserId = 2) INSERT INTO tblIMS_Personnel (iUserId, chUserName, bActive, iKartNo) VALUES (2, NULL, 1, 7)")
+        m_Sql.Execute("UPDATE tblIMS_Personnel SET iKartNo = 5 WHERE iUserId = 1")
         m_Sql.Execute("UPDATE [User] SET Password = 'pw' WHERE Id = 1")
     End Sub
 

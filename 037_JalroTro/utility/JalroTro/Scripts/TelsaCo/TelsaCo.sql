@@ -2460,6 +2460,10 @@ GO
 IF NOT EXISTS (SELECT * FROM [dbo].[tblIMS_CompanyPerson] WHERE [iId] = 1)
 INSERT INTO [dbo].[tblIMS_CompanyPerson] ([iId], [chName], [chPFName], [bC], [iUserId], [bDelete]) VALUES (1, N'ADMIN', N'', 0, 1, 0)
 GO
+-- and the staff row that lists ADMIN as active staff with a login (007's staff lists).
+IF NOT EXISTS (SELECT * FROM [dbo].[tblIMS_Personnel] WHERE [iUserId] = 1)
+INSERT INTO [dbo].[tblIMS_Personnel] ([iUserId], [chUserName], [bActive]) VALUES (1, N'ADMIN', 1)
+GO
 
 -- Issue 9 (037 JalroTro): the alarms of TelsaAlarm.clsMain.NewAlarm, and the helper programs JalroTro starts.
 -- TF_Alarm: an alarm to the user: its kind, the program that raised it, the text, a parameter and the action of its Run button.
