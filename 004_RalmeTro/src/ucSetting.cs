@@ -149,6 +149,8 @@ namespace RalmeTro
                     ucSerialPort s = new ucSerialPort(strComputerName, m_bIsActive == 1, arrRow[i].m_strId, iError, m_strPortName, m_iDataBit, m_iStopBit, m_iHandShake, m_iBaudRate, m_iParity, m_iDtr, m_iRts);
                     tcSerialPort.TabPages[0].Controls.Add(s);
                     m_arrSerialPort.Add(s);
+                    // Mono lays out an inserted page only when the selection changes.
+                    tcSerialPort.SelectedIndex = -1;
                     tcSerialPort.SelectedIndex = 0;
 
                 }
@@ -168,6 +170,7 @@ namespace RalmeTro
                     ucTcp s = new ucTcp(strComputerName, m_bIsActive == 1, iError, arrRow[i].m_strId, m_strIP, m_strPort, m_strPassword);
                     tcTcp.TabPages[0].Controls.Add(s);
                     m_arrTcp.Add(s);
+                    tcTcp.SelectedIndex = -1;
                     tcTcp.SelectedIndex = 0;
 
 
@@ -253,6 +256,7 @@ namespace RalmeTro
         {
             tcSerialPort.TabPages.Insert(0, "SerialPort");
             tcSerialPort.TabPages[0].Controls.Add(s);
+            tcSerialPort.SelectedIndex = -1;
             tcSerialPort.SelectedIndex = 0;
         }
 
@@ -316,6 +320,7 @@ namespace RalmeTro
 
             tcTcp.TabPages.Insert(0, "Tcp");
             tcTcp.TabPages[0].Controls.Add(t);
+            tcTcp.SelectedIndex = -1;
             tcTcp.SelectedIndex = 0;
         }
 

@@ -74,6 +74,11 @@ namespace TelsaCallCenterDecoderEngine
                     else if (strToken == "RING") msg.m_iRing = ToSeconds(strValue);
                     else if (strToken == "DURATION") msg.m_iDuration = ToSeconds(strValue);
                 }
+                if (msg.m_iStartDate < 0 || msg.m_iStartTime < 0)
+                {
+                    m_Log?.AddReportLog("No date or time in " + strRawMessage, 1, 3);
+                    return new clsDecodedMessage();
+                }
                 msg.m_iDirection = format["iDirection"] == DBNull.Value ? 0 : Convert.ToInt32(format["iDirection"]);
                 msg.m_bIsTransfer = Has(arrFields, Text(format, "chTransfer"));
                 msg.m_bIsInternal = Has(arrFields, Text(format, "chInternal"));
@@ -112,20 +117,20 @@ namespace TelsaCallCenterDecoderEngine
                            .Select(s => new string(s.Where(char.IsDigit).ToArray())).Where(s => s.Length > 0).Select(int.Parse).ToArray();
         }
 
-        /// <summary>"25/06/01" with order "ymd" gives 20250601; a two-digit year is of this century.</summary>
+        /// <summary>"25/06/01" with order "ymd" gives 20250601; a two-digit year is of this century; text that is not a date gives -1.</summary>
         static int ToDate(string strValue, string strOrder)
         {
             int[] arr = Numbers(strValue);
-            if (arr.Length != 3 || strOrder.Length != 3) return 0;
+            if (arr.Length != 3 || strOrder.Length != 3) return -1;
             int iYear = arr[strOrder.IndexOf('y')], iMonth = arr[strOrder.IndexOf('m')], iDay = arr[strOrder.IndexOf('d')];
             return (iYear < 100 ? iYear + 2000 : iYear) * 10000 + iMonth * 100 + iDay;
         }
 
-        /// <summary>"09:05AM" gives 90500, "01:30:15PM" 133015.</summary>
+        /// <summary>"09:05AM" gives 90500, "01:30:15PM" 133015; text that is not a time gives -1.</summary>
         static int ToTime(string strValue)
         {
             int[] arr = Numbers(strValue);
-            if (arr.Length < 2) return 0;
+            if (arr.Length < 2) return -1;
             int iHour = arr[0] % 12 + (strValue.ToUpper().EndsWith("PM") ? 12 : strValue.ToUpper().EndsWith("AM") ? 0 : arr[0] / 12 * 12);
             return iHour * 10000 + arr[1] * 100 + (arr.Length > 2 ? arr[2] : 0);
         }

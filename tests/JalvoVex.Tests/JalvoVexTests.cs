@@ -55,9 +55,10 @@ namespace JalvoVex.Tests
             using (clsConsole raw = new clsConsole(3023, "telsa"))
             using (clsConsole popup = new clsConsole(4023, "telsa"))
             {
-                m_Fx.Pbx("-serial " + m_Fx.Pty("A"), "25/06/01 09:05AM  101 01 <I>02188776655        0'05 00:01'10", "25/06/01 09:12AM  102 02 09121234567                00:02'31");
+                m_Fx.Pbx("-serial " + m_Fx.Pty("A"), "#### PBX BUFFER ERR @@ garbage", "25/06/01 09:05AM  101 01 <I>02188776655        0'05 00:01'10", "25/06/01 09:12AM  102 02 09121234567                00:02'31");
                 Assert.True(clsJalvoVexFixture.WaitFor(() => popup.Has("CallNumber = 09121234567")));
                 Assert.Equal(2, Convert.ToInt32(m_Fx.Scalar("SELECT COUNT(*) FROM CallCenterMessage WHERE ServerName = '" + m_Fx.m_strSerialId + "' AND Status = 0 AND StartDate = 20250601 AND Co IN ('01', '02')")));
+                Assert.Equal(2, Convert.ToInt32(m_Fx.Scalar("SELECT Status FROM CallCenterMessage WHERE RawMessage LIKE '####%' AND Ext = '' AND StartDate = 0")));
                 Assert.Contains(m_Fx.m_strSerialId + "||25/06/01 09:12AM  102 02 09121234567                00:02'31", raw.Lines);
                 string strIncoming = popup.Lines.Single(l => l.Contains("CallerId = 02188776655"));
                 Assert.Contains("Id = " + m_Fx.m_strSerialId + " | Name = " + m_Fx.Pty("B") + " | Date = 20250601 | Time = 90500 | Co = 01 | Ext = 101 |", strIncoming);
