@@ -161,6 +161,7 @@ namespace JalvoVex.Tests
                 Assert.True(clsJalvoVexFixture.WaitFor(() => arrSerial.Count > 0));
                 ucSerialPort serial = arrSerial.Single(s => s.RecordId == m_Fx.m_strSerialId);
                 Assert.Equal(new object[] { m_Fx.Pty("B"), 9600, 8, 2, 1, 1 }, new object[] { serial.GetPortName(), serial.GetBaudRate(), serial.GetDataBit(), serial.GetParity(), serial.GetStopBit(), serial.Sequence });
+                Assert.True(serial.Visible);
 
                 ucSetting.RaisedSendGetPort();
                 ComboBox cmbPort = Field<ComboBox>(serial, "cmbPort");
@@ -188,6 +189,7 @@ namespace JalvoVex.Tests
                 Field<Button>(uc, "btnLoadFromFile").PerformClick();
                 Assert.Equal(iTcpTabs, tcTcp.TabPages.Count);
                 Assert.Equal("2300", arrTcp.Single(t => t.RecordId == tcp.RecordId).Controls.Find("txtBoxPort", true)[0].Text);
+                Assert.True(arrTcp.Last().Visible);
             }
             finally
             {
