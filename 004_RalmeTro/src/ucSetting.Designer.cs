@@ -137,6 +137,7 @@ namespace RalmeTro
             // 
             this.AutoScaleDimensions = new System.Drawing.SizeF(6F, 13F);
             this.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font;
+            this.AutoScroll = true;
             this.Controls.Add(this.btnLoadFromFile);
             this.Controls.Add(this.btnSave);
             this.Controls.Add(this.gBoxTcp);

@@ -214,6 +214,14 @@ namespace RalmeTro
             ucSetting.m_eventSendGetPorts += new ucSetting.SendGetPortsHandler(OnSendGetPorts);
         }
 
+        /// <summary>
+        /// 023's settings dialog makes the page without arguments: it works on the suite's stored
+        /// connection (011's Config file).
+        /// </summary>
+        public ucSetting() : this(new ZendeZa.clsXmlSearch().GetLastConnectionString())
+        {
+        }
+
         #endregion Constructors
 
 

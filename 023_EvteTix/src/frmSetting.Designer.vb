@@ -175,7 +175,7 @@ Partial Class frmSetting
         Me.tpCallCenterMsgFilter = New System.Windows.Forms.TabPage
         Me.dgvCallCenterMsgFilter = New System.Windows.Forms.DataGridView
         Me.tbPhysicalLayerSetting = New System.Windows.Forms.TabPage
-        Me.UcPhysicalLayerSetting1 = New SelreDor.ucPhysicalLayerSetting
+        Me.UcPhysicalLayerSetting1 = New RalmeTro.ucSetting
         Me.btnCCRefresh = New System.Windows.Forms.Button
         Me.chkCCAutoAdjust = New System.Windows.Forms.CheckBox
         Me.gbCallCenter = New System.Windows.Forms.GroupBox

@@ -17,7 +17,7 @@ Partial Public Class frmSetting
     Friend WithEvents tpCallCenterMsgFilter As System.Windows.Forms.TabPage
     Friend WithEvents dgvCallCenterMsgFilter As System.Windows.Forms.DataGridView
     Friend WithEvents tbPhysicalLayerSetting As System.Windows.Forms.TabPage
-    Friend WithEvents UcPhysicalLayerSetting1 As SelreDor.ucPhysicalLayerSetting
+    Friend WithEvents UcPhysicalLayerSetting1 As RalmeTro.ucSetting
     ''' <summary>
     ''' When a cell has no image, the column shows its NullValue, which by default is an error glyph
     ''' rather than a blank.

@@ -240,6 +240,27 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
+    Public Sub PhysicalLayerPage_ShowsTheStoredLinks_AndSavesAChangedOne()
+        ' A TCP link of 002 as 004 stores it; the page finds it through the stored connection (011).
+        Dim sId As String = Guid.NewGuid().ToString()
+        Call New MSITelsaCoDBMng.clsCallCenterPhysicalLayer(m_sCs).IfExistUpdateElseInsert(sId, "TcpIp", "127.0.0.1", Environment.MachineName)
+        Dim gs As New MSITelsaCoDBMng.clsGeneralSetting(m_sCs)
+        gs.NewIntSetting("f878b3b0-d4c4-4ec4-9d56-3c521e2ee6d5", 1, sId, 1)
+        gs.NewIntSetting("8550bf24-628a-424e-b763-570ff662b617", 2300, sId, 1)
+        gs.IfExistUpdateElseInsertStrValue_WithoutEncription("164956ae-7302-496b-90b1-093defa2c551", "PCCSMDR", sId, 1)
+
+        Dim f As frmSetting = OpenSetting()
+        Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpCallCenter")
+        Find(Of TabControl)(f, "tcCC").SelectedTab = Find(Of TabPage)(f, "tbPhysicalLayerSetting")
+        Assert.True(WaitFor(Function() f.Controls.Find("txtBoxPort", True).Any(Function(c) c.Visible AndAlso c.Text = "2300") AndAlso Not Busy(f)))
+        Find(Of TextBox)(f, "txtBoxPort").Text = "2400"
+        Dim iDialogs As Integer = m_iDialogs
+        Click(Find(Of Button)(f, "btnSave"))
+        Assert.True(WaitFor(Function() m_iDialogs > iDialogs))
+        Assert.Equal(2400, CInt(m_db.Execute("SELECT [IntValue] FROM [GeneralSetting] WHERE [SettingId] = '8550bf24-628a-424e-b763-570ff662b617' AND [Pointer] = @Id", "@Id", sId)))
+    End Sub
+
+    <Fact>
     Public Sub Help_ShowsTheRecordServers_GreenWhenOnTheNetwork()
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (40, 'RECON', '127.0.0.1', 1)")
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (41, 'RECOFF', '127.0.0.1', 2)")

@@ -36,6 +36,8 @@ Public Class clsSqlFixture
         Dim drain As New Thread(Sub() m_Process.StandardOutput.ReadToEnd()) With {.IsBackground = True}
         drain.Start()
         m_sConnectionString = "Data Source=127.0.0.1," & iPort & ";Initial Catalog=NorvivexCo;User Id=sa;Password=x;Pooling=false"
+        ' 023's physical-layer page (004's ucSetting) works on the suite's stored connection.
+        Call New ZendeZa.clsXmlSearch().SetLastConnectionString(m_sConnectionString, "")
     End Sub
 
     Public Function Execute(ByVal sSql As String, ByVal ParamArray arrNameValue() As Object) As Object
