@@ -55,9 +55,10 @@ namespace JalvoVex.Tests
             using (clsConsole raw = new clsConsole(3023, "telsa"))
             using (clsConsole popup = new clsConsole(4023, "telsa"))
             {
-                m_Fx.Pbx("-serial " + m_Fx.Pty("A"), "25/06/01 09:05AM  101 01 <I>02188776655        0'05 00:01'10", "25/06/01 09:12AM  102 02 09121234567                00:02'31");
+                m_Fx.Pbx("-serial " + m_Fx.Pty("A"), "#### PBX BUFFER ERR @@ garbage", "25/06/01 09:05AM  101 01 <I>02188776655        0'05 00:01'10", "25/06/01 09:12AM  102 02 09121234567                00:02'31");
                 Assert.True(clsJalvoVexFixture.WaitFor(() => popup.Has("CallNumber = 09121234567")));
                 Assert.Equal(2, Convert.ToInt32(m_Fx.Scalar("SELECT COUNT(*) FROM CallCenterMessage WHERE ServerName = '" + m_Fx.m_strSerialId + "' AND Status = 0 AND StartDate = 20250601 AND Co IN ('01', '02')")));
+                Assert.Equal(2, Convert.ToInt32(m_Fx.Scalar("SELECT Status FROM CallCenterMessage WHERE RawMessage LIKE '####%' AND Ext = '' AND StartDate = 0")));
                 Assert.Contains(m_Fx.m_strSerialId + "||25/06/01 09:12AM  102 02 09121234567                00:02'31", raw.Lines);
                 string strIncoming = popup.Lines.Single(l => l.Contains("CallerId = 02188776655"));
                 Assert.Contains("Id = " + m_Fx.m_strSerialId + " | Name = " + m_Fx.Pty("B") + " | Date = 20250601 | Time = 90500 | Co = 01 | Ext = 101 |", strIncoming);
@@ -160,6 +161,7 @@ namespace JalvoVex.Tests
                 Assert.True(clsJalvoVexFixture.WaitFor(() => arrSerial.Count > 0));
                 ucSerialPort serial = arrSerial.Single(s => s.RecordId == m_Fx.m_strSerialId);
                 Assert.Equal(new object[] { m_Fx.Pty("B"), 9600, 8, 2, 1, 1 }, new object[] { serial.GetPortName(), serial.GetBaudRate(), serial.GetDataBit(), serial.GetParity(), serial.GetStopBit(), serial.Sequence });
+                Assert.True(serial.Visible);
 
                 ucSetting.RaisedSendGetPort();
                 ComboBox cmbPort = Field<ComboBox>(serial, "cmbPort");
@@ -187,6 +189,7 @@ namespace JalvoVex.Tests
                 Field<Button>(uc, "btnLoadFromFile").PerformClick();
                 Assert.Equal(iTcpTabs, tcTcp.TabPages.Count);
                 Assert.Equal("2300", arrTcp.Single(t => t.RecordId == tcp.RecordId).Controls.Find("txtBoxPort", true)[0].Text);
+                Assert.True(arrTcp.Last().Visible);
             }
             finally
             {
