@@ -708,13 +708,10 @@ namespace JalroTro
             {
                 string strProjectNameWithoutExe = strProject.Substring(0, strProject.Length - 4);
 
-                // Reading the name of a process that ends meanwhile throws: the lookup by name passes over it.
-                var process = Process.GetProcessesByName(strProjectNameWithoutExe);
-                foreach (Process process1 in process)
-                {
-                    m_LogFile.AddReportLog(process1.ProcessName + " was existed so it is killed.", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
-                    process1.Kill();
-                }
+                // The running copy is the one this service started: under Mono every helper is a mono process, which no lookup by name finds.
+                clsProcess qProject = m_qProjects.Find(p => p.GetName() == strProject);
+                if (qProject != null)
+                    qProject.Stop();
                 MSITelsaCoDBMng.clsGeneralSetting generalSetting = new MSITelsaCoDBMng.clsGeneralSetting(m_strTelsaCoConnectionString);
 
                 bool bEnable = false;
@@ -774,8 +771,8 @@ namespace JalroTro
                         }
                         if (bCanStart)
                         {
-                            clsProcess qProject = new clsProcess(strProject, m_strTelsaCoConnectionString);
-                            m_qProjects.Add(qProject);
+                            if (qProject == null)
+                                m_qProjects.Add(qProject = new clsProcess(strProject, m_strTelsaCoConnectionString));
                             qProject.Start();
                             m_LogFile.AddReportLog(strProject + " is started", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
                         }

@@ -142,7 +142,7 @@ public class JalroTroJobTests : IClassFixture<clsSqlServerFixture>
             string strMessage = "";
             List<string> lstPrograms = read(eCommandType.TelsaFramework_ReadSubservice, "d84c0025-1008-4a22-80f7-dcea552f78d3", "")
                 .Select(id => new MSITelsaCoDBMng.clsTelsaFramWork(m_strCs).GetRow("TelsaFrameWork", id, ref strMessage).m_strData).OrderBy(s => s).ToList();
-            Assert.Equal(new[] { "AllaRo.exe", "JalvoVex.exe", "Telsa4Centralizer.exe", "TelsaAiServer.exe", "TelsaFaxDetection.exe" }, lstPrograms);
+            Assert.Equal(new[] { "AllaRo.exe", "Telsa4Centralizer.exe", "TelsaAiServer.exe" }, lstPrograms);
         }
         finally { main.Close(); }
     }

@@ -6,21 +6,22 @@ using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
+using System.Text.RegularExpressions;
 using System.Threading;
 using MSITelsaCoDBMng.Tests;
 using Xunit;
 
 /// <summary>
 /// JalroTro.exe run as a service by mono-service, from an installed copy of bin/ (its own update file, Config,
-/// logs and ../TelsaDB), against the SQL stand-in. The helper program it starts is the SQL stand-in's exe under
-/// the name of 009 (Telsa4Centralizer.exe, a row of the schema), listening on a port of its own.
+/// logs and ../TelsaDB), against the SQL stand-in. The helper programs it starts are the SQL stand-in's exe under
+/// the names of 009 and 034 (Telsa4Centralizer.exe, AllaRo.exe, rows of the schema), each listening on a port of its own.
 /// </summary>
 public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposable
 {
     readonly clsSqlServerFixture m_Sql;
     readonly string m_strRoot = Path.Combine(Path.GetTempPath(), "JalroTro.Tests." + Guid.NewGuid().ToString("N"));
     readonly string m_strBin, m_strConnection;
-    readonly int m_iChildPort = TestUtil.FreePort();
+    readonly int m_iChildPort = TestUtil.FreePort(), m_iAllaRoPort = TestUtil.FreePort();
     Process m_Service;
 
     public JalroTroServiceTests(clsSqlServerFixture sql)
@@ -47,9 +48,12 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
         // As README: the connection string goes in through 011's SetLastConnectionString (into a file that exists).
         File.WriteAllText(Path.Combine(m_strBin, "Config", "JalroTro.xml"), "<Config><ServerCongig><ConnectionString /></ServerCongig></Config>");
         Csharp("string e = \"\"; new ZendeZa.clsXmlSearch().SetLastConnectionString(\"" + m_strConnection + "\", ref e);", "ZendeZa.dll");
-        File.Copy(Path.Combine(strBuilt, "SqlServer.exe"), Path.Combine(m_strBin, "Telsa4Centralizer.exe"));
-        File.WriteAllText(Path.Combine(m_strBin, "Telsa4Centralizer.exe.config"), "<configuration><appSettings><add key=\"Port\" value=\"" + m_iChildPort
-            + "\" /><add key=\"DataFolder\" value=\"" + Path.Combine(m_strRoot, "child") + "\" /></appSettings></configuration>");
+        foreach (var child in new[] { Tuple.Create("Telsa4Centralizer", m_iChildPort), Tuple.Create("AllaRo", m_iAllaRoPort) })
+        {
+            File.Copy(Path.Combine(strBuilt, "SqlServer.exe"), Path.Combine(m_strBin, child.Item1 + ".exe"));
+            File.WriteAllText(Path.Combine(m_strBin, child.Item1 + ".exe.config"), "<configuration><appSettings><add key=\"Port\" value=\"" + child.Item2
+                + "\" /><add key=\"DataFolder\" value=\"" + Path.Combine(m_strRoot, child.Item1) + "\" /></appSettings></configuration>");
+        }
     }
 
     public void Dispose()
@@ -64,10 +68,12 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
         Assert.True(p.WaitForExit(60000));
     }
 
-    void StartService()
+    /// <param name="strFakeTime">libfaketime's clock (as "+0 x120": two minutes a second), or null for the real one.</param>
+    void StartService(string strFakeTime = null)
     {
         // Its working directory is the installed folder, as a service's (the test's own holds the same assemblies).
-        m_Service = Process.Start(new ProcessStartInfo("mono-service", "--no-daemon -l:" + Path.Combine(m_strRoot, "JalroTro.lock") + " -d:" + m_strBin + " " + Path.Combine(m_strBin, "JalroTro.exe"))
+        string strArgs = "--no-daemon -l:" + Path.Combine(m_strRoot, "JalroTro.lock") + " -d:" + m_strBin + " " + Path.Combine(m_strBin, "JalroTro.exe");
+        m_Service = Process.Start(new ProcessStartInfo(strFakeTime == null ? "mono-service" : "faketime", strFakeTime == null ? strArgs : "-f \"" + strFakeTime + "\" mono-service " + strArgs)
         { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true });
         m_Service.OutputDataReceived += (s, e) => { };
         m_Service.ErrorDataReceived += (s, e) => { };
@@ -79,14 +85,15 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
     void StopService()
     {
         if (m_Service == null || m_Service.HasExited) return;
-        Process.Start("kill", m_Service.Id.ToString()).WaitForExit();
+        // mono-service's own pid, from its lock file (faketime, when it runs it, passes no signal on).
+        Process.Start("kill", File.ReadAllText(Path.Combine(m_strRoot, "JalroTro.lock")).Trim()).WaitForExit();
         if (!m_Service.WaitForExit(15000)) m_Service.Kill();
-        foreach (int iPid in ChildPids()) try { Process.GetProcessById(iPid).Kill(); } catch { }
+        foreach (int iPid in ChildPids("Telsa4Centralizer").Concat(ChildPids("AllaRo"))) try { Process.GetProcessById(iPid).Kill(); } catch { }
     }
 
-    int[] ChildPids()
+    int[] ChildPids(string strName)
     {
-        string strChild = Path.Combine(m_strBin, "Telsa4Centralizer.exe");
+        string strChild = Path.Combine(m_strBin, strName + ".exe");
         return Directory.GetDirectories("/proc").Select(d => Path.GetFileName(d)).Where(s => s.All(char.IsDigit))
             .Where(s => { try { return File.ReadAllText("/proc/" + s + "/cmdline").Contains(strChild); } catch { return false; } })
             .Select(int.Parse).ToArray();
@@ -132,7 +139,7 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
         // The helper programs of the schema's rows; a dead one is started again by the 30 s check.
         Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort), 30000), Log());
         Assert.True(TestUtil.WaitFor(() => Log().Contains("no AI Licence for TelsaAiServer.exe")));
-        foreach (int iPid in ChildPids()) Process.GetProcessById(iPid).Kill();
+        foreach (int iPid in ChildPids("Telsa4Centralizer")) Process.GetProcessById(iPid).Kill();
         Assert.True(TestUtil.WaitFor(() => !Listening(m_iChildPort)));
         Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort), 45000), Log());
 
@@ -144,7 +151,7 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
             Assert.True(TestUtil.WaitFor(() => replies.Contains("Stop:ProjectName!     -> Stop The ProjectName")));
             client.SendMsg("ProjectList?");
             Assert.True(TestUtil.WaitFor(() => replies.Contains("     0 : Telsa4Centralizer.exe")));
-            Assert.Contains("ProjectList : 4 project", replies);
+            Assert.Contains("ProjectList : 2 project", replies);
             client.SendMsg("MachineCode?");
             Assert.True(TestUtil.WaitFor(() => replies.Contains(MachineCodeGenerator.CodeGenerator.GeneratedCode())));
             client.SendMsg("Stop:telsa4centralizer!");
@@ -171,6 +178,26 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
         // Stopping the service stops its helpers.
         StopService();
         Assert.True(TestUtil.WaitFor(() => !Listening(m_iChildPort)));
+    }
+
+    [Fact]
+    public void HourlyLicenceChecksRefused_LeaveOneEntryAndOneRunningCopyOfEachHelper()
+    {
+        // Two hours pass in some 70 s: each check is refused, stops the helpers, and with the channel count 0 starts them again.
+        StartService("+0 x120");
+        Assert.True(TestUtil.WaitFor(() => Regex.Matches(Log(), "STATE --> StartProjects").Count == 3, 180000), Log());
+        Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort) && Listening(m_iAllaRoPort), 30000), Log());
+        BRIREVEL.clsTcpClient client;
+        ConcurrentQueue<string> replies = Console(out client);
+        try
+        {
+            client.SendMsg("ProjectList?");
+            Assert.True(TestUtil.WaitFor(() => replies.Contains("     1 : AllaRo.exe")));
+            Assert.Contains("ProjectList : 2 project", replies);
+        }
+        finally { client.Dispose(); }
+        Assert.Single(ChildPids("Telsa4Centralizer"));
+        Assert.Single(ChildPids("AllaRo"));
     }
 
     [Fact]

@@ -2472,8 +2472,9 @@ CREATE TABLE [dbo].[TF_Alarm] (
 	CONSTRAINT [PK_TF_Alarm] PRIMARY KEY ([TF_Id])
 )
 GO
--- The helper programs (009, 028, 030, 034, 002): framework rows of the kind Subservice (d84c0025...), which
--- JalroTro reads through Telsa4FrameWork and starts next to itself; NoActive = 1 leaves one out.
+-- The helper programs (009, 028, 034): framework rows of the kind Subservice (d84c0025...), which
+-- JalroTro reads through Telsa4FrameWork and starts next to itself; NoActive = 1 leaves one out. 030 and 002 are
+-- services (ServiceBase.Run), started by mono-service, not here.
 IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
 INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('d84c0025-1008-4a22-80f7-dcea552f78d3', N'Subservice', 0)
 IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = 'e0d4b5bd-448f-40a8-81b3-7968b5eb2712')
@@ -2484,18 +2485,10 @@ IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = '4e1c1067-b9
 INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('4e1c1067-b995-4f36-96df-25e132da2218', N'TelsaAiServer.exe', 0)
 IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = '4e1c1067-b995-4f36-96df-25e132da2218' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
 INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('4e1c1067-b995-4f36-96df-25e132da2218', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
-IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = '63546432-54c6-4fa8-8173-b2008bdb0b50')
-INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('63546432-54c6-4fa8-8173-b2008bdb0b50', N'TelsaFaxDetection.exe', 0)
-IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = '63546432-54c6-4fa8-8173-b2008bdb0b50' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
-INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('63546432-54c6-4fa8-8173-b2008bdb0b50', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
 IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = '39f24065-6e67-47a4-8814-2b3cc7a410fa')
 INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('39f24065-6e67-47a4-8814-2b3cc7a410fa', N'AllaRo.exe', 0)
 IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = '39f24065-6e67-47a4-8814-2b3cc7a410fa' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
 INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('39f24065-6e67-47a4-8814-2b3cc7a410fa', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
-IF NOT EXISTS (SELECT * FROM [dbo].[TelsaFrameWork] WHERE [TF_Id] = '5abdefb2-f715-4bb6-b9a4-ae1fbe33ccf4')
-INSERT INTO [dbo].[TelsaFrameWork] ([TF_Id], [Data], [NoActive]) VALUES ('5abdefb2-f715-4bb6-b9a4-ae1fbe33ccf4', N'JalvoVex.exe', 0)
-IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointer] = '5abdefb2-f715-4bb6-b9a4-ae1fbe33ccf4' AND [ValuePointer] = 'd84c0025-1008-4a22-80f7-dcea552f78d3')
-INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('5abdefb2-f715-4bb6-b9a4-ae1fbe33ccf4', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
 GO
 
 -- Issue 14, 006 BravoVio and its modules: the code/description lists, the bylaw tree, the bug and login logs of
