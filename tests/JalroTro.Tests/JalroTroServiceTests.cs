@@ -68,7 +68,7 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
         Assert.True(p.WaitForExit(60000));
     }
 
-    /// <param name="strFakeTime">libfaketime's clock (as "+0 x120": two minutes a second), or null for the real one.</param>
+    /// <param name="strFakeTime">libfaketime's clock (as "@2026-01-01 08:00:00 x120": from then, two minutes a second), or null for the real one.</param>
     void StartService(string strFakeTime = null)
     {
         // Its working directory is the installed folder, as a service's (the test's own holds the same assemblies).
@@ -183,8 +183,9 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
     [Fact]
     public void HourlyLicenceChecksRefused_LeaveOneEntryAndOneRunningCopyOfEachHelper()
     {
-        // Two hours pass in some 70 s: each check is refused, stops the helpers, and with the channel count 0 starts them again.
-        StartService("+0 x120");
+        // Two hours pass in some 70 s (from a morning: the log keeps one day): each check is refused, stops the helpers,
+        // and with the channel count 0 starts them again.
+        StartService("@" + DateTime.Today.ToString("yyyy-MM-dd") + " 08:00:00 x120");
         Assert.True(TestUtil.WaitFor(() => Regex.Matches(Log(), "STATE --> StartProjects").Count == 3, 180000), Log());
         Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort) && Listening(m_iAllaRoPort), 30000), Log());
         BRIREVEL.clsTcpClient client;
