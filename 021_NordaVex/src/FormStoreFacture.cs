@@ -7,6 +7,7 @@ using System;
 using System.Data;
 using System.Data.SqlClient;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 
 namespace NordaVex
@@ -132,7 +133,9 @@ namespace NordaVex
                     foreach (DataGridViewRow row in dgDetails.Rows)
                     {
                         if (row.IsNewRow || row.Cells["ColStuff"].Value == null) continue;
-                        DataRow stuff = dtStuff.Select("iId = " + Convert.ToInt32(row.Cells["ColStuff"].Value))[0];
+                        // The cell holds the product's id (ValueMember), or under Mono, once picked in the cell, its name.
+                        string strStuff = Convert.ToString(row.Cells["ColStuff"].Value);
+                        DataRow stuff = dtStuff.Rows.Cast<DataRow>().First(r => r["iId"].ToString() == strStuff || r["chName"].ToString() == strStuff);
                         string strSerial = Convert.ToString(row.Cells["ColSerial"].Value);
                         SqlCommand cmdLine = new SqlCommand("INSERT INTO tblSTORE_StoreIOFactureDetails (ParentFormID, StuffID, StuffName, StuffCount, StuffSerialNO, HasSerial, StuffComments, IsDone, IsDeleted) " +
                             "VALUES (@ParentFormID, @StuffID, @StuffName, @StuffCount, @StuffSerialNO, @HasSerial, @StuffComments, 0, 0)", cn, tr);

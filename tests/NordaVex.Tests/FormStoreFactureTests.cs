@@ -1,5 +1,5 @@
 // 021 NordaVex's store voucher on the SQL stand-in: the user check of its constructor and a voucher saved with its
-// lines, as 022's product totals read them.
+// lines picked and typed in the grid's cells, as 022's product totals read them.
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -46,6 +46,21 @@ public class FormStoreFactureTests : IClassFixture<clsSqlServerFixture>, IDispos
 
     static T Find<T>(Form f, string name) where T : Control => (T)f.Controls.Find(name, true)[0];
 
+    /// <summary>Fills a line as the user does: picks the product (by its place in the list) in the cell's combo box, then types the rest.</summary>
+    static void Type(DataGridView dg, int iRow, string strFirst, int iProduct, params string[] arrTexts)
+    {
+        dg.CurrentCell = dg.Rows[iRow].Cells[strFirst];
+        dg.BeginEdit(true);
+        ((ComboBox)dg.EditingControl).SelectedIndex = iProduct;
+        foreach (string s in arrTexts)
+        {
+            dg.CurrentCell = dg.Rows[iRow].Cells[dg.CurrentCell.ColumnIndex + 1];
+            dg.BeginEdit(true);
+            dg.EditingControl.Text = s;
+        }
+        dg.CurrentCell = dg.Rows[iRow].Cells[0];
+    }
+
     [Fact]
     public void WrongPassword_IsRefused_AndTheFormDisposesItself()
     {
@@ -64,8 +79,8 @@ public class FormStoreFactureTests : IClassFixture<clsSqlServerFixture>, IDispos
         Assert.Equal("1", Find<TextBox>(frm, "txtFactureNO").Text);
         Find<TextBox>(frm, "txtCompanyPerson").Text = "شرکت نمونه";
         var dg = Find<DataGridView>(frm, "dgDetails");
-        dg.Rows.Add(10, 2, "S1", "");
-        dg.Rows.Add(11, 5, "", "");
+        Type(dg, 0, "ColStuff", 1, "2", "S1");
+        Type(dg, 1, "ColStuff", 0, "5", "");
         Assert.Single(Dialogs(() => Find<Button>(frm, "btnSave").PerformClick()));
 
         Assert.Equal("1|1|1|شرکت نمونه|خروج برای تعمیر|0|0", m_Sql.Scalar(m_strCs,
