@@ -137,8 +137,8 @@ namespace TorriNia.BasicInfo
             // 
             // fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource
             // 
-            this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource.DataMember = "FK_tblSTORE_DynamicShelf_tblSTORE_DynamicStores";
             this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource.DataSource = this.tblSTOREDynamicStoresBindingSource;
+            this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource.DataMember = "FK_tblSTORE_DynamicShelf_tblSTORE_DynamicStores";
             // 
             // tblSTOREDynamicStoresBindingSource
             // 

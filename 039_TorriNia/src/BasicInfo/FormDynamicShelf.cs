@@ -14,6 +14,9 @@ namespace TorriNia.BasicInfo
         {
             this.tblSTORE_DynamicShelfTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicShelf);
             this.tblSTORE_DynamicStoresTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStores);
+            // Mono's grid maps its columns to the list it first sees, before the relation's list is there: bound anew, it finds them.
+            this.dataGridViewXShelf.DataSource = null;
+            this.dataGridViewXShelf.DataSource = this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource;
 
         }
 

@@ -130,8 +130,8 @@ namespace TorriNia.BasicInfo
             // 
             // fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource
             // 
-            this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.DataMember = "FK_tblSTORE_DynamicStoreOperator_tblSTORE_DynamicStores";
             this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.DataSource = this.tblSTOREDynamicStoresBindingSource;
+            this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.DataMember = "FK_tblSTORE_DynamicStoreOperator_tblSTORE_DynamicStores";
             // 
             // tblSTOREDynamicStoresBindingSource
             // 
@@ -245,6 +245,9 @@ namespace TorriNia.BasicInfo
             this.tblSTORE_DynamicStoresTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStores);
             // ClearBeforeFill is true, so this fill replaces the rows loaded by the first one.
             this.tblSTORE_DynamicStoreOperatorTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
+            // Mono's grid maps its columns to the list it first sees, before the relation's list is there: bound anew, it finds them.
+            this.dataGridViewXOperator.DataSource = null;
+            this.dataGridViewXOperator.DataSource = this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource;
         }
         private void dataGridViewXOperator_CellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
