@@ -121,6 +121,56 @@ namespace TorriNia.Tests
             Assert.Equal(0, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicBank")));
         }
 
+        /// <summary>Picks a store in the window's store list as the user does; returns the texts of the grid's column, new-row line left out.</summary>
+        static string[] PickStore(Form frm, string strStore, DataGridView grid, string strColumn)
+        {
+            ComboBox cb = clsReflect.Field<ComboBox>(frm, "comboBoxExStoreName");
+            cb.SelectedIndex = cb.Items.Cast<DataRowView>().Select(r => r["StoreName"]).ToList().IndexOf(strStore);
+            return grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => Convert.ToString(r.Cells[strColumn].Value)).ToArray();
+        }
+
+        [Fact]
+        public void ShelfEditor_ListsThePickedStoresShelves_SavesAnEditInTheGrid_AndDeletesOne()
+        {
+            m_Sql.Execute("INSERT INTO tblSTORE_DynamicStores (StoreName) VALUES (N'S1'), (N'S2')");
+            foreach (string s in new[] { "A1', N'S1", "B1', N'S2", "B2', N'S2" })
+                m_Sql.Execute("INSERT INTO tblSTORE_DynamicShelf (ShelfName, StoreID, StoreName) SELECT N'" + s.Split('\'')[0] + "', StoreID, StoreName FROM tblSTORE_DynamicStores WHERE StoreName = N'" + s.Split('\'')[2]);
+            BasicInfo.FormDynamicShelf frm = Opened<BasicInfo.FormDynamicShelf>(NewMain(), "menuShelf");
+            DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXShelf");
+            Assert.Equal(new[] { "S2", "S2" }, PickStore(frm, "S2", grid, "storeNameDataGridViewTextBoxColumn"));
+            Assert.Equal(new[] { "A1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
+            Assert.Equal(new[] { "B1", "B2" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
+
+            grid.CurrentCell = grid.Rows[0].Cells["shelfNameDataGridViewTextBoxColumn"];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = "B1x";
+            grid.CurrentCell = grid.Rows[1].Cells["shelfNameDataGridViewTextBoxColumn"];
+            using (new clsAnswerer())
+                clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
+            using (new clsAnswerer(DialogResult.Yes))
+                clsReflect.Call(frm, "buttonXDelete_Click", null, EventArgs.Empty);
+            Assert.Equal("A1:S1 B1x:S2", string.Join(" ", Enumerable.Range(0, 2).Select(i => m_Sql.Scalar(
+                "SELECT ShelfName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName LIKE N'" + "AB"[i] + "%'"))));
+            Assert.Equal(2, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicShelf")));
+            m_Sql.Execute("DELETE FROM tblSTORE_DynamicShelf; DELETE FROM tblSTORE_DynamicStores");
+        }
+
+        [Fact]
+        public void StoreOperatorEditor_ListsThePickedStoresOperators_AndDeletesOne()
+        {
+            m_Sql.Execute("INSERT INTO tblSTORE_DynamicStores (StoreName) VALUES (N'O1'), (N'O2')");
+            foreach (string s in new[] { "Ali', N'O1", "Sara', N'O2" })
+                m_Sql.Execute("INSERT INTO tblSTORE_DynamicStoreOperator (OpFName, OpLName, StoreID) SELECT N'" + s.Split('\'')[0] + "', N'x', StoreID FROM tblSTORE_DynamicStores WHERE StoreName = N'" + s.Split('\'')[2]);
+            BasicInfo.FormStoreOperator frm = Opened<BasicInfo.FormStoreOperator>(NewMain(), "menuStoreOperator");
+            DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXOperator");
+            Assert.Equal(new[] { "Ali" }, PickStore(frm, "O1", grid, "opFNameDataGridViewTextBoxColumn"));
+            Assert.Equal(new[] { "Sara" }, PickStore(frm, "O2", grid, "opFNameDataGridViewTextBoxColumn"));
+            using (new clsAnswerer(DialogResult.Yes))
+                clsReflect.Call(frm, "buttonXDelete_Click", null, EventArgs.Empty);
+            Assert.Equal("Ali", m_Sql.Scalar("SELECT OpFName FROM tblSTORE_DynamicStoreOperator"));
+            m_Sql.Execute("DELETE FROM tblSTORE_DynamicStoreOperator; DELETE FROM tblSTORE_DynamicStores");
+        }
+
         [Fact]
         public void Packing_SavesTwoPickedItemsInOneForm_FindsItByNumber_AndDeletesItWithItsItems()
         {
