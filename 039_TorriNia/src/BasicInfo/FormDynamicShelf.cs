@@ -12,10 +12,11 @@ namespace TorriNia.BasicInfo
 
         private void FormDynamicShelf_Load(object sender, EventArgs e)
         {
+            // Mono's grid, bound while the lists fill, keeps its columns mapped to the stores and steps onto its new-row
+            // line, adding a blank row: it is bound once they are filled.
+            this.dataGridViewXShelf.DataSource = null;
             this.tblSTORE_DynamicShelfTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicShelf);
             this.tblSTORE_DynamicStoresTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStores);
-            // Mono's grid maps its columns to the list it first sees, before the relation's list is there: bound anew, it finds them.
-            this.dataGridViewXShelf.DataSource = null;
             this.dataGridViewXShelf.DataSource = this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource;
 
         }

@@ -241,12 +241,13 @@ namespace TorriNia.BasicInfo
 
         private void FormStoreOperator_Load(object sender, EventArgs e)
         {
+            // Mono's grid, bound while the lists fill, keeps its columns mapped to the stores and steps onto its new-row
+            // line, adding a blank row: it is bound once they are filled.
+            this.dataGridViewXOperator.DataSource = null;
             this.tblSTORE_DynamicStoreOperatorTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
             this.tblSTORE_DynamicStoresTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStores);
             // ClearBeforeFill is true, so this fill replaces the rows loaded by the first one.
             this.tblSTORE_DynamicStoreOperatorTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
-            // Mono's grid maps its columns to the list it first sees, before the relation's list is there: bound anew, it finds them.
-            this.dataGridViewXOperator.DataSource = null;
             this.dataGridViewXOperator.DataSource = this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource;
         }
         private void dataGridViewXOperator_CellValueChanged(object sender, DataGridViewCellEventArgs e)
