@@ -130,8 +130,8 @@ namespace TorriNia.BasicInfo
             // 
             // fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource
             // 
-            this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.DataMember = "FK_tblSTORE_DynamicStoreOperator_tblSTORE_DynamicStores";
             this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.DataSource = this.tblSTOREDynamicStoresBindingSource;
+            this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.DataMember = "FK_tblSTORE_DynamicStoreOperator_tblSTORE_DynamicStores";
             // 
             // tblSTOREDynamicStoresBindingSource
             // 
@@ -241,10 +241,14 @@ namespace TorriNia.BasicInfo
 
         private void FormStoreOperator_Load(object sender, EventArgs e)
         {
+            // Mono's grid, bound while the lists fill, keeps its columns mapped to the stores and steps onto its new-row
+            // line, adding a blank row: it is bound once they are filled.
+            this.dataGridViewXOperator.DataSource = null;
             this.tblSTORE_DynamicStoreOperatorTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
             this.tblSTORE_DynamicStoresTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStores);
             // ClearBeforeFill is true, so this fill replaces the rows loaded by the first one.
             this.tblSTORE_DynamicStoreOperatorTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
+            this.dataGridViewXOperator.DataSource = this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource;
         }
         private void dataGridViewXOperator_CellValueChanged(object sender, DataGridViewCellEventArgs e)
         {
