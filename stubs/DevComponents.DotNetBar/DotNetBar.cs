@@ -103,6 +103,33 @@ namespace DevComponents.DotNetBar.Controls
 {
     public class DataGridViewX : DataGridView
     {
+        // Mono's grid, bound to a BindingSource, drops its new-row line with the current cell on it when the user enters
+        // that line: the move off it ends the row being added before the list's AddNew, whose position change enters the
+        // line again and adds a second row, committing the first one blank; and the list's ItemAdded for a committed row
+        // adds one more grid row. Here the pending row is committed unheard, the cell leaves the line first (the position
+        // change brings it back, in its column), and the line that the grid's own move into it makes adds nothing more.
+        int m_iAddColumn = -1, m_iDepth;
+
+        protected override void OnUserAddedRow(DataGridViewRowEventArgs e)
+        {
+            BindingSource bs = DataSource as BindingSource;
+            if (bs == null) { base.OnUserAddedRow(e); return; }
+            bs.RaiseListChangedEvents = false;
+            bs.EndEdit();
+            bs.RaiseListChangedEvents = true;
+            if (m_iDepth > 1) return;
+            m_iAddColumn = CurrentCell.ColumnIndex;
+            CurrentCell = null;
+            base.OnUserAddedRow(e);
+            m_iAddColumn = -1;
+        }
+
+        protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCell, bool throughMouseClick)
+        {
+            m_iDepth++;
+            try { return base.SetCurrentCellAddressCore(m_iAddColumn >= 0 && rowIndex >= 0 ? m_iAddColumn : columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick); }
+            finally { m_iDepth--; }
+        }
     }
 
     /// <summary>The forms set DrawMode to OwnerDrawFixed with no DrawItem handler: the item's text is drawn here.</summary>

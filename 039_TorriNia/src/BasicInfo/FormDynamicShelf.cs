@@ -63,10 +63,11 @@ namespace TorriNia.BasicInfo
             if (e.RowIndex == dataGridViewXShelf.Rows.Count - 1)
             {
                 // When the user starts on the new-row line, it is seeded with a placeholder name
-                // and the picked storeroom's name, and the binding is refreshed.
+                // and the picked storeroom's name, and that row's binding is refreshed (a whole reset
+                // rebuilds Mono's grid under the edit being begun, which cancels the new row).
                 dataGridViewXShelf.Rows[dataGridViewXShelf.Rows.Count - 1].Cells["shelfNameDataGridViewTextBoxColumn"].Value = "null";
                 dataGridViewXShelf.Rows[dataGridViewXShelf.Rows.Count - 1].Cells["storeNameDataGridViewTextBoxColumn"].Value = comboBoxExStoreName.Text;
-                this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource.ResetBindings(true);
+                this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource.ResetCurrentItem();
             }
         }
 
