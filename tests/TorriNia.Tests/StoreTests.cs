@@ -130,7 +130,7 @@ namespace TorriNia.Tests
         }
 
         [Fact]
-        public void ShelfEditor_ListsThePickedStoresShelves_SavesAnEditInTheGrid_AndDeletesOne()
+        public void ShelfEditor_ListsThePickedStoresShelves_SavesAnEditAndARowAddedInTheGrid_AndDeletesOne()
         {
             m_Sql.Execute("INSERT INTO tblSTORE_DynamicStores (StoreName) VALUES (N'S1'), (N'S2')");
             foreach (string s in new[] { "A1', N'S1", "B1', N'S2", "B2', N'S2" })
@@ -144,6 +144,12 @@ namespace TorriNia.Tests
             grid.CurrentCell = grid.Rows[0].Cells["shelfNameDataGridViewTextBoxColumn"];
             grid.BeginEdit(true);
             grid.EditingControl.Text = "B1x";
+            // A shelf typed on the new-row line, left with Tab, as the user adds one.
+            int iNew = grid.NewRowIndex;
+            grid.CurrentCell = grid.Rows[iNew].Cells["shelfNameDataGridViewTextBoxColumn"];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = "C1";
+            grid.CurrentCell = grid.Rows[iNew].Cells["commentsDataGridViewTextBoxColumn"];
             grid.CurrentCell = grid.Rows[1].Cells["shelfNameDataGridViewTextBoxColumn"];
             using (new clsAnswerer())
                 clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
@@ -151,12 +157,13 @@ namespace TorriNia.Tests
                 clsReflect.Call(frm, "buttonXDelete_Click", null, EventArgs.Empty);
             Assert.Equal("A1:S1 B1x:S2", string.Join(" ", Enumerable.Range(0, 2).Select(i => m_Sql.Scalar(
                 "SELECT ShelfName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName LIKE N'" + "AB"[i] + "%'"))));
-            Assert.Equal(2, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicShelf")));
+            Assert.Equal("S2:S2", m_Sql.Scalar("SELECT F.StoreName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'C1'"));
+            Assert.Equal(3, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicShelf")));
             m_Sql.Execute("DELETE FROM tblSTORE_DynamicShelf; DELETE FROM tblSTORE_DynamicStores");
         }
 
         [Fact]
-        public void StoreOperatorEditor_ListsThePickedStoresOperators_AndDeletesOne()
+        public void StoreOperatorEditor_ListsThePickedStoresOperators_AddsOneOnTheNewRowLine_AndDeletesOne()
         {
             m_Sql.Execute("INSERT INTO tblSTORE_DynamicStores (StoreName) VALUES (N'O1'), (N'O2')");
             foreach (string s in new[] { "Ali', N'O1", "Sara', N'O2" })
@@ -165,9 +172,19 @@ namespace TorriNia.Tests
             DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXOperator");
             Assert.Equal(new[] { "Ali" }, PickStore(frm, "O1", grid, "opFNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "Sara" }, PickStore(frm, "O2", grid, "opFNameDataGridViewTextBoxColumn"));
+            // An operator typed on the new-row line and ended with Return (the grid's EndEdit on its last line), then saved.
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["opFNameDataGridViewTextBoxColumn"];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = "Reza";
+            grid.EndEdit();
+            grid.CurrentCell = grid.Rows[0].Cells["opFNameDataGridViewTextBoxColumn"];
+            using (new clsAnswerer())
+                clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
             using (new clsAnswerer(DialogResult.Yes))
                 clsReflect.Call(frm, "buttonXDelete_Click", null, EventArgs.Empty);
-            Assert.Equal("Ali", m_Sql.Scalar("SELECT OpFName FROM tblSTORE_DynamicStoreOperator"));
+            Assert.Equal("Ali:O1 Reza:O2", string.Join(" ", Enumerable.Range(0, 2).Select(i => m_Sql.Scalar(
+                "SELECT OpFName + ':' + S.StoreName FROM tblSTORE_DynamicStoreOperator O JOIN tblSTORE_DynamicStores S ON S.StoreID = O.StoreID WHERE OpFName = N'" + new[] { "Ali", "Reza" }[i] + "'"))));
+            Assert.Equal(2, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicStoreOperator")));
             m_Sql.Execute("DELETE FROM tblSTORE_DynamicStoreOperator; DELETE FROM tblSTORE_DynamicStores");
         }
 
