@@ -124,6 +124,13 @@ namespace DevComponents.DotNetBar.Controls
             m_iAddColumn = -1;
         }
 
+        // Mono's grid takes no keyboard focus from a button when clicked, so what the user then types goes to the button.
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            Focus();
+            base.OnMouseDown(e);
+        }
+
         protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCell, bool throughMouseClick)
         {
             // A row removed just above the new-row line sends the cell onto that line while the list is one short, adding
