@@ -135,8 +135,12 @@ namespace DevComponents.DotNetBar.Controls
         {
             // A row removed just above the new-row line sends the cell onto that line while the list is one short, adding
             // a row in the middle of the removal: the cell goes to the row before the removed one, as when none follows it.
-            if (DataSource is BindingSource && rowIndex >= 0 && rowIndex == NewRowIndex && Rows.Count - 1 > ((BindingSource)DataSource).Count && (rowIndex -= 2) < 0)
-                columnIndex = rowIndex = -1;
+            if (DataSource is BindingSource && rowIndex >= 0 && rowIndex == NewRowIndex && Rows.Count - 1 > ((BindingSource)DataSource).Count)
+            {
+                rowIndex -= 2;
+                if (rowIndex < 0)
+                    columnIndex = rowIndex = -1;
+            }
             m_iDepth++;
             try { return base.SetCurrentCellAddressCore(m_iAddColumn >= 0 && rowIndex >= 0 ? m_iAddColumn : columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick); }
             finally { m_iDepth--; }
