@@ -124,6 +124,27 @@ namespace DevComponents.DotNetBar.Controls
             m_iAddColumn = -1;
         }
 
+        // A relation list (a store's shelves) is swapped when its parent moves (another store picked), and Mono's list
+        // keeps its old position there, past the new list's end when that is shorter: the row pending on the new-row line
+        // can't be cancelled then (IndexOutOfRange), nor the cell put at that position. As the parent moves, before the
+        // swap, the cell leaves the line (the pending row is cancelled) and the list goes to its first row.
+        BindingSource m_Parent;
+
+        protected override void OnDataSourceChanged(System.EventArgs e)
+        {
+            if (m_Parent != null) m_Parent.CurrentChanged -= OnParentCurrentChanged;
+            m_Parent = DataSource is BindingSource ? ((BindingSource)DataSource).DataSource as BindingSource : null;
+            if (m_Parent != null) m_Parent.CurrentChanged += OnParentCurrentChanged;
+            base.OnDataSourceChanged(e);
+        }
+
+        void OnParentCurrentChanged(object sender, System.EventArgs e)
+        {
+            if (CurrentCell != null && CurrentCell.RowIndex == NewRowIndex)
+                CurrentCell = null;
+            ((BindingSource)DataSource).Position = 0;
+        }
+
         // Mono's grid takes no keyboard focus from a button when clicked, so what the user then types goes to the button.
         protected override void OnMouseDown(MouseEventArgs e)
         {

@@ -159,6 +159,13 @@ namespace TorriNia.Tests
                 "SELECT ShelfName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName LIKE N'" + "AB"[i] + "%'"))));
             Assert.Equal("S2:S2", m_Sql.Scalar("SELECT F.StoreName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'C1'"));
             Assert.Equal(3, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicShelf")));
+            // A shelf ended with Return leaves the cell on the next new-row line; another store is then picked.
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["shelfNameDataGridViewTextBoxColumn"];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = "B3";
+            grid.EndEdit();
+            Assert.Equal(new[] { "A1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
+            Assert.Equal(new[] { "B1x", "C1", "B3" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
             m_Sql.Execute("DELETE FROM tblSTORE_DynamicShelf; DELETE FROM tblSTORE_DynamicStores");
         }
 
