@@ -125,16 +125,18 @@ namespace DevComponents.DotNetBar.Controls
         }
 
         // A relation list (a store's shelves) is swapped when its parent moves (another store picked), and Mono's list
-        // keeps its old position there, past the new list's end when that is shorter: the row pending on the new-row line
-        // can't be cancelled then (IndexOutOfRange), nor the cell put at that position. As the parent moves, before the
-        // swap, the cell leaves the line (the pending row is cancelled) and the list goes to its first row.
+        // keeps its old position there, past the new list's end when that is shorter or empty: the row pending on the
+        // new-row line can't be cancelled then (IndexOutOfRange), nor the cell put at that position. As the parent moves,
+        // before the swap, the cell leaves the line (the pending row is cancelled) and the grid lets go of the list, so
+        // the list takes a position in its new rows; the grid takes it again once it is swapped.
         BindingSource m_Parent;
+        int m_iParentPosition;
 
         protected override void OnDataSourceChanged(System.EventArgs e)
         {
             if (m_Parent != null) m_Parent.CurrentChanged -= OnParentCurrentChanged;
             m_Parent = DataSource is BindingSource ? ((BindingSource)DataSource).DataSource as BindingSource : null;
-            if (m_Parent != null) m_Parent.CurrentChanged += OnParentCurrentChanged;
+            if (m_Parent != null) { m_Parent.CurrentChanged += OnParentCurrentChanged; m_iParentPosition = m_Parent.Position; }
             base.OnDataSourceChanged(e);
         }
 
@@ -142,7 +144,13 @@ namespace DevComponents.DotNetBar.Controls
         {
             if (CurrentCell != null && CurrentCell.RowIndex == NewRowIndex)
                 CurrentCell = null;
-            ((BindingSource)DataSource).Position = 0;
+            if (m_Parent.Position == m_iParentPosition) return;
+            m_iParentPosition = m_Parent.Position;
+            BindingSource parent = m_Parent, bs = (BindingSource)DataSource;
+            System.EventHandler rebind = null;
+            rebind = (s, a) => { parent.PositionChanged -= rebind; DataSource = bs; };
+            parent.PositionChanged += rebind;
+            DataSource = null;
         }
 
         // Mono's grid takes no keyboard focus from a button when clicked, so what the user then types goes to the button.

@@ -132,7 +132,7 @@ namespace TorriNia.Tests
         [Fact]
         public void ShelfEditor_ListsThePickedStoresShelves_SavesAnEditAndARowAddedInTheGrid_AndDeletesOne()
         {
-            m_Sql.Execute("INSERT INTO tblSTORE_DynamicStores (StoreName) VALUES (N'S1'), (N'S2')");
+            m_Sql.Execute("INSERT INTO tblSTORE_DynamicStores (StoreName) VALUES (N'S1'), (N'S2'), (N'S3')");
             foreach (string s in new[] { "A1', N'S1", "B1', N'S2", "B2', N'S2" })
                 m_Sql.Execute("INSERT INTO tblSTORE_DynamicShelf (ShelfName, StoreID, StoreName) SELECT N'" + s.Split('\'')[0] + "', StoreID, StoreName FROM tblSTORE_DynamicStores WHERE StoreName = N'" + s.Split('\'')[2]);
             BasicInfo.FormDynamicShelf frm = Opened<BasicInfo.FormDynamicShelf>(NewMain(), "menuShelf");
@@ -166,6 +166,15 @@ namespace TorriNia.Tests
             grid.EndEdit();
             Assert.Equal(new[] { "A1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "B1x", "C1", "B3" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
+            // The first shelf of a store that has none.
+            Assert.Empty(PickStore(frm, "S3", grid, "shelfNameDataGridViewTextBoxColumn"));
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["shelfNameDataGridViewTextBoxColumn"];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = "D1";
+            grid.EndEdit();
+            using (new clsAnswerer())
+                clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
+            Assert.Equal("S3", m_Sql.Scalar("SELECT S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'D1'"));
             m_Sql.Execute("DELETE FROM tblSTORE_DynamicShelf; DELETE FROM tblSTORE_DynamicStores");
         }
 
