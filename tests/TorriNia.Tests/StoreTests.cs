@@ -129,6 +129,15 @@ namespace TorriNia.Tests
             return grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => Convert.ToString(r.Cells[strColumn].Value)).ToArray();
         }
 
+        /// <summary>Types strText in the new-row line's strColumn cell through the grid's editing control and ends the edit, as Return does there.</summary>
+        static void TypeOnNewRow(DataGridView grid, string strColumn, string strText)
+        {
+            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells[strColumn];
+            grid.BeginEdit(true);
+            grid.EditingControl.Text = strText;
+            grid.EndEdit();
+        }
+
         [Fact]
         public void ShelfEditor_ListsThePickedStoresShelves_SavesAnEditAndARowAddedInTheGrid_AndDeletesOne()
         {
@@ -160,18 +169,12 @@ namespace TorriNia.Tests
             Assert.Equal("S2:S2", m_Sql.Scalar("SELECT F.StoreName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'C1'"));
             Assert.Equal(3, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicShelf")));
             // A shelf ended with Return leaves the cell on the next new-row line; another store is then picked.
-            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["shelfNameDataGridViewTextBoxColumn"];
-            grid.BeginEdit(true);
-            grid.EditingControl.Text = "B3";
-            grid.EndEdit();
+            TypeOnNewRow(grid, "shelfNameDataGridViewTextBoxColumn", "B3");
             Assert.Equal(new[] { "A1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "B1x", "C1", "B3" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
             // The first shelf of a store that has none.
             Assert.Empty(PickStore(frm, "S3", grid, "shelfNameDataGridViewTextBoxColumn"));
-            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["shelfNameDataGridViewTextBoxColumn"];
-            grid.BeginEdit(true);
-            grid.EditingControl.Text = "D1";
-            grid.EndEdit();
+            TypeOnNewRow(grid, "shelfNameDataGridViewTextBoxColumn", "D1");
             using (new clsAnswerer())
                 clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
             Assert.Equal("S3", m_Sql.Scalar("SELECT S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'D1'"));
@@ -189,10 +192,7 @@ namespace TorriNia.Tests
             Assert.Equal(new[] { "Ali" }, PickStore(frm, "O1", grid, "opFNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "Sara" }, PickStore(frm, "O2", grid, "opFNameDataGridViewTextBoxColumn"));
             // An operator typed on the new-row line and ended with Return (the grid's EndEdit on its last line), then saved.
-            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells["opFNameDataGridViewTextBoxColumn"];
-            grid.BeginEdit(true);
-            grid.EditingControl.Text = "Reza";
-            grid.EndEdit();
+            TypeOnNewRow(grid, "opFNameDataGridViewTextBoxColumn", "Reza");
             grid.CurrentCell = grid.Rows[0].Cells["opFNameDataGridViewTextBoxColumn"];
             using (new clsAnswerer())
                 clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
