@@ -61,6 +61,7 @@ namespace TelsaCallCenterDecoderEngine
                 string[] arrFields = Fields(strRawMessage, format);
                 string[] arrFormat = Text(format, "chPatternFormat").Split(',');
                 string[] arrFilter = Text(format, "chFilter").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries);
+                msg.m_iStartDate = msg.m_iStartTime = -1;
                 for (int i = 0; i < arrFormat.Length && i < arrFields.Length; i++)
                 {
                     string strValue = arrFilter.Aggregate(arrFields[i], (v, f) => v.Replace(f, ""));

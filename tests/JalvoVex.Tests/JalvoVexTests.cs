@@ -49,6 +49,12 @@ namespace JalvoVex.Tests
         }
 
         [Fact]
+        public void Decode_ALineWithoutItsTime_GetsTheErrorStatus()
+        {
+            Assert.Equal(2, Decode("26/12/15").m_iStatus);
+        }
+
+        [Fact]
         public void SerialLink_PbxLines_LandDecoded_AndReachTheRawAndPopUpFeeds()
         {
             m_Fx.m_Sql.Execute(m_Fx.m_strCs, "INSERT INTO tblIMS_CompanyPerson (iId, chName, chPFName, chTel1) VALUES (7, 'Ali', 'Rezaei', '021-88776655')");
