@@ -204,13 +204,6 @@ namespace RalmeTro
             m_strConnectionString = strConnectionString;
             m_GeneralSetting = new clsGeneralSetting(strConnectionString);
             m_CallCenterPhysicaLayer = new clsCallCenterPhysicalLayer(strConnectionString);
-
-            // The server name is the value of this key at sequence 1; the same value fills the
-            // computer name of new rows.
-            m_strJalroTroName = m_GeneralSetting.GetStrValue_WithoutEncription("4a07c1b0-e6f4-4223-9212-528896c228b8" , 1);
-
-            m_TcpClient = new BRIREVEL.clsTcpClient(m_strJalroTroName, 2023, "<tcp-password>", false);
-            m_TcpClient.m_eventReceived += new BRIREVEL.clsTcpClient.RecHandler(m_TcpClient_Rec);
             ucSetting.m_eventSendGetPorts += new ucSetting.SendGetPortsHandler(OnSendGetPorts);
         }
 
@@ -229,9 +222,22 @@ namespace RalmeTro
 
         private void ucSetting_Load(object sender, EventArgs e)
         {
+            // The database is read when the page is shown, not when it is made: 023's dialog makes it
+            // with its other pages, and a failing connection is told here and keeps none of them shut.
+            try
+            {
+                // The server name is the value of this key at sequence 1; the same value fills the
+                // computer name of new rows.
+                m_strJalroTroName = m_GeneralSetting.GetStrValue_WithoutEncription("4a07c1b0-e6f4-4223-9212-528896c228b8" , 1);
 
-            LoadPage();
-
+                m_TcpClient = new BRIREVEL.clsTcpClient(m_strJalroTroName, 2023, "<tcp-password>", false);
+                m_TcpClient.m_eventReceived += new BRIREVEL.clsTcpClient.RecHandler(m_TcpClient_Rec);
+                LoadPage();
+            }
+            catch (Exception ex)
+            {
+                MessageBox.Show(ex.Message);
+            }
         }
         
         #endregion

@@ -294,6 +294,31 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
+    Public Sub Main_OpensTheDialog_WhenTheStoredConnectionFails()
+        Dim store As New ZendeZa.clsXmlSearch()
+        store.SetLastConnectionString(m_sCs.Replace("NorvivexCo", "NoSuchCatalog"), "")
+        Dim bPageShown As Boolean
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f As frmSetting = Application.OpenForms.OfType(Of frmSetting).FirstOrDefault()
+                               If f Is Nothing OrElse Not f.Visible Then Exit Sub
+                               t.Stop()
+                               Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpCallCenter")
+                               Find(Of TabControl)(f, "tcCC").SelectedTab = Find(Of TabPage)(f, "tbPhysicalLayerSetting")
+                               bPageShown = WaitFor(Function() Find(Of TabControl)(f, "tcTcp").Visible)
+                               Click(Find(Of Button)(f, "CancelSetting"))
+                           End Sub
+        t.Start()
+        Try
+            Assert.Equal("", New clsNorvivexSettingManagement().Main(m_sCs, 1, ""))
+            Assert.True(bPageShown)
+        Finally
+            t.Dispose()
+            store.SetLastConnectionString(m_sCs, "")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Help_ShowsTheRecordServers_GreenWhenOnTheNetwork()
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (40, 'RECON', '127.0.0.1', 1)")
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (41, 'RECOFF', '127.0.0.1', 2)")
