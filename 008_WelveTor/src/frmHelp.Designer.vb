@@ -138,7 +138,7 @@ Partial Class frmHelp
         Me.Label6.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Label6.Location = New System.Drawing.Point(445, 15)
         Me.Label6.Name = "Label6"
-        Me.Label6.Size = New System.Drawing.Size(114, 15)
+        Me.Label6.Size = New System.Drawing.Size(114, 17)
         Me.Label6.TabIndex = 5
         Me.Label6.Text = "         55512345          "
         '
@@ -148,7 +148,7 @@ Partial Class frmHelp
         Me.Label8.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Label8.Location = New System.Drawing.Point(445, 60)
         Me.Label8.Name = "Label8"
-        Me.Label8.Size = New System.Drawing.Size(114, 15)
+        Me.Label8.Size = New System.Drawing.Size(114, 17)
         Me.Label8.TabIndex = 7
         Me.Label8.Text = "         55512345          "
         '
@@ -159,7 +159,7 @@ Partial Class frmHelp
         Me.Label9.ForeColor = System.Drawing.Color.Blue
         Me.Label9.Location = New System.Drawing.Point(445, 83)
         Me.Label9.Name = "Label9"
-        Me.Label9.Size = New System.Drawing.Size(114, 15)
+        Me.Label9.Size = New System.Drawing.Size(114, 17)
         Me.Label9.TabIndex = 8
         Me.Label9.Text = "          55512345         "
         '
@@ -170,7 +170,7 @@ Partial Class frmHelp
         Me.Label10.ForeColor = System.Drawing.Color.Blue
         Me.Label10.Location = New System.Drawing.Point(445, 106)
         Me.Label10.Name = "Label10"
-        Me.Label10.Size = New System.Drawing.Size(114, 15)
+        Me.Label10.Size = New System.Drawing.Size(114, 17)
         Me.Label10.TabIndex = 9
         Me.Label10.Text = "          55512345         "
         '
@@ -180,7 +180,7 @@ Partial Class frmHelp
         Me.Label7.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Label7.Location = New System.Drawing.Point(445, 37)
         Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(114, 15)
+        Me.Label7.Size = New System.Drawing.Size(114, 17)
         Me.Label7.TabIndex = 6
         Me.Label7.Text = "         55512345          "
         '
@@ -190,7 +190,7 @@ Partial Class frmHelp
         Me.Label11.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.Label11.Location = New System.Drawing.Point(445, 129)
         Me.Label11.Name = "Label11"
-        Me.Label11.Size = New System.Drawing.Size(114, 15)
+        Me.Label11.Size = New System.Drawing.Size(114, 17)
         Me.Label11.TabIndex = 11
         Me.Label11.Text = "                                   "
         '
@@ -210,7 +210,7 @@ Partial Class frmHelp
         Me.Label28.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(177, Byte))
         Me.Label28.Location = New System.Drawing.Point(445, 152)
         Me.Label28.Name = "Label28"
-        Me.Label28.Size = New System.Drawing.Size(114, 15)
+        Me.Label28.Size = New System.Drawing.Size(114, 17)
         Me.Label28.TabIndex = 15
         Me.Label28.Text = "          55512345         "
         '
@@ -230,7 +230,7 @@ Partial Class frmHelp
         Me.Label30.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Underline, System.Drawing.GraphicsUnit.Point, CType(177, Byte))
         Me.Label30.Location = New System.Drawing.Point(445, 175)
         Me.Label30.Name = "Label30"
-        Me.Label30.Size = New System.Drawing.Size(114, 15)
+        Me.Label30.Size = New System.Drawing.Size(114, 17)
         Me.Label30.TabIndex = 15
         Me.Label30.Text = "          55512345         "
         '
@@ -304,7 +304,7 @@ Partial Class frmHelp
         Me.Label27.ForeColor = System.Drawing.Color.Black
         Me.Label27.Location = New System.Drawing.Point(445, 198)
         Me.Label27.Name = "Label27"
-        Me.Label27.Size = New System.Drawing.Size(114, 15)
+        Me.Label27.Size = New System.Drawing.Size(114, 17)
         Me.Label27.TabIndex = 15
         Me.Label27.Text = "        55512345         "
         '

@@ -194,6 +194,16 @@ Public Class frmHelp
         Next
     End Sub
 
+    ''' <summary>
+    ''' The fax samples are underlined (spaces too), and Mono draws no underline at this font size: they draw it.
+    ''' </summary>
+    Private Sub lblFax_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Label28.Paint, Label30.Paint
+        Dim lbl As Label = CType(sender, Label)
+        Using pen As New Pen(lbl.ForeColor)
+            e.Graphics.DrawLine(pen, 0, lbl.Font.Height, lbl.ClientSize.Width, lbl.Font.Height)
+        End Using
+    End Sub
+
     Private Sub Button1_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         Me.Close()
     End Sub

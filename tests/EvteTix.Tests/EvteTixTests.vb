@@ -337,4 +337,27 @@ Public Class EvteTixTests
             IO.Directory.Delete(sShares, True)
         End Try
     End Sub
+
+    <Fact>
+    Public Sub Help_DrawsTheLegendsSampleNumbers_TheFaxOnesUnderlined()
+        Dim f As New WelveTor.frmHelp("", m_sCs, 1)
+        m_Form = f
+        f.Show()
+        ' For each row inside a sample's border, how many of its 112 pixels are dark.
+        Dim rows As Func(Of String, IEnumerable(Of Integer)) =
+            Function(sName)
+                Dim lbl As Label = Find(Of Label)(f, sName)
+                Dim bmp As New Bitmap(lbl.Width, lbl.Height)
+                lbl.DrawToBitmap(bmp, New Rectangle(0, 0, lbl.Width, lbl.Height))
+                Return Enumerable.Range(1, lbl.Height - 2).Select(Function(y) Enumerable.Range(1, lbl.Width - 2).Count(Function(x) bmp.GetPixel(x, y).GetBrightness() < 0.4)).ToList()
+            End Function
+        For Each sName As String In {"Label6", "Label7", "Label8", "Label27"}
+            Assert.Contains(rows(sName), Function(n) n > 0 AndAlso n < 112)
+            Assert.DoesNotContain(rows(sName), Function(n) n = 112)
+        Next
+        For Each sName As String In {"Label28", "Label30"}
+            Assert.Contains(rows(sName), Function(n) n > 0 AndAlso n < 112)
+            Assert.Contains(rows(sName), Function(n) n = 112)
+        Next
+    End Sub
 End Class
