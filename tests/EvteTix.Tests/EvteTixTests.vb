@@ -294,6 +294,31 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
+    Public Sub Main_OpensTheDialog_WhenTheStoredConnectionFails()
+        Dim store As New ZendeZa.clsXmlSearch()
+        store.SetLastConnectionString(m_sCs.Replace("NorvivexCo", "NoSuchCatalog"), "")
+        Dim bPageShown As Boolean
+        Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
+        AddHandler t.Tick, Sub()
+                               Dim f As frmSetting = Application.OpenForms.OfType(Of frmSetting).FirstOrDefault()
+                               If f Is Nothing OrElse Not f.Visible Then Exit Sub
+                               t.Stop()
+                               Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpCallCenter")
+                               Find(Of TabControl)(f, "tcCC").SelectedTab = Find(Of TabPage)(f, "tbPhysicalLayerSetting")
+                               bPageShown = WaitFor(Function() Find(Of TabControl)(f, "tcTcp").Visible)
+                               Click(Find(Of Button)(f, "CancelSetting"))
+                           End Sub
+        t.Start()
+        Try
+            Assert.Equal("", New clsNorvivexSettingManagement().Main(m_sCs, 1, ""))
+            Assert.True(bPageShown)
+        Finally
+            t.Dispose()
+            store.SetLastConnectionString(m_sCs, "")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub Help_ShowsTheRecordServers_GreenWhenOnTheNetwork()
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (40, 'RECON', '127.0.0.1', 1)")
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (41, 'RECOFF', '127.0.0.1', 2)")
@@ -311,5 +336,28 @@ Public Class EvteTixTests
         Finally
             IO.Directory.Delete(sShares, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub Help_DrawsTheLegendsSampleNumbers_TheFaxOnesUnderlined()
+        Dim f As New WelveTor.frmHelp("", m_sCs, 1)
+        m_Form = f
+        f.Show()
+        ' For each row inside a sample's border, how many of its 112 pixels are dark.
+        Dim rows As Func(Of String, IEnumerable(Of Integer)) =
+            Function(sName)
+                Dim lbl As Label = Find(Of Label)(f, sName)
+                Dim bmp As New Bitmap(lbl.Width, lbl.Height)
+                lbl.DrawToBitmap(bmp, New Rectangle(0, 0, lbl.Width, lbl.Height))
+                Return Enumerable.Range(1, lbl.Height - 2).Select(Function(y) Enumerable.Range(1, lbl.Width - 2).Count(Function(x) bmp.GetPixel(x, y).GetBrightness() < 0.4)).ToList()
+            End Function
+        For Each sName As String In {"Label6", "Label7", "Label8", "Label27"}
+            Assert.Contains(rows(sName), Function(n) n > 0 AndAlso n < 112)
+            Assert.DoesNotContain(rows(sName), Function(n) n = 112)
+        Next
+        For Each sName As String In {"Label28", "Label30"}
+            Assert.Contains(rows(sName), Function(n) n > 0 AndAlso n < 112)
+            Assert.Contains(rows(sName), Function(n) n = 112)
+        Next
     End Sub
 End Class
