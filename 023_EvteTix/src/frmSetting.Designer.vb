@@ -254,7 +254,7 @@ Partial Class frmSetting
         Me.btnDBApply = New System.Windows.Forms.Button
         Me.tcRecorderServers = New System.Windows.Forms.TabControl
         Me.tpOfflineRecordServer = New System.Windows.Forms.TabPage
-        Me.dgvOfflineRecordServer = New System.Windows.Forms.DataGridView
+        Me.dgvOfflineRecordServer = New DevComponents.DotNetBar.Controls.DataGridViewX
         Me.colstatus = New System.Windows.Forms.DataGridViewImageColumn
         Me.colIsActive = New System.Windows.Forms.DataGridViewComboBoxColumn
         Me.tpOfflineChannel = New System.Windows.Forms.TabPage

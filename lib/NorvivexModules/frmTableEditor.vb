@@ -52,7 +52,7 @@ Namespace NorvivexModules
         End Function
 
         Private Sub InitializeComponent()
-            dgTable = New DataGridView With {.Name = "dgTable", .Dock = DockStyle.Fill, .AllowUserToAddRows = True, .AllowUserToDeleteRows = True,
+            dgTable = New DevComponents.DotNetBar.Controls.DataGridViewX With {.Name = "dgTable", .Dock = DockStyle.Fill, .AllowUserToAddRows = True, .AllowUserToDeleteRows = True,
                                              .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill}
             btnSave = New Button With {.Name = "btnSave", .Text = "ثبت", .Dock = DockStyle.Right}
             btnRefresh = New Button With {.Name = "btnRefresh", .Text = "بازخوانی", .Dock = DockStyle.Right}
@@ -98,7 +98,7 @@ Namespace NorvivexModules
                 Dim da As New SqlDataAdapter(cmd)
                 da.Fill(dt)
             End Using
-            dgTable.DataSource = dt
+            dgTable.DataSource = New BindingSource(dt, Nothing)
         End Sub
 
         ''' <summary>

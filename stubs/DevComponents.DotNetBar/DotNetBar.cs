@@ -1,5 +1,6 @@
 // Stand-in for DevComponents DotNetBar (not served): the Office-style form, button, label, grid, combo, text box,
-// group panel and message box that 024 and 039 use, each a plain WinForms control with the members they set.
+// group panel and message box that 024 and 039 use, each a plain WinForms control with the members they set (the grid
+// also serves 006's table editors and 023's recorder servers).
 using System.Drawing;
 using System.Windows.Forms;
 
@@ -103,25 +104,69 @@ namespace DevComponents.DotNetBar.Controls
 {
     public class DataGridViewX : DataGridView
     {
-        // Mono's grid, bound to a BindingSource, drops its new-row line with the current cell on it when the user enters
-        // that line: the move off it ends the row being added before the list's AddNew, whose position change enters the
-        // line again and adds a second row, committing the first one blank; and the list's ItemAdded for a committed row
-        // adds one more grid row. Here the pending row is committed unheard, the cell leaves the line first (the position
-        // change brings it back, in its column), and the line that the grid's own move into it makes adds nothing more.
-        int m_iAddColumn = -1, m_iDepth;
+        // Mono's grid adds a row to its list as soon as the current cell enters the new-row line (a click, Return, its own
+        // move there when an edit on the line ends), and ends the row, moving on to the next line, when any cell edit in it
+        // ends; the moves that follow commit rows blank, cancel them halfway or put the cell past the grid's rows. As in
+        // .NET's grid, the row is added here when the user starts typing on the line, and stays the row being added until
+        // the cell leaves it; the list, which can't stand on the line, is not followed to its last row then.
+        bool m_bKey, m_bToNewRow;
+        int m_iAddColumn = -1;
 
         protected override void OnUserAddedRow(DataGridViewRowEventArgs e)
         {
+            if (m_iAddColumn >= 0 || DataSource == null) base.OnUserAddedRow(e);
+        }
+
+        bool OnNewRowLine(int iRow)
+        {
+            return DataSource != null && iRow >= 0 && iRow == NewRowIndex && Rows[iRow].DataBoundItem == null;
+        }
+
+        protected override bool ProcessKeyEventArgs(ref Message m)
+        {
+            m_bKey = true;
+            try { return base.ProcessKeyEventArgs(ref m); }
+            finally { m_bKey = false; }
+        }
+
+        public override bool BeginEdit(bool selectAll)
+        {
+            if (CurrentCell != null && OnNewRowLine(CurrentCell.RowIndex) && !IsCurrentCellInEditMode)
+            {
+                // A click or F2 there begins no edit: a key typed there does, adding the row.
+                if (!m_bKey) return false;
+                // The line goes as the row is added: the cell leaves it first (Mono would move it off and cancel the add),
+                // and comes back in its column.
+                m_iAddColumn = CurrentCell.ColumnIndex;
+                CurrentCell = null;
+                try { OnUserAddedRow(new DataGridViewRowEventArgs(Rows[NewRowIndex])); }
+                finally { m_iAddColumn = -1; }
+            }
+            return base.BeginEdit(selectAll);
+        }
+
+        protected override void OnRowLeave(DataGridViewCellEventArgs e)
+        {
+            // The row is committed unheard: Mono's grid takes the list's notice of it for one more row.
             BindingSource bs = DataSource as BindingSource;
-            if (bs == null) { base.OnUserAddedRow(e); return; }
-            bs.RaiseListChangedEvents = false;
-            bs.EndEdit();
-            bs.RaiseListChangedEvents = true;
-            if (m_iDepth > 1) return;
-            m_iAddColumn = CurrentCell.ColumnIndex;
-            CurrentCell = null;
-            base.OnUserAddedRow(e);
-            m_iAddColumn = -1;
+            System.Data.DataRowView row = bs != null && e.RowIndex >= 0 && e.RowIndex < Rows.Count ? Rows[e.RowIndex].DataBoundItem as System.Data.DataRowView : null;
+            if (row != null && row.IsNew)
+            {
+                bs.RaiseListChangedEvents = false;
+                bs.EndEdit();
+                bs.RaiseListChangedEvents = true;
+            }
+            base.OnRowLeave(e);
+        }
+
+        protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCell, bool throughMouseClick)
+        {
+            // The list moves to its last row as the cell enters the line, and the grid would follow it there.
+            bool bToNewRow = OnNewRowLine(rowIndex);
+            if (m_bToNewRow && !bToNewRow) return true;
+            m_bToNewRow = bToNewRow;
+            try { return base.SetCurrentCellAddressCore(m_iAddColumn >= 0 && rowIndex >= 0 ? m_iAddColumn : columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick); }
+            finally { m_bToNewRow = false; }
         }
 
         // A relation list (a store's shelves) is swapped when its parent moves (another store picked), and Mono's list
@@ -158,21 +203,6 @@ namespace DevComponents.DotNetBar.Controls
         {
             Focus();
             base.OnMouseDown(e);
-        }
-
-        protected override bool SetCurrentCellAddressCore(int columnIndex, int rowIndex, bool setAnchorCellAddress, bool validateCurrentCell, bool throughMouseClick)
-        {
-            // A row removed just above the new-row line sends the cell onto that line while the list is one short, adding
-            // a row in the middle of the removal: the cell goes to the row before the removed one, as when none follows it.
-            if (DataSource is BindingSource && rowIndex >= 0 && rowIndex == NewRowIndex && Rows.Count - 1 > ((BindingSource)DataSource).Count)
-            {
-                rowIndex -= 2;
-                if (rowIndex < 0)
-                    columnIndex = rowIndex = -1;
-            }
-            m_iDepth++;
-            try { return base.SetCurrentCellAddressCore(m_iAddColumn >= 0 && rowIndex >= 0 ? m_iAddColumn : columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick); }
-            finally { m_iDepth--; }
         }
     }
 

@@ -17,6 +17,8 @@ namespace TorriNia.BasicInfo
             this.dataGridViewXShelf.DataSource = null;
             this.tblSTORE_DynamicShelfTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicShelf);
             this.tblSTORE_DynamicStoresTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStores);
+            // Mono's store list stays blank after the fill while the grid shows the first store's rows: it shows that store.
+            this.comboBoxExStoreName.SelectedIndex = this.tblSTOREDynamicStoresBindingSource.Position;
             this.dataGridViewXShelf.DataSource = this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource;
 
         }

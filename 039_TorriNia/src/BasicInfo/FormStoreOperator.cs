@@ -248,6 +248,8 @@ namespace TorriNia.BasicInfo
             this.tblSTORE_DynamicStoresTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStores);
             // ClearBeforeFill is true, so this fill replaces the rows loaded by the first one.
             this.tblSTORE_DynamicStoreOperatorTableAdapter.Fill(this.norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
+            // Mono's store list stays blank after the fill while the grid shows the first store's rows: it shows that store.
+            this.comboBoxExStoreName.SelectedIndex = this.tblSTOREDynamicStoresBindingSource.Position;
             this.dataGridViewXOperator.DataSource = this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource;
         }
         private void dataGridViewXOperator_CellValueChanged(object sender, DataGridViewCellEventArgs e)
