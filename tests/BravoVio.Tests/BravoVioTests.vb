@@ -118,25 +118,28 @@ Public Class BravoVioTests
     End Sub
 
     <Fact>
-    Public Sub CodeDescriptionList_AddsEditsAndDeletesARow()
+    Public Sub CodeDescriptionList_AddsRowsTypedOnTheNewRowLine_EditsAndDeletesOne()
         Dim frm As New Norvivex4GeneralCdDes.frm2(m_Sql.Connect, 1, "~frmCity|1", "City")
         frm.Show()
-        Dim dt As DataTable = CType(CType(frm.Controls.Find("dgTable", True)(0), DataGridView).DataSource, DataTable)
+        Dim grid As DataGridView = CType(frm.Controls.Find("dgTable", True)(0), DataGridView)
         Dim btnSave As Button = CType(frm.Controls.Find("btnSave", True)(0), Button)
 
-        dt.Rows.Add(DBNull.Value, "تهران")
+        ' A city typed on the new-row line and ended with Return (its code given on save), another with its code, Tab
+        ' into the name and Return there.
+        TypeTwoRows(grid, "chDes", "تهران", "iCd", "5", "اصفهان")
         btnSave.PerformClick()
         Assert.Equal("تهران", m_Sql.Scalar("SELECT chDes FROM tblIMS_City WHERE iCd = 1"))
+        Assert.Equal("اصفهان", m_Sql.Scalar("SELECT chDes FROM tblIMS_City WHERE iCd = 5"))
+        Assert.Equal(2, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_City")))
+        Assert.Equal(3, grid.Rows.Count)
 
-        dt = CType(CType(frm.Controls.Find("dgTable", True)(0), DataGridView).DataSource, DataTable)
+        Dim dt As DataTable = CType(CType(grid.DataSource, BindingSource).DataSource, DataTable)
         dt.Rows(0)("chDes") = "شیراز"
+        dt.Rows(1).Delete()
         btnSave.PerformClick()
         Assert.Equal("شیراز", m_Sql.Scalar("SELECT chDes FROM tblIMS_City WHERE iCd = 1"))
-
-        dt = CType(CType(frm.Controls.Find("dgTable", True)(0), DataGridView).DataSource, DataTable)
-        dt.Rows(0).Delete()
-        btnSave.PerformClick()
-        Assert.Equal(0, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_City")))
+        Assert.Equal(1, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_City")))
+        m_Sql.Execute("DELETE FROM tblIMS_City")
     End Sub
 
     Private Shared Function Grid(ByVal frm As Form) As DataGridView

@@ -240,7 +240,7 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
-    Public Sub RecorderServers_AreAllShown_TakeAClickAndAnEdit_AndKeepTheirState()
+    Public Sub RecorderServers_AreAllShown_TakeAClickAndAnEdit_KeepTheirState_AndRowsTypedOnTheNewRowLine()
         m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (51, 'RA', '127.0.0.1', 1), (52, 'RB', '127.0.0.1', 2), (53, 'RC', '127.0.0.1', 0)")
         Dim f As frmSetting = OpenSetting()
         Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpEnterprise")
@@ -270,6 +270,19 @@ Public Class EvteTixTests
         CType(dgv.EditingControl, ComboBox).SelectedIndex = 2
         dgv.EndEdit()
         Assert.Equal(2, CInt(m_db.Execute("SELECT [IsActive] FROM [OfflineRecordServers] WHERE [ServerID] = 53")))
+
+        ' The last server's name ended with Return moves the cell onto the new-row line, which stores nothing; two servers
+        ' typed there are stored once each.
+        Dim iServers As Integer = CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineRecordServers]"))
+        Dim iLast As Integer = CInt(dgv.Rows(dgv.NewRowIndex - 1).Cells("ServerID").Value)
+        ClickCell(dgv, dgv.NewRowIndex - 1, "ServerName")
+        TypeText(dgv, "RZ")
+        PressKey(dgv, Keys.Return)
+        TypeTwoRows(dgv, "ServerID", "72", "ServerID", "73", "RX")
+        Assert.Equal("RZ", m_db.Execute("SELECT [ServerName] FROM [OfflineRecordServers] WHERE [ServerID] = @Id", "@Id", iLast))
+        Assert.Equal(1, CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineRecordServers] WHERE [ServerID] = 72")))
+        Assert.Equal("RX", m_db.Execute("SELECT [ServerName] FROM [OfflineRecordServers] WHERE [ServerID] = 73"))
+        Assert.Equal(iServers + 2, CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineRecordServers]")))
     End Sub
 
     <Fact>

@@ -129,13 +129,41 @@ namespace TorriNia.Tests
             return grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => Convert.ToString(r.Cells[strColumn].Value)).ToArray();
         }
 
-        /// <summary>Types strText in the new-row line's strColumn cell through the grid's editing control and ends the edit, as Return does there.</summary>
-        static void TypeOnNewRow(DataGridView grid, string strColumn, string strText)
+        /// <summary>A click on the cell, through the grid's mouse handling.</summary>
+        static void Click(DataGridView grid, int iRow, string strColumn)
         {
-            grid.CurrentCell = grid.Rows[grid.NewRowIndex].Cells[strColumn];
-            grid.BeginEdit(true);
+            System.Drawing.Rectangle r = grid.GetCellDisplayRectangle(grid.Columns[strColumn].Index, iRow, false);
+            MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width / 2, r.Y + r.Height / 2, 0);
+            clsReflect.Call(grid, "OnMouseDown", e);
+            clsReflect.Call(grid, "OnMouseUp", e);
+        }
+
+        /// <summary>strText typed in the current cell: its first key goes through the grid's key handling, which begins the edit, and the editing control takes the text.</summary>
+        static void Type(DataGridView grid, string strText)
+        {
+            Message m = Message.Create(grid.Handle, 0x100, (IntPtr)Keys.A, IntPtr.Zero);
+            clsReflect.Call(grid, "ProcessKeyEventArgs", m);
             grid.EditingControl.Text = strText;
-            grid.EndEdit();
+        }
+
+        /// <summary>Tab or Return pressed while the grid edits, through its key handling.</summary>
+        static void Key(DataGridView grid, Keys key)
+        {
+            clsReflect.Call(grid, "ProcessDialogKey", key);
+        }
+
+        /// <summary>Two rows typed on the new-row line: one ended with Return, one with Tab into the next column and Return there; then a click on the next line.</summary>
+        static void TypeTwoRows(DataGridView grid, string strColumn, string strFirst, string strSecond, string strSecondNext)
+        {
+            Click(grid, grid.NewRowIndex, strColumn);
+            Type(grid, strFirst);
+            Key(grid, Keys.Return);
+            Click(grid, grid.NewRowIndex, strColumn);
+            Type(grid, strSecond);
+            Key(grid, Keys.Tab);
+            Type(grid, strSecondNext);
+            Key(grid, Keys.Return);
+            Click(grid, grid.NewRowIndex, strColumn);
         }
 
         [Fact]
@@ -146,35 +174,40 @@ namespace TorriNia.Tests
                 m_Sql.Execute("INSERT INTO tblSTORE_DynamicShelf (ShelfName, StoreID, StoreName) SELECT N'" + s.Split('\'')[0] + "', StoreID, StoreName FROM tblSTORE_DynamicStores WHERE StoreName = N'" + s.Split('\'')[2]);
             BasicInfo.FormDynamicShelf frm = Opened<BasicInfo.FormDynamicShelf>(NewMain(), "menuShelf");
             DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXShelf");
+            // A shelf typed before a store is picked goes to the store shown, the first.
+            Click(grid, grid.NewRowIndex, "shelfNameDataGridViewTextBoxColumn");
+            Type(grid, "X1");
+            Key(grid, Keys.Return);
             Assert.Equal(new[] { "S2", "S2" }, PickStore(frm, "S2", grid, "storeNameDataGridViewTextBoxColumn"));
-            Assert.Equal(new[] { "A1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
+            Assert.Equal(new[] { "A1", "X1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "B1", "B2" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
 
-            grid.CurrentCell = grid.Rows[0].Cells["shelfNameDataGridViewTextBoxColumn"];
-            grid.BeginEdit(true);
-            grid.EditingControl.Text = "B1x";
-            // A shelf typed on the new-row line, left with Tab, as the user adds one.
-            int iNew = grid.NewRowIndex;
-            grid.CurrentCell = grid.Rows[iNew].Cells["shelfNameDataGridViewTextBoxColumn"];
-            grid.BeginEdit(true);
-            grid.EditingControl.Text = "C1";
-            grid.CurrentCell = grid.Rows[iNew].Cells["commentsDataGridViewTextBoxColumn"];
-            grid.CurrentCell = grid.Rows[1].Cells["shelfNameDataGridViewTextBoxColumn"];
+            Click(grid, 0, "shelfNameDataGridViewTextBoxColumn");
+            Type(grid, "B1x");
+            // A shelf typed on the new-row line and ended with Return, another with Tab into its comment and Return there.
+            TypeTwoRows(grid, "shelfNameDataGridViewTextBoxColumn", "C1", "C2", "c2");
+            Click(grid, 1, "shelfNameDataGridViewTextBoxColumn");
             using (new clsAnswerer())
                 clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
             using (new clsAnswerer(DialogResult.Yes))
                 clsReflect.Call(frm, "buttonXDelete_Click", null, EventArgs.Empty);
             Assert.Equal("A1:S1 B1x:S2", string.Join(" ", Enumerable.Range(0, 2).Select(i => m_Sql.Scalar(
                 "SELECT ShelfName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName LIKE N'" + "AB"[i] + "%'"))));
-            Assert.Equal("S2:S2", m_Sql.Scalar("SELECT F.StoreName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'C1'"));
-            Assert.Equal(3, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicShelf")));
+            Assert.Equal("C1:S2: C2:S2:c2", string.Join(" ", Enumerable.Range(1, 2).Select(i => m_Sql.Scalar(
+                "SELECT ShelfName + ':' + F.StoreName + ':' + ISNULL(F.Comments, '') FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID AND S.StoreName = N'S2' WHERE ShelfName = N'C" + i + "'"))));
+            Assert.Equal("S1:S1", m_Sql.Scalar("SELECT F.StoreName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'X1'"));
+            Assert.Equal(5, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicShelf")));
             // A shelf ended with Return leaves the cell on the next new-row line; another store is then picked.
-            TypeOnNewRow(grid, "shelfNameDataGridViewTextBoxColumn", "B3");
-            Assert.Equal(new[] { "A1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
-            Assert.Equal(new[] { "B1x", "C1", "B3" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
+            Click(grid, grid.NewRowIndex, "shelfNameDataGridViewTextBoxColumn");
+            Type(grid, "B3");
+            Key(grid, Keys.Return);
+            Assert.Equal(new[] { "A1", "X1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
+            Assert.Equal(new[] { "B1x", "C1", "C2", "B3" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
             // The first shelf of a store that has none.
             Assert.Empty(PickStore(frm, "S3", grid, "shelfNameDataGridViewTextBoxColumn"));
-            TypeOnNewRow(grid, "shelfNameDataGridViewTextBoxColumn", "D1");
+            Click(grid, grid.NewRowIndex, "shelfNameDataGridViewTextBoxColumn");
+            Type(grid, "D1");
+            Key(grid, Keys.Return);
             using (new clsAnswerer())
                 clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
             Assert.Equal("S3", m_Sql.Scalar("SELECT S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'D1'"));
@@ -191,16 +224,17 @@ namespace TorriNia.Tests
             DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXOperator");
             Assert.Equal(new[] { "Ali" }, PickStore(frm, "O1", grid, "opFNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "Sara" }, PickStore(frm, "O2", grid, "opFNameDataGridViewTextBoxColumn"));
-            // An operator typed on the new-row line and ended with Return (the grid's EndEdit on its last line), then saved.
-            TypeOnNewRow(grid, "opFNameDataGridViewTextBoxColumn", "Reza");
-            grid.CurrentCell = grid.Rows[0].Cells["opFNameDataGridViewTextBoxColumn"];
+            // An operator typed on the new-row line and ended with Return, another with Tab into the comment and Return there.
+            TypeTwoRows(grid, "opFNameDataGridViewTextBoxColumn", "Reza", "Mina", "m");
+            Click(grid, 0, "opFNameDataGridViewTextBoxColumn");
             using (new clsAnswerer())
                 clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
             using (new clsAnswerer(DialogResult.Yes))
                 clsReflect.Call(frm, "buttonXDelete_Click", null, EventArgs.Empty);
             Assert.Equal("Ali:O1 Reza:O2", string.Join(" ", Enumerable.Range(0, 2).Select(i => m_Sql.Scalar(
                 "SELECT OpFName + ':' + S.StoreName FROM tblSTORE_DynamicStoreOperator O JOIN tblSTORE_DynamicStores S ON S.StoreID = O.StoreID WHERE OpFName = N'" + new[] { "Ali", "Reza" }[i] + "'"))));
-            Assert.Equal(2, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicStoreOperator")));
+            Assert.Equal("m", m_Sql.Scalar("SELECT Comments FROM tblSTORE_DynamicStoreOperator WHERE OpFName = N'Mina'"));
+            Assert.Equal(3, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicStoreOperator")));
             m_Sql.Execute("DELETE FROM tblSTORE_DynamicStoreOperator; DELETE FROM tblSTORE_DynamicStores");
         }
 
