@@ -102,10 +102,7 @@ namespace TorriNia.Tests
         {
             FormMain main = NewMain();
             BasicInfo.FormDynamicBank frm = Opened<BasicInfo.FormDynamicBank>(main, "menuBank");
-            // Mono's grid commits its blank new-row line as a row once the current cell leaves it: the row is added to the
-            // table as a user's typing would add it, with that line off.
             DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXBank");
-            grid.AllowUserToAddRows = false;
             DataTable dt = clsReflect.Field<DataSet>(frm, "norvivex_StoreDataSet").Tables["tblSTORE_DynamicBank"];
             dt.Rows.Add(null, "ملت");
             using (clsAnswerer ans = new clsAnswerer())
