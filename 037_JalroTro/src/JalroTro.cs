@@ -708,10 +708,10 @@ namespace JalroTro
             {
                 string strProjectNameWithoutExe = strProject.Substring(0, strProject.Length - 4);
 
-                // The running copy is the one this service started: under Mono every helper is a mono process, which no lookup by name finds.
-                clsProcess qProject = m_qProjects.Find(p => p.GetName() == strProject);
-                if (qProject != null)
-                    qProject.Stop();
+                // The running copies: the one this service started, and any other of the helper's exe (one left by an earlier run).
+                clsProcess qProject = m_qProjects.Find(p => p.GetName() == strProject) ?? new clsProcess(strProject, m_strTelsaCoConnectionString);
+                qProject.Stop();
+                qProject.KillCopies();
                 MSITelsaCoDBMng.clsGeneralSetting generalSetting = new MSITelsaCoDBMng.clsGeneralSetting(m_strTelsaCoConnectionString);
 
                 bool bEnable = false;
@@ -771,8 +771,8 @@ namespace JalroTro
                         }
                         if (bCanStart)
                         {
-                            if (qProject == null)
-                                m_qProjects.Add(qProject = new clsProcess(strProject, m_strTelsaCoConnectionString));
+                            if (!m_qProjects.Contains(qProject))
+                                m_qProjects.Add(qProject);
                             qProject.Start();
                             m_LogFile.AddReportLog(strProject + " is started", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
                         }

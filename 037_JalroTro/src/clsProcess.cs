@@ -2,6 +2,7 @@ using System;
 using System.Diagnostics;
 using System.Reflection;
 using System.IO;
+using System.Runtime.CompilerServices;
 
 namespace JalroTro
 {
@@ -52,6 +53,8 @@ namespace JalroTro
 	  /// </summary>
 	  /// <returns>start process successed or failed
 	  /// </returns>
+	  // CheckProject and the re-check's ExecuteProcess start the same object from two threads: one at a time.
+	  [MethodImpl(MethodImplOptions.Synchronized)]
 	  public bool Start()
 	  {
 
@@ -80,6 +83,7 @@ namespace JalroTro
 	  /// <summary>
 	  /// Stop the service's process
 	  /// </summary>
+	  [MethodImpl(MethodImplOptions.Synchronized)]
 	  public bool Stop()
 	  {
 		 // A process this object never started counts as stopped even if one with the same name is
@@ -105,6 +109,33 @@ namespace JalroTro
 			   JalroTro.m_LogFile.AddExceptionLog(" ex in kill process " + m_strName + 
 				  ", " + ex.Message, 1, 3);
 			   return false;
+			}
+		 }
+	  }
+	  /// <summary>
+	  /// Kill the running copies of the helper that this object did not start (one left by an earlier run of
+	  /// the service): under Mono each is a mono process whose command line names the helper's exe.
+	  /// </summary>
+	  [MethodImpl(MethodImplOptions.Synchronized)]
+	  public void KillCopies()
+	  {
+		 string strTarget = GetTarget() + m_strName;
+		 int nOwn = IsRun() ? m_Process.Id : 0;
+		 foreach (string strDir in Directory.GetDirectories("/proc"))
+		 {
+			int nPid;
+			try
+			{
+			   if (int.TryParse(Path.GetFileName(strDir), out nPid) && nPid != nOwn &&
+				  Array.IndexOf(File.ReadAllText(strDir + "/cmdline").Split('\0'), strTarget) >= 0)
+			   {
+				  Process.GetProcessById(nPid).Kill();
+				  JalroTro.m_LogFile.AddReportLog(m_strName + " was existed so it is killed", 1, 3);
+			   }
+			}
+			catch(Exception)
+			{
+			   // A process that ends meanwhile is passed over.
 			}
 		 }
 	  }

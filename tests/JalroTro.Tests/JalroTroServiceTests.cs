@@ -93,7 +93,12 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
 
     int[] ChildPids(string strName)
     {
-        string strChild = Path.Combine(m_strBin, strName + ".exe");
+        return Pids(Path.Combine(m_strBin, strName + ".exe"));
+    }
+
+    /// <summary>The running mono processes of the program.</summary>
+    static int[] Pids(string strChild)
+    {
         return Directory.GetDirectories("/proc").Select(d => Path.GetFileName(d)).Where(s => s.All(char.IsDigit))
             .Where(s => { try { return File.ReadAllText("/proc/" + s + "/cmdline").Contains(strChild); } catch { return false; } })
             .Select(int.Parse).ToArray();
@@ -199,6 +204,57 @@ public class JalroTroServiceTests : IClassFixture<clsSqlServerFixture>, IDisposa
         finally { client.Dispose(); }
         Assert.Single(ChildPids("Telsa4Centralizer"));
         Assert.Single(ChildPids("AllaRo"));
+    }
+
+    [Fact]
+    public void StartedAgainAfterAKill_EndsTheHelpersTheKilledRunLeft()
+    {
+        StartService();
+        Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort) && Listening(m_iAllaRoPort), 120000), Log());
+        int[] arrLeft = ChildPids("Telsa4Centralizer").Concat(ChildPids("AllaRo")).ToArray();
+        // kill -9: the helpers run on; the lock file stays, and is removed before the service starts again.
+        Process.Start("kill", "-9 " + File.ReadAllText(Path.Combine(m_strRoot, "JalroTro.lock")).Trim()).WaitForExit();
+        Assert.True(m_Service.WaitForExit(15000));
+        File.Delete(Path.Combine(m_strRoot, "JalroTro.lock"));
+        StartService();
+        Assert.True(TestUtil.WaitFor(() => Log().Contains("AllaRo.exe is started"), 120000), Log());
+        Assert.True(TestUtil.WaitFor(() => !ChildPids("Telsa4Centralizer").Concat(ChildPids("AllaRo")).Intersect(arrLeft).Any(), 45000));
+        Assert.True(TestUtil.WaitFor(() => Listening(m_iChildPort) && Listening(m_iAllaRoPort), 45000), Log());
+        Assert.Single(ChildPids("Telsa4Centralizer"));
+        Assert.Single(ChildPids("AllaRo"));
+    }
+
+    [Fact]
+    public void TwoStartsOfOneHelperAtOnce_StartOneCopy()
+    {
+        // CheckProject and the hourly re-check's ExecuteProcess start the same entry from two threads. The helper, beside
+        // this process's JalroTro.exe: the SQL stand-in under another name, each copy on a port of its own.
+        string strHelper = Path.Combine(Path.GetDirectoryName(typeof(JalroTro.JalroTro).Assembly.Location), "TwoStarts.exe");
+        File.Copy(Path.Combine(m_Sql.m_strRoot, "bin", "SqlServer.exe"), strHelper, true);
+        File.WriteAllText(strHelper + ".config", "<configuration><appSettings><add key=\"Port\" value=\"0\" /><add key=\"DataFolder\" value=\""
+            + Path.Combine(m_strRoot, "TwoStarts") + "\" /></appSettings></configuration>");
+        JalroTro.JalroTro.m_LogFile = new BriraTix.clsLog("JalroTro.Tests");
+        Type typeProcess = typeof(JalroTro.JalroTro).Assembly.GetType("JalroTro.clsProcess");
+        object qProject = Activator.CreateInstance(typeProcess, "TwoStarts.exe", m_strConnection);
+        // Called, as the service calls it (Mono's reflection Invoke passes over a synchronized method's lock).
+        Func<bool> start = (Func<bool>)Delegate.CreateDelegate(typeof(Func<bool>), qProject, "Start");
+        try
+        {
+            using (Barrier barrier = new Barrier(2))
+            {
+                Thread[] arrThreads = Enumerable.Range(0, 2).Select(i => new Thread(() => { barrier.SignalAndWait(); start(); })).ToArray();
+                foreach (Thread th in arrThreads) th.Start();
+                foreach (Thread th in arrThreads) th.Join();
+            }
+            Thread.Sleep(2000);
+            Assert.Single(Pids(strHelper));
+        }
+        finally
+        {
+            foreach (int iPid in Pids(strHelper)) try { Process.GetProcessById(iPid).Kill(); } catch { }
+            File.Delete(strHelper);
+            File.Delete(strHelper + ".config");
+        }
     }
 
     [Fact]
