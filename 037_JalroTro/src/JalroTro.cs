@@ -708,7 +708,16 @@ namespace JalroTro
             {
                 string strProjectNameWithoutExe = strProject.Substring(0, strProject.Length - 4);
 
-                // The running copies: the one this service started, and any other of the helper's exe (one left by an earlier run).
+                var process = from pr in Process.GetProcesses()
+                              where pr.ProcessName == strProjectNameWithoutExe
+                              select pr;
+                foreach (Process process1 in process)
+                {
+                    m_LogFile.AddReportLog(process1.ProcessName + " was existed so it is killed.", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
+                    process1.Kill();
+                }
+                // Under Mono every helper is a mono process, which the lookup by name misses: the one this service started
+                // and any other of the helper's exe (one left by an earlier run) are ended here.
                 clsProcess qProject = m_qProjects.Find(p => p.GetName() == strProject) ?? new clsProcess(strProject, m_strTelsaCoConnectionString);
                 qProject.Stop();
                 qProject.KillCopies();

@@ -121,6 +121,7 @@ namespace JalroTro
 	  {
 		 string strTarget = GetTarget() + m_strName;
 		 int nOwn = IsRun() ? m_Process.Id : 0;
+		 if (!Directory.Exists("/proc")) return;
 		 foreach (string strDir in Directory.GetDirectories("/proc"))
 		 {
 			int nPid;
