@@ -149,12 +149,18 @@ namespace TorriNia.Tests
             clsReflect.Call(grid, "ProcessDialogKey", key);
         }
 
+        /// <summary>A row typed on the new-row line's strColumn cell and ended with Return.</summary>
+        static void TypeOnNewRow(DataGridView grid, string strColumn, string strText)
+        {
+            Click(grid, grid.NewRowIndex, strColumn);
+            Type(grid, strText);
+            Key(grid, Keys.Return);
+        }
+
         /// <summary>Two rows typed on the new-row line: one ended with Return, one with Tab into the next column and Return there; then a click on the next line.</summary>
         static void TypeTwoRows(DataGridView grid, string strColumn, string strFirst, string strSecond, string strSecondNext)
         {
-            Click(grid, grid.NewRowIndex, strColumn);
-            Type(grid, strFirst);
-            Key(grid, Keys.Return);
+            TypeOnNewRow(grid, strColumn, strFirst);
             Click(grid, grid.NewRowIndex, strColumn);
             Type(grid, strSecond);
             Key(grid, Keys.Tab);
@@ -172,9 +178,7 @@ namespace TorriNia.Tests
             BasicInfo.FormDynamicShelf frm = Opened<BasicInfo.FormDynamicShelf>(NewMain(), "menuShelf");
             DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXShelf");
             // A shelf typed before a store is picked goes to the store shown, the first.
-            Click(grid, grid.NewRowIndex, "shelfNameDataGridViewTextBoxColumn");
-            Type(grid, "X1");
-            Key(grid, Keys.Return);
+            TypeOnNewRow(grid, "shelfNameDataGridViewTextBoxColumn", "X1");
             Assert.Equal(new[] { "S2", "S2" }, PickStore(frm, "S2", grid, "storeNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "A1", "X1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "B1", "B2" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
@@ -195,16 +199,12 @@ namespace TorriNia.Tests
             Assert.Equal("S1:S1", m_Sql.Scalar("SELECT F.StoreName + ':' + S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'X1'"));
             Assert.Equal(5, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicShelf")));
             // A shelf ended with Return leaves the cell on the next new-row line; another store is then picked.
-            Click(grid, grid.NewRowIndex, "shelfNameDataGridViewTextBoxColumn");
-            Type(grid, "B3");
-            Key(grid, Keys.Return);
+            TypeOnNewRow(grid, "shelfNameDataGridViewTextBoxColumn", "B3");
             Assert.Equal(new[] { "A1", "X1" }, PickStore(frm, "S1", grid, "shelfNameDataGridViewTextBoxColumn"));
             Assert.Equal(new[] { "B1x", "C1", "C2", "B3" }, PickStore(frm, "S2", grid, "shelfNameDataGridViewTextBoxColumn"));
             // The first shelf of a store that has none.
             Assert.Empty(PickStore(frm, "S3", grid, "shelfNameDataGridViewTextBoxColumn"));
-            Click(grid, grid.NewRowIndex, "shelfNameDataGridViewTextBoxColumn");
-            Type(grid, "D1");
-            Key(grid, Keys.Return);
+            TypeOnNewRow(grid, "shelfNameDataGridViewTextBoxColumn", "D1");
             using (new clsAnswerer())
                 clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
             Assert.Equal("S3", m_Sql.Scalar("SELECT S.StoreName FROM tblSTORE_DynamicShelf F JOIN tblSTORE_DynamicStores S ON S.StoreID = F.StoreID WHERE ShelfName = N'D1'"));
