@@ -708,7 +708,7 @@ namespace JalroTro
             {
                 string strProjectNameWithoutExe = strProject.Substring(0, strProject.Length - 4);
 
-                var process = from pr in Process.GetProcesses()
+                var process = from pr in Process.GetProcessesByName(strProjectNameWithoutExe)
                               where pr.ProcessName == strProjectNameWithoutExe
                               select pr;
                 foreach (Process process1 in process)
