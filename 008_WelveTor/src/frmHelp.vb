@@ -99,7 +99,7 @@ Public Class frmHelp
 
     Private Sub lblNorvivexHome_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblNorvivexHome.LinkClicked
         Try
-            System.Diagnostics.Process.Start("Http://www.vendor.example")
+            If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "Http://www.vendor.example") Else System.Diagnostics.Process.Start("Http://www.vendor.example")
         Catch ex As Exception
 
         End Try
@@ -195,12 +195,14 @@ Public Class frmHelp
     End Sub
 
     ''' <summary>
-    ''' The fax samples are underlined (spaces too), and Mono draws no underline at this font size: they draw it.
+    ''' The fax samples are underlined (spaces too), and Mono draws no underline at this font size: they draw it just
+    ''' under the text's baseline, where the font's own underline goes.
     ''' </summary>
     Private Sub lblFax_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Label28.Paint, Label30.Paint
         Dim lbl As Label = CType(sender, Label)
+        Dim iUnder As Integer = CInt(lbl.Font.GetHeight(e.Graphics) * lbl.Font.FontFamily.GetCellAscent(lbl.Font.Style) / lbl.Font.FontFamily.GetLineSpacing(lbl.Font.Style)) + 1
         Using pen As New Pen(lbl.ForeColor)
-            e.Graphics.DrawLine(pen, 0, lbl.Font.Height, lbl.ClientSize.Width, lbl.Font.Height)
+            e.Graphics.DrawLine(pen, 0, iUnder, lbl.ClientSize.Width, iUnder)
         End Using
     End Sub
 

@@ -107,9 +107,10 @@ namespace DevComponents.DotNetBar.Controls
         // Mono's grid adds a row to its list as soon as the current cell enters the new-row line (a click, Return, its own
         // move there when an edit on the line ends), and ends the row, moving on to the next line, when any cell edit in it
         // ends; the moves that follow commit rows blank, cancel them halfway or put the cell past the grid's rows. As in
-        // .NET's grid, the row is added here when the user starts typing on the line, and stays the row being added until
-        // the cell leaves it; the list, which can't stand on the line, is not followed to its last row then.
-        bool m_bKey, m_bToNewRow;
+        // .NET's grid, the row is added here when the user starts typing on the line (or clicks a tick box or a drop-down
+        // there), and stays the row being added until the cell leaves it; the list, which can't stand on the line, is not
+        // followed to its last row then.
+        bool m_bKey, m_bToNewRow, m_bClick;
         int m_iAddColumn = -1;
 
         protected override void OnUserAddedRow(DataGridViewRowEventArgs e)
@@ -133,16 +134,32 @@ namespace DevComponents.DotNetBar.Controls
         {
             if (CurrentCell != null && OnNewRowLine(CurrentCell.RowIndex) && !IsCurrentCellInEditMode)
             {
-                // A click or F2 there begins no edit: a key typed there does, adding the row.
-                if (!m_bKey) return false;
+                // A click or F2 there begins no edit: a key typed there does, adding the row, as does a click on a drop-down
+                // or a tick box there.
+                if (!m_bKey && !(CurrentCell is DataGridViewComboBoxCell)) return false;
                 // The line goes as the row is added: the cell leaves it first (Mono would move it off and cancel the add),
                 // and comes back in its column.
                 m_iAddColumn = CurrentCell.ColumnIndex;
+                m_bToNewRow = false; // begun by the click that puts the cell on the line
                 CurrentCell = null;
                 try { OnUserAddedRow(new DataGridViewRowEventArgs(Rows[NewRowIndex])); }
                 finally { m_iAddColumn = -1; }
             }
             return base.BeginEdit(selectAll);
+        }
+
+        // The tick box clicked on the new-row line goes as the row is added: the row is added first, and the click ticks the
+        // box in it.
+        protected override void OnCellContentClick(DataGridViewCellEventArgs e)
+        {
+            if (OnNewRowLine(e.RowIndex) && CurrentCell is DataGridViewCheckBoxCell && !CurrentCell.ReadOnly && CurrentCell.RowIndex == e.RowIndex)
+            {
+                m_bKey = true;
+                try { BeginEdit(false); }
+                finally { m_bKey = false; }
+                e = new DataGridViewCellEventArgs(e.ColumnIndex, CurrentCell.RowIndex);
+            }
+            base.OnCellContentClick(e);
         }
 
         protected override void OnRowLeave(DataGridViewCellEventArgs e)
@@ -165,7 +182,9 @@ namespace DevComponents.DotNetBar.Controls
             bool bToNewRow = OnNewRowLine(rowIndex);
             if (m_bToNewRow && !bToNewRow) return true;
             m_bToNewRow = bToNewRow;
-            try { return base.SetCurrentCellAddressCore(m_iAddColumn >= 0 && rowIndex >= 0 ? m_iAddColumn : columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick); }
+            // Moved there as a click ends the row's edit, the grid would scroll to show the column whole (Mono's fill leaves
+            // the last column a pixel past the grid's width): the click would then land a column off.
+            try { return base.SetCurrentCellAddressCore(m_iAddColumn >= 0 && rowIndex >= 0 ? m_iAddColumn : columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick) && !m_bClick; }
             finally { m_bToNewRow = false; }
         }
 
@@ -202,6 +221,10 @@ namespace DevComponents.DotNetBar.Controls
         protected override void OnMouseDown(MouseEventArgs e)
         {
             Focus();
+            // A click ends the edit first, then places the cell where the user aimed as the grid stood.
+            m_bClick = true;
+            try { EndEdit(); }
+            finally { m_bClick = false; }
             base.OnMouseDown(e);
         }
     }

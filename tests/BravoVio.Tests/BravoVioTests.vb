@@ -142,6 +142,27 @@ Public Class BravoVioTests
         m_Sql.Execute("DELETE FROM tblIMS_City")
     End Sub
 
+    <Fact>
+    Public Sub TableEditors_StoreARowWhoseTickBoxWasTickedFirst()
+        ' A holiday ticked on the new-row line, then its name typed; a support request ticked done there (the grid's last
+        ' column, which it shows cut), then its problem typed.
+        For Each t As Tuple(Of Form, String, String, String) In {
+                Tuple.Create(Of Form, String, String, String)(New Norvivex3Calendar.frmCalendar(m_Sql.Connect, 1, "~frmCalendar|1"), "bholiday", "chDes", "tblIMS_Calendar"),
+                Tuple.Create(Of Form, String, String, String)(New Norvivex3Debug.frmDebug(m_Sql.Connect, 1, "~frmDebug|1"), "bDone", "chDes", "tblIMS_Debug")}
+            t.Item1.Show()
+            Dim grid As DataGridView = CType(t.Item1.Controls.Find("dgTable", True)(0), DataGridView)
+            Dim iRow As Integer = grid.NewRowIndex
+            ClickCell(grid, iRow, t.Item2)
+            ClickCell(grid, iRow, t.Item3)
+            TypeText(grid, "نوروز")
+            PressKey(grid, Keys.Return)
+            CType(t.Item1.Controls.Find("btnSave", True)(0), Button).PerformClick()
+            Assert.Equal(CObj(True), m_Sql.Scalar("SELECT " & t.Item2 & " FROM " & t.Item4 & " WHERE " & t.Item3 & " = N'نوروز'"))
+            t.Item1.Close()
+            m_Sql.Execute("DELETE FROM " & t.Item4)
+        Next
+    End Sub
+
     Private Shared Function Grid(ByVal frm As Form) As DataGridView
         Return CType(frm.ActiveMdiChild.Controls.Find("dgTable", True)(0), DataGridView)
     End Function

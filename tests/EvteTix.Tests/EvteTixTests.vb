@@ -283,6 +283,16 @@ Public Class EvteTixTests
         Assert.Equal(1, CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineRecordServers] WHERE [ServerID] = 72")))
         Assert.Equal("RX", m_db.Execute("SELECT [ServerName] FROM [OfflineRecordServers] WHERE [ServerID] = 73"))
         Assert.Equal(iServers + 2, CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineRecordServers]")))
+
+        ' A state picked first on the new-row line (a click makes the cell current, the next opens its list), then the name.
+        Dim iRow As Integer = dgv.NewRowIndex
+        ClickCell(dgv, iRow, "colIsActive")
+        ClickCell(dgv, iRow, "colIsActive")
+        CType(dgv.EditingControl, ComboBox).SelectedIndex = 2
+        ClickCell(dgv, iRow, "ServerName")
+        TypeText(dgv, "RY")
+        PressKey(dgv, Keys.Return)
+        Assert.Equal(2, CInt(m_db.Execute("SELECT [IsActive] FROM [OfflineRecordServers] WHERE [ServerName] = 'RY'")))
     End Sub
 
     <Fact>
@@ -368,9 +378,10 @@ Public Class EvteTixTests
             Assert.Contains(rows(sName), Function(n) n > 0 AndAlso n < 112)
             Assert.DoesNotContain(rows(sName), Function(n) n = 112)
         Next
+        ' The fax samples' line goes just under their digits.
         For Each sName As String In {"Label28", "Label30"}
-            Assert.Contains(rows(sName), Function(n) n > 0 AndAlso n < 112)
-            Assert.Contains(rows(sName), Function(n) n = 112)
+            Dim n As List(Of Integer) = rows(sName).ToList()
+            Assert.InRange(n(n.IndexOf(112) - 1), 1, 111)
         Next
     End Sub
 End Class

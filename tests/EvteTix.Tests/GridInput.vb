@@ -6,11 +6,12 @@ Friend Module GridInput
         GetType(DataGridView).GetMethod(sMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(grid, {arg})
     End Sub
 
-    ''' <summary>A click on the cell.</summary>
+    ''' <summary>A click on the cell's middle (a tick box's box), as Mono's control passes it on: down, click, up.</summary>
     Public Sub ClickCell(ByVal grid As DataGridView, ByVal iRow As Integer, ByVal sColumn As String)
         Dim r As Rectangle = grid.GetCellDisplayRectangle(grid.Columns(sColumn).Index, iRow, False)
         Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
         Handle(grid, "OnMouseDown", e)
+        Handle(grid, "OnMouseClick", e)
         Handle(grid, "OnMouseUp", e)
     End Sub
 
