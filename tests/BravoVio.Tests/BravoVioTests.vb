@@ -146,20 +146,20 @@ Public Class BravoVioTests
     Public Sub TableEditors_StoreARowWhoseTickBoxWasTickedFirst()
         ' A holiday ticked on the new-row line, then its name typed; a support request ticked done there (the grid's last
         ' column, which it shows cut), then its problem typed.
-        For Each t As Tuple(Of Form, String, String, String) In {
-                Tuple.Create(Of Form, String, String, String)(New Norvivex3Calendar.frmCalendar(m_Sql.Connect, 1, "~frmCalendar|1"), "bholiday", "chDes", "tblIMS_Calendar"),
-                Tuple.Create(Of Form, String, String, String)(New Norvivex3Debug.frmDebug(m_Sql.Connect, 1, "~frmDebug|1"), "bDone", "chDes", "tblIMS_Debug")}
+        For Each t As Tuple(Of Form, String, String) In {
+                Tuple.Create(Of Form, String, String)(New Norvivex3Calendar.frmCalendar(m_Sql.Connect, 1, "~frmCalendar|1"), "bholiday", "tblIMS_Calendar"),
+                Tuple.Create(Of Form, String, String)(New Norvivex3Debug.frmDebug(m_Sql.Connect, 1, "~frmDebug|1"), "bDone", "tblIMS_Debug")}
             t.Item1.Show()
             Dim grid As DataGridView = CType(t.Item1.Controls.Find("dgTable", True)(0), DataGridView)
             Dim iRow As Integer = grid.NewRowIndex
             ClickCell(grid, iRow, t.Item2)
-            ClickCell(grid, iRow, t.Item3)
+            ClickCell(grid, iRow, "chDes")
             TypeText(grid, "نوروز")
             PressKey(grid, Keys.Return)
             CType(t.Item1.Controls.Find("btnSave", True)(0), Button).PerformClick()
-            Assert.Equal(CObj(True), m_Sql.Scalar("SELECT " & t.Item2 & " FROM " & t.Item4 & " WHERE " & t.Item3 & " = N'نوروز'"))
+            Assert.Equal(CObj(True), m_Sql.Scalar("SELECT " & t.Item2 & " FROM " & t.Item3 & " WHERE chDes = N'نوروز'"))
             t.Item1.Close()
-            m_Sql.Execute("DELETE FROM " & t.Item4)
+            m_Sql.Execute("DELETE FROM " & t.Item3)
         Next
     End Sub
 

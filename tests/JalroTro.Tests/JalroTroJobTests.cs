@@ -194,11 +194,12 @@ public class JalroTroJobTests : IClassFixture<clsSqlServerFixture>
         // Other programs start and end on the machine meanwhile: a process listed by the lookup of the helper's running
         // copies may have ended when it is looked at. Each helper is still taken into the list of started ones.
         JalroTro.JalroTro service = Service();
+        MethodInfo execute = typeof(JalroTro.JalroTro).GetMethod("ExecuteProcess", BindingFlags.NonPublic | BindingFlags.Instance);
         System.Diagnostics.Process loop = System.Diagnostics.Process.Start("sh", "-c 'while :; do /bin/true; done'");
         try
         {
             for (int i = 0; i < 40; i++)
-                service.GetType().GetMethod("ExecuteProcess", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(service, new object[] { "Absent" + i + ".exe" });
+                execute.Invoke(service, new object[] { "Absent" + i + ".exe" });
         }
         finally { loop.Kill(); }
         Assert.Equal(40, ((System.Collections.ICollection)typeof(JalroTro.JalroTro).GetField("m_qProjects", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(service)).Count);

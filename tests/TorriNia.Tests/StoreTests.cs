@@ -126,12 +126,13 @@ namespace TorriNia.Tests
             return grid.Rows.Cast<DataGridViewRow>().Where(r => !r.IsNewRow).Select(r => Convert.ToString(r.Cells[strColumn].Value)).ToArray();
         }
 
-        /// <summary>A click on the cell, through the grid's mouse handling.</summary>
+        /// <summary>A click on the cell, through the grid's mouse handling as Mono's control passes it on: down, click, up.</summary>
         static void Click(DataGridView grid, int iRow, string strColumn)
         {
             System.Drawing.Rectangle r = grid.GetCellDisplayRectangle(grid.Columns[strColumn].Index, iRow, false);
             MouseEventArgs e = new MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width / 2, r.Y + r.Height / 2, 0);
             clsReflect.Call(grid, "OnMouseDown", e);
+            clsReflect.Call(grid, "OnMouseClick", e);
             clsReflect.Call(grid, "OnMouseUp", e);
         }
 
