@@ -183,8 +183,9 @@ namespace DevComponents.DotNetBar.Controls
             if (m_bToNewRow && !bToNewRow) return true;
             m_bToNewRow = bToNewRow;
             // Moved there as a click ends the row's edit, the grid would scroll to show the column whole (Mono's fill leaves
-            // the last column a pixel past the grid's width): the click would then land a column off.
-            try { return base.SetCurrentCellAddressCore(m_iAddColumn >= 0 && rowIndex >= 0 ? m_iAddColumn : columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick) && !m_bClick; }
+            // the last column a pixel past the grid's width): the click would then land a column off. Moved back as the row is
+            // added, it would scroll to the column it takes the list's move for, the first.
+            try { return base.SetCurrentCellAddressCore(m_iAddColumn >= 0 && rowIndex >= 0 ? m_iAddColumn : columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick) && !m_bClick && m_iAddColumn < 0; }
             finally { m_bToNewRow = false; }
         }
 
@@ -226,6 +227,14 @@ namespace DevComponents.DotNetBar.Controls
             try { EndEdit(); }
             finally { m_bClick = false; }
             base.OnMouseDown(e);
+        }
+
+        // Mono's grid leaves the editing control where the edit began as the grid scrolls: it goes with its cell.
+        protected override void OnScroll(ScrollEventArgs e)
+        {
+            if (EditingControl != null)
+                EditingControl.Location = GetCellDisplayRectangle(CurrentCell.ColumnIndex, CurrentCell.RowIndex, false).Location;
+            base.OnScroll(e);
         }
     }
 

@@ -296,6 +296,43 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
+    Public Sub RecorderServers_AStatePickedFirstOnTheNewRowLine_OfAGridScrolledRight()
+        Dim f As frmSetting = OpenSetting()
+        Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpEnterprise")
+        Dim dgv As DataGridView = Find(Of DataGridView)(f, "dgvOfflineRecordServer")
+        Assert.True(WaitFor(Function() dgv.DataSource IsNot Nothing AndAlso Not Busy(f)))
+
+        ' The bar's right arrow clicked until the state column stands whole in the grid, as a user reaches it.
+        Dim bar As ScrollBar = GetType(DataGridView).GetProperty("HorizontalScrollBar", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(dgv)
+        Dim ScrollTo As Action(Of Integer) = Sub(iValue)
+                                                 bar.Value = iValue
+                                                 GetType(ScrollBar).GetMethod("OnScroll", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(bar, {New ScrollEventArgs(ScrollEventType.SmallIncrement, iValue)})
+                                             End Sub
+        While dgv.GetCellDisplayRectangle(dgv.Columns("colIsActive").Index, dgv.NewRowIndex, False).Right > dgv.ClientSize.Width
+            ScrollTo(bar.Value + bar.SmallChange)
+        End While
+        Dim iOffset As Integer = dgv.HorizontalScrollingOffset
+        Assert.Equal(0, dgv.GetCellDisplayRectangle(0, dgv.NewRowIndex, False).Width)
+
+        ' Its arrow clicked on the new-row line: the row is added, the list opens under the cell, and the grid stands still.
+        Dim iRow As Integer = dgv.NewRowIndex
+        ClickCell(dgv, iRow, "colIsActive")
+        ClickCell(dgv, iRow, "colIsActive")
+        Assert.Equal(iOffset, dgv.HorizontalScrollingOffset)
+        Dim cell As Rectangle = dgv.GetCellDisplayRectangle(dgv.Columns("colIsActive").Index, iRow, False)
+        Assert.True(cell.Contains(dgv.EditingControl.Bounds))
+        CType(dgv.EditingControl, ComboBox).SelectedIndex = 2
+
+        ' Scrolled back (the list's box goes with its cell), the name typed in the added row.
+        ScrollTo(0)
+        Assert.Equal(dgv.GetCellDisplayRectangle(dgv.Columns("colIsActive").Index, iRow, False).Location, dgv.EditingControl.Location)
+        ClickCell(dgv, iRow, "ServerName")
+        TypeText(dgv, "RW")
+        PressKey(dgv, Keys.Return)
+        Assert.Equal(2, CInt(m_db.Execute("SELECT [IsActive] FROM [OfflineRecordServers] WHERE [ServerName] = 'RW'")))
+    End Sub
+
+    <Fact>
     Public Sub PhysicalLayerPage_ShowsTheStoredLinks_AndSavesAChangedOne()
         ' A TCP link of 002 as 004 stores it; the page finds it through the stored connection (011).
         Dim sId As String = Guid.NewGuid().ToString()
