@@ -283,16 +283,6 @@ Public Class EvteTixTests
         Assert.Equal(1, CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineRecordServers] WHERE [ServerID] = 72")))
         Assert.Equal("RX", m_db.Execute("SELECT [ServerName] FROM [OfflineRecordServers] WHERE [ServerID] = 73"))
         Assert.Equal(iServers + 2, CInt(m_db.Execute("SELECT COUNT(*) FROM [OfflineRecordServers]")))
-
-        ' A state picked first on the new-row line (a click makes the cell current, the next opens its list), then the name.
-        Dim iRow As Integer = dgv.NewRowIndex
-        ClickCell(dgv, iRow, "colIsActive")
-        ClickCell(dgv, iRow, "colIsActive")
-        CType(dgv.EditingControl, ComboBox).SelectedIndex = 2
-        ClickCell(dgv, iRow, "ServerName")
-        TypeText(dgv, "RY")
-        PressKey(dgv, Keys.Return)
-        Assert.Equal(2, CInt(m_db.Execute("SELECT [IsActive] FROM [OfflineRecordServers] WHERE [ServerName] = 'RY'")))
     End Sub
 
     <Fact>
@@ -314,7 +304,8 @@ Public Class EvteTixTests
         Dim iOffset As Integer = dgv.HorizontalScrollingOffset
         Assert.Equal(0, dgv.GetCellDisplayRectangle(0, dgv.NewRowIndex, False).Width)
 
-        ' Its arrow clicked on the new-row line: the row is added, the list opens under the cell, and the grid stands still.
+        ' A click on the state cell of the new-row line makes it current, the next (its arrow) adds the row: the list opens
+        ' under the cell, and the grid stands still.
         Dim iRow As Integer = dgv.NewRowIndex
         ClickCell(dgv, iRow, "colIsActive")
         ClickCell(dgv, iRow, "colIsActive")
