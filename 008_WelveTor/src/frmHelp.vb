@@ -89,17 +89,21 @@ Public Class frmHelp
             ' The file name comes from the clicked link's Tag, so every link using this handler
             ' needs a Tag naming a file under utility/help.
             sFile = IO.Path.Combine(Application.StartupPath, "utility", "help", sender.Tag)
-            ' Mono's shell execute does not pass a document on to the desktop's opener; xdg-open is.
-            If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", """" & sFile & """") Else System.Diagnostics.Process.Start(sFile)
+            OpenWithDesktop(sFile)
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
         End Try
     End Sub
 
 
+    ''' <summary>Mono's shell execute does not pass a document or a link on to the desktop's opener; xdg-open is.</summary>
+    Private Shared Sub OpenWithDesktop(ByVal sTarget As String)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", """" & sTarget & """") Else System.Diagnostics.Process.Start(sTarget)
+    End Sub
+
     Private Sub lblNorvivexHome_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblNorvivexHome.LinkClicked
         Try
-            If Environment.OSVersion.Platform = PlatformID.Unix Then System.Diagnostics.Process.Start("xdg-open", "Http://www.vendor.example") Else System.Diagnostics.Process.Start("Http://www.vendor.example")
+            OpenWithDesktop("Http://www.vendor.example")
         Catch ex As Exception
 
         End Try
