@@ -255,6 +255,7 @@ namespace PellaZo
 
                 while (lSize > 0)
                 {
+                    nStart = -1;
                     for (nCounter = 0; nCounter < m_nMspCount; nCounter++)
                     {
                             m_pMspFirstData[nCounter] =TestDc2Header2(ref SignallingBuffer, nCounter, lsig,
@@ -279,12 +280,14 @@ namespace PellaZo
                                 }
                                 else
                                 {
-                                    lSize -= lsig;
+                                    lSize -= nResult + 1;
                                     lsig += nResult + 1;
                                 }
                             }
                     }
-                    bFound = true;
+                    // A lone group (up to 8 channels) that was not found also resumes the search
+                    // one byte later.
+                    bFound = m_nProcess[0].nMspIndex != -1;
                     if (nCounter == m_nMspCount)
                     {
                         for (int cnt = 1; cnt < m_nMspCount; cnt++)
@@ -305,7 +308,7 @@ namespace PellaZo
                     lsig = lsig + 1;
                     lSize = lSize - 1;
                 }
-                if ((lSize <= 0) && (nCounter != m_nMspCount))
+                if ((lSize <= 0) && !bFound)
                 {
                     plCompileResult = TCompileResult.crCantCompile;
                     return 1;
@@ -365,7 +368,7 @@ namespace PellaZo
                     return -1;
                 nResult = m_nProcess[0].nStartIndex;
                 bFound = true;
-                lSize = lsig;
+                lsig = lSize - nStart;
                 for (nCounter = 0; nCounter < m_nMspCount; nCounter++)
                 {
                     byte nIndex = (byte)((nCounter << 3) + 1);
@@ -462,6 +465,7 @@ namespace PellaZo
 
                 while (lSize > 0)
                 {
+                    nStart = -1;
                     for (nCounter = 0; nCounter < m_nMspCount; nCounter++)
                     {
                         if (m_nProcess[nCounter].nStartIndex == -1)
@@ -477,7 +481,7 @@ namespace PellaZo
                                 }
                                 else
                                 {
-                                    lSize -= lsig;
+                                    lSize -= nResult + 1;
                                     lsig += nResult + 1;
                                 }
                                 m_nProcess[nCounter].nStartIndex = nStart;
@@ -485,7 +489,7 @@ namespace PellaZo
                             }
                         }
                     }
-                    bFound = true;
+                    bFound = m_nProcess[0].nMspIndex != -1;
                     if (nCounter == m_nMspCount)
                     {
                         for (int cnt = 1; cnt < m_nMspCount; cnt++)
@@ -502,7 +506,7 @@ namespace PellaZo
                     lsig = lsig + 1;
                     lSize = lSize - 1;
                 }
-                if ((lSize <= 0) && (nCounter != m_nMspCount))
+                if ((lSize <= 0) && !bFound)
                 {
                     plCompileResult = TCompileResult.crCantCompile;
                     return 1;
@@ -614,7 +618,6 @@ namespace PellaZo
 
                 nResult = m_nProcess[0].nStartIndex;
                 bFound = true;
-                lSize = lsig;
                 for (nCounter = 0; nCounter < m_nMspCount; nCounter++)
                 {
                     byte nIndex = (byte)((nCounter << 3) + 1);
@@ -733,9 +736,9 @@ namespace PellaZo
                             continue;
                         }
                         // The block ends at marker + 129. Decoding goes on there when another
-                        // marker sits there; otherwise the next marker is searched from the
-                        // current record.
-                        if (SignallingBuffer[nMspStart2 + 129] != 0xff)
+                        // marker sits there; otherwise, or when the data ends there, the next
+                        // marker is searched from the current record.
+                        if (nMspStart2 + 129 >= lSize || SignallingBuffer[nMspStart2 + 129] != 0xff)
                         {
                             nMspStart2 = FindStartMspBuffer(SignallingBuffer, nStart2);
                             if (nMspStart2 < 0)

@@ -54,6 +54,52 @@ namespace LanriLio.Tests
             pri.m_pSharedValue[1].m_nQ931ProcessIndex = 5;
             Assert.Null(pri.Q931CompileMessage(1));
         }
+
+        [Fact]
+        public void Dc2Stream_IsDecodedUpToTheEndOfTheBuffer()
+        {
+            // 8 channels in the Channel 16 layout that stubs/RecorderCentralizer sends: a 0xFF marker, then 128 bytes
+            // of (channel number, level) records. The 1023 bytes that 019's reader passes begin 100 bytes before a
+            // marker, as after a read that ended inside a block.
+            PellaZo.TCompileResult result;
+            short[] dc = CompileDc2Stream(8, 28, 1023, out result);
+            Assert.Equal(PellaZo.TCompileResult.crCompiledSuccessfully, result);
+            // Channel n's levels sit at n - 1, n - 1 + 8, ... Records are decoded up to the last whole block; with
+            // the remaining count taken as the end position, decoding stopped about 100 bytes (6 records) earlier.
+            for (int k = 0; k < 400; k++)
+                Assert.Equal((short)(0xC0 + k % 8), dc[k]);
+        }
+
+        [Fact]
+        public void Dc2WholeBlocks_DecodeEveryGroup()
+        {
+            // 16 channels, two groups of 8, in three whole blocks: the data ends where a fourth marker would sit.
+            PellaZo.TCompileResult result;
+            short[] dc = CompileDc2Stream(16, 0, 3 * 129, out result);
+            // The end of the data ends the last block; the second group (channels 9 to 16) is decoded too.
+            Assert.Equal(PellaZo.TCompileResult.crCompiledSuccessfully, result);
+            Assert.Equal(new short[] { 0xC8, 0xC9, 0xCA, 0xCB, 0xCC, 0xCD, 0xCE }, dc.Skip(8).Take(7).ToArray());
+        }
+
+        // iLength bytes of the stream from its byte iFirst on: a 0xFF marker before every 128 bytes of (channel, level)
+        // records, channel n's level being 0xC0 + n - 1; decoded by CDC2 for iChannels channels.
+        private static short[] CompileDc2Stream(int iChannels, int iFirst, int iLength, out PellaZo.TCompileResult result)
+        {
+            List<byte> stream = new List<byte>();
+            for (int lByte = iFirst; stream.Count < iLength; lByte++)
+            {
+                if (lByte % 128 == 0) stream.Add(0xFF);
+                stream.Add(lByte % 2 == 0 ? (byte)(lByte / 2 % iChannels + 1) : (byte)(0xC0 + lByte / 2 % iChannels));
+            }
+            byte[] buffer = stream.Take(iLength).ToArray();
+            PellaZo.CDC2 dc2 = new PellaZo.CDC2();
+            dc2.nChannelsCount = iChannels;
+            dc2.initalize();
+            short[] dc = new short[1024];
+            result = PellaZo.TCompileResult.C255;
+            dc2.CompileData255(ref buffer, buffer.Length, ref result, ref dc);
+            return dc;
+        }
     }
 
     public class LogServiceTests
