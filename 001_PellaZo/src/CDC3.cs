@@ -71,9 +71,9 @@ namespace PellaZo
             }
 
             m_lCurrentPos = 0;
-            // Returns 1 unless the buffer ended the call full; the read position is reset in
+            // Returns 1 if the buffer ended the call full; the read position is reset in
             // either case.
-            if (m_nBufferTop != 64)
+            if (m_nBufferTop == 64)
                 return 1;
 
             if ((bFound) && (bErrorFound))
