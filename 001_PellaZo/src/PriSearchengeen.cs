@@ -95,7 +95,7 @@ namespace PellaZo
                     }
 
                     // The array is one byte longer than the reference, so its last byte stays 0,
-                    // and TCallControl skips zero bytes when it builds the key.
+                    // and TCallControl writes that byte into the key like every other byte.
                     byte[] pCalleeData = new byte[pBuffer[i] + 1];
                     try
                     {
@@ -115,9 +115,9 @@ namespace PellaZo
                     // taken as the real message type.
                     if (bMessageType == 0)	//2 byte message type
                     {
-                        i = memchr(pBuffer, i, 8, pSharedData.m_nQ931ProcessIndex - i);
+                        i = memchr(pBuffer, i, 8, pSharedData.m_nQ931ProcessIndex);
                         k = pSharedData.m_nQ931ProcessIndex - 2;
-                        if (i >= pBuffer.Length)
+                        if (i >= pBuffer.Length || i < 0)
                             return (null);
                         i++;
                         bMessageType = (byte)(pBuffer[i++] & 0x7F);
@@ -226,6 +226,7 @@ namespace PellaZo
                                                     pCallControl.m_nChannel = (byte)((pBuffer[x] & 0x7F) - 1);
                                                     if (pCallControl.m_nChannel > 15)
                                                         pCallControl.m_nChannel--;
+                                                    pEvent = null;
 
                                                     // A ring is counted when byte 13 of the frame is
                                                     // 0x80 or 0, or when the call has already rung but
@@ -244,7 +245,8 @@ namespace PellaZo
                                                         pCallControl.CallState = TCallControl.TCallState.OutGoint;
                                                         pEvent = new TEvent(TeventType.OffHook, ref pCallControl);
                                                     }
-                                                    pList.Add(pEvent);
+                                                    if (pEvent != null)
+                                                        pList.Add(pEvent);
                                                 }
                                             }
                                             break;
@@ -689,14 +691,13 @@ namespace PellaZo
             public string m_str;
 
             /// <summary>
-            /// The key is made from the nonzero bytes written as decimals and joined. For example,
-            /// bytes 0x01 and 0x2A give "142". The channel starts at 0xFF, meaning none.
+            /// The key is made from every byte written as two hex digits and joined. For example,
+            /// bytes 0x01 and 0x2A give "012A". The channel starts at 0xFF, meaning none.
             /// </summary>
             public TCallControl(byte[] strCRV)
             {
                 for (int loop = 0; loop < strCRV.Length; loop++)
-                    if (strCRV[loop] != 0)
-                        m_str += (strCRV[loop].ToString());
+                    m_str += (strCRV[loop].ToString("X2"));
                 m_pure = strCRV;
                 
                 m_bSendingCompleted = false;
