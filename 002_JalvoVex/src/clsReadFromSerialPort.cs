@@ -79,7 +79,7 @@ namespace JalvoVex
         {
             // Clearing the flag and waiting one second gives an earlier ReceiveData loop time to
             // see it and exit, so two readers do not share the port. ReceiveData calls this method
-            // itself, and the flag is set back to true, so the calling loop carries on.
+            // itself, and the flag is set back to true, so the calling loop carries on until the port is open.
             m_bContinu = false;
             Thread.Sleep(1000);
             m_bContinu = true;
@@ -100,7 +100,7 @@ namespace JalvoVex
                 Thread m_threadReadSP = new Thread(ReceiveData);
                 m_threadReadSP.IsBackground = true;
                 // Each successful open starts another reader thread. When the reopen is called
-                // from within ReceiveData, the calling loop also keeps running.
+                // from within ReceiveData, the calling loop then exits.
                 m_threadReadSP.Start();
                 return true;
             }
@@ -217,12 +217,13 @@ namespace JalvoVex
                         {
                             svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Port is closed, Try to open ...", (int)clsLog.level.normal, (int)clsLog.type.file);
                             OpenPort();                            
+                            if (IsOpen()) return;
                         }
                     }
                     else    // port is closed
                     {
                         svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Port is closed, Try to open ...", (int)clsLog.level.normal, (int)clsLog.type.file);                        
-                        OpenPort();
+                        if (OpenPort()) return;
                     }
                 }
                 catch (InvalidOperationException ex)
