@@ -40,7 +40,7 @@ namespace JalvoVex
 
         /// <summary>
         /// Every elapse rebuilds the connection, even when it still reports connected. Stop also
-        /// closes the file reader, and that reader is not started again.
+        /// closes the file reader, so that reader is created again here.
         /// </summary>
         private void M_timerLastReceived_Elapsed(object sender, ElapsedEventArgs e)
         {
@@ -56,6 +56,7 @@ namespace JalvoVex
             Stop(false);
             m_TcpClient = null;            
             Start();
+            m_ReadFromFile = new clsReadFromFile("TcpIp", m_strPhysicalLayerId, m_strIP);
         }
 
         public void SetSetting(string strPhysicalLayerId, string strIp, int iPort, string strPassword)
@@ -117,6 +118,10 @@ namespace JalvoVex
         {
             try
             {
+                if (bExitProgram)
+                {
+                    m_timerLastReceived.Stop();
+                }
                 if (m_ReadFromFile != null)
                 {
                     m_ReadFromFile.Close();
