@@ -600,24 +600,25 @@ namespace JalvoVex
                 if (msgInfo.m_dmsg.m_bIsInternal)
                 {
                     m_Log?.AddReportLog("Ext -> Internal call on " + msgInfo.m_dmsg.m_strExt, 1, 3);
-                    // iLen is fixed before the loop, so the entries appended inside it are not
-                    // visited again. The same objects are re-added, so their Ext field is
-                    // overwritten in place and the list grows with duplicate references.
+                    // Open entries on the same extension have their Ext field overwritten in
+                    // place with the called number and are sent again.
                     int i = 0;
                     int iLen = m_listDecodedMsgs.Count;
                     while (i < iLen)
                     {
                         clsDecodedMsgInfo _msgInfo = m_listDecodedMsgs[i];
-                        _msgInfo.m_dmsg.m_strExt = msgInfo.m_dmsg.m_strCallNumber;
-                        m_listDecodedMsgs.Add(_msgInfo);
-                        m_TcpDecodedMessageReporter.SendMsgToAllAuthenticationClient(MakeDecodedMsgString(_msgInfo));
+                        if (_msgInfo.m_dmsg.m_strExt == msgInfo.m_dmsg.m_strExt)
+                        {
+                            _msgInfo.m_dmsg.m_strExt = msgInfo.m_dmsg.m_strCallNumber;
+                            m_TcpDecodedMessageReporter.SendMsgToAllAuthenticationClient(MakeDecodedMsgString(_msgInfo));
+                        }
                         i++;
                     }
                     
                 }
                 // Any other event, for example one that ends a call, is sent on and then every
                 // open entry for the same extension is removed.
-                if ((!msgInfo.m_dmsg.m_bIsRC) && (!msgInfo.m_dmsg.m_bIsInternal) && (!msgInfo.m_dmsg.m_bIsAnswer))
+                if ((!msgInfo.m_dmsg.m_bIsRC) && (!msgInfo.m_dmsg.m_bIsInternal) && (!msgInfo.m_dmsg.m_bIsAnswer) && (!msgInfo.m_dmsg.m_bD0))
                 {
                     m_TcpDecodedMessageReporter.SendMsgToAllAuthenticationClient(MakeDecodedMsgString(msgInfo));
                     while (m_listDecodedMsgs.FirstOrDefault(d => d.m_dmsg.m_strExt == msgInfo.m_dmsg.m_strExt) != null)

@@ -9,7 +9,8 @@
 //   readers turn the PBX's ' into :), :NI: (a field not used); a row without a format marks lines to ignore;
 // - chFilter lists texts taken out of the fields (such as <I> before a caller id, EXT before an extension);
 // - chTransfer, chInternal and chIsNotAnswer are the markers of a transferred, internal and unanswered call, and
-//   RC, AN and D0 those of a ringing, answered and ended call, each a field that begins with it;
+//   RC, AN and D0 those of a ringing, answered and held call, each a field that begins with it (002 keeps a
+//   held call open, and 035's pop-up reads D0 as its Hold flag);
 // - iDirection is the call's direction (0 incoming).
 // A line holding the text of a CallCenterMsgFilter row is ignored.
 using System;

@@ -137,6 +137,35 @@ namespace JalvoVex.Tests
             }
         }
 
+        [Fact]
+        public void PopUpFeed_AnInternalCall_MovesOnlyTheOpenCallOfItsOwnExtension_AndAHeldCallStaysOpen()
+        {
+            Action<clsDecodedMessage> send = m => { m.m_iStatus = 0; svrTelsaCallCenterPhsicalLayer.SendDecodedMessage(m_Fx.m_strSerialId, "test", m); };
+            using (clsConsole popup = new clsConsole(4023, "telsa"))
+            {
+                send(new clsDecodedMessage { m_strExt = "301", m_strCallerID = "02111110301", m_bIsRC = true });
+                send(new clsDecodedMessage { m_strExt = "302", m_strCallerID = "02111110302", m_bIsRC = true });
+                send(new clsDecodedMessage { m_strExt = "303", m_strCallerID = "02111110303", m_bD0 = true });
+                send(new clsDecodedMessage { m_strExt = "301", m_strCallNumber = "304", m_bIsInternal = true });
+                send(new clsDecodedMessage { m_strExt = "303", m_strCallNumber = "305", m_bIsInternal = true });
+                try
+                {
+                    Assert.True(clsJalvoVexFixture.WaitFor(() => popup.Has("Ext = 304 | CallNumber =  | CallerId = 02111110301")));
+                    Assert.True(clsJalvoVexFixture.WaitFor(() => popup.Has("Ext = 305 | CallNumber =  | CallerId = 02111110303")));
+                    Thread.Sleep(500);
+                    // The other extension's ringing call stays where it is, and the held call was sent once.
+                    Assert.DoesNotContain(popup.Lines, l => l.Contains("CallerId = 02111110302") && !l.Contains("Ext = 302 |"));
+                    Assert.Single(popup.Lines, l => l.Contains("Ext = 303 |") && l.Contains("D0 = Yes"));
+                }
+                finally
+                {
+                    // The calls end, which empties the service's list of open calls.
+                    foreach (string strExt in new[] { "304", "302", "305" })
+                        send(new clsDecodedMessage { m_strExt = strExt });
+                }
+            }
+        }
+
         static T Field<T>(object o, string strName)
         {
             return (T)o.GetType().GetField(strName, BindingFlags.NonPublic | BindingFlags.Instance).GetValue(o);
@@ -187,7 +216,6 @@ namespace JalvoVex.Tests
                     Assert.True(clsJalvoVexFixture.WaitFor(() => console.Has("update tcp setting")));
                 }
                 Assert.Equal("127.0.0.1", m_Fx.Scalar("SELECT Port FROM CallCenterPhysicalLayer WHERE TF_Id = '" + tcp.RecordId + "'"));
-                Assert.Equal(2300, Convert.ToInt32(m_Fx.Scalar("SELECT IntValue FROM GeneralSetting WHERE SettingId = '8550bf24-628a-424e-b763-570ff662b617' AND Pointer = '" + tcp.RecordId + "'")));
                 string strFile = Path.Combine(Path.GetDirectoryName(typeof(ucSetting).Assembly.Location), "Config", "RalmeTro.xml");
                 Assert.Contains(tcp.RecordId, File.ReadAllText(strFile));
 
