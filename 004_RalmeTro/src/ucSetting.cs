@@ -286,18 +286,18 @@ namespace RalmeTro
 
             #region Update SQL for Serial Port
 
-            // Writes fixed starting values keyed by the control's record id and sequence, not the
-            // values shown in the control.
+            // Writes the values shown in the control, keyed by the control's record id and
+            // sequence.
             m_CallCenterPhysicaLayer.IfExistUpdateElseInsert(s.RecordId, "SerialPort", s.GetPortName(), s.GetComputerName());
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("f3ee8ae4-c905-4cce-89b7-a13f806b5d43", 1, s.RecordId, s.Sequence);
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("572be68c-e540-4f19-9555-ab310297a0b3", 19200, s.RecordId, s.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("f3ee8ae4-c905-4cce-89b7-a13f806b5d43", s.GetIsActive(), s.RecordId, s.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("572be68c-e540-4f19-9555-ab310297a0b3", s.GetBaudRate(), s.RecordId, s.Sequence);
 
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("7b84c7cb-c804-45c9-8eb5-87aa2f4c7d72", 8, s.RecordId, s.Sequence);
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("67589098-c9a5-449d-a22f-c956f387dd2c", 2, s.RecordId, s.Sequence);
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("950939d4-da2b-41c0-9f68-56d6837cca45", 2, s.RecordId, s.Sequence);
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("77e505f8-b8c3-4306-89be-f0dfff67d649", 1, s.RecordId, s.Sequence);
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("99f02f49-500d-4d2b-9a03-88d272b7e8f4", 1, s.RecordId, s.Sequence);
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("464e5f23-b5ae-41f4-aa55-f6df71e8f149C", 1, s.RecordId, s.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("7b84c7cb-c804-45c9-8eb5-87aa2f4c7d72", s.GetDataBit(), s.RecordId, s.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("67589098-c9a5-449d-a22f-c956f387dd2c", s.GetHandShake(), s.RecordId, s.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("950939d4-da2b-41c0-9f68-56d6837cca45", s.GetParity(), s.RecordId, s.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("77e505f8-b8c3-4306-89be-f0dfff67d649", s.GetStopBit(), s.RecordId, s.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("99f02f49-500d-4d2b-9a03-88d272b7e8f4", s.GetDtr(), s.RecordId, s.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("464e5f23-b5ae-41f4-aa55-f6df71e8f149C", s.GetRts(), s.RecordId, s.Sequence);
             #endregion
         }
 
@@ -349,9 +349,9 @@ namespace RalmeTro
             #region Update SQL for Tcp
 
             m_CallCenterPhysicaLayer.IfExistUpdateElseInsert(t.RecordId, "TcpIp", t.GetServerIP(), t.GetComputerName());
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("f878b3b0-d4c4-4ec4-9d56-3c521e2ee6d5", 1, t.RecordId, t.Sequence);
-            m_GeneralSetting.IfExistUpdateElseInsertIntValue("8550bf24-628a-424e-b763-570ff662b617", 10, t.RecordId, t.Sequence);
-            m_GeneralSetting.IfExistUpdateElseInsertStrValue_WithoutEncription("164956ae-7302-496b-90b1-093defa2c551", "1", t.RecordId, t.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("f878b3b0-d4c4-4ec4-9d56-3c521e2ee6d5", t.GetIsActive(), t.RecordId, t.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertIntValue("8550bf24-628a-424e-b763-570ff662b617", t.GetPort(), t.RecordId, t.Sequence);
+            m_GeneralSetting.IfExistUpdateElseInsertStrValue_WithoutEncription("164956ae-7302-496b-90b1-093defa2c551", t.GetPassword(), t.RecordId, t.Sequence);
 
             
             #endregion

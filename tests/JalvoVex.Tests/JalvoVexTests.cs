@@ -216,12 +216,16 @@ namespace JalvoVex.Tests
                     Assert.True(clsJalvoVexFixture.WaitFor(() => console.Has("update tcp setting")));
                 }
                 Assert.Equal("127.0.0.1", m_Fx.Scalar("SELECT Port FROM CallCenterPhysicalLayer WHERE TF_Id = '" + tcp.RecordId + "'"));
+                Assert.Equal(2300, Convert.ToInt32(m_Fx.Scalar("SELECT IntValue FROM GeneralSetting WHERE SettingId = '8550bf24-628a-424e-b763-570ff662b617' AND Pointer = '" + tcp.RecordId + "'")));
                 string strFile = Path.Combine(Path.GetDirectoryName(typeof(ucSetting).Assembly.Location), "Config", "RalmeTro.xml");
                 Assert.Contains(tcp.RecordId, File.ReadAllText(strFile));
 
                 int iTcpTabs = tcTcp.TabPages.Count;
                 Field<Button>(uc, "btnLoadFromFile").PerformClick();
                 Assert.Equal(iTcpTabs, tcTcp.TabPages.Count);
+                // The links loaded from the file are stored with the file's values, not with fixed starting ones.
+                Assert.Equal(2300, Convert.ToInt32(m_Fx.Scalar("SELECT IntValue FROM GeneralSetting WHERE SettingId = '8550bf24-628a-424e-b763-570ff662b617' AND Pointer = '" + tcp.RecordId + "'")));
+                Assert.Equal(9600, Convert.ToInt32(m_Fx.Scalar("SELECT IntValue FROM GeneralSetting WHERE SettingId = '572be68c-e540-4f19-9555-ab310297a0b3' AND Pointer = '" + m_Fx.m_strSerialId + "'")));
                 Assert.Equal("2300", arrTcp.Single(t => t.RecordId == tcp.RecordId).Controls.Find("txtBoxPort", true)[0].Text);
                 Assert.True(arrTcp.Last().Visible);
             }
