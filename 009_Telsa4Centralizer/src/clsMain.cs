@@ -145,10 +145,12 @@ namespace Telsa4Centralizer
         /// </summary>
         private static void ManageRecordServers()
         {
-            try
+            List<clsRecorderServer> listRecorderServer = new List<clsRecorderServer>();
+            while (m_bContinue)
             {
-                List<clsRecorderServer> listRecorderServer = new List<clsRecorderServer>();
-                while (m_bContinue)
+                // A failed round (the database not reachable) is logged and the next round runs on
+                // the same list, so the recorders already connected are not connected a second time.
+                try
                 {
                     m_SqlMng.GetTblRecorderServers(ref listRecorderServer);
                     clsGeneralSetting generalSetting = new clsGeneralSetting(m_strConnectionString);
@@ -173,13 +175,14 @@ namespace Telsa4Centralizer
                     {
                         generalSetting.UpdateIntValue("edb5c9dc-7e89-4117-b239-333b6345384a", ToalChCount, 1);
                     }
-                    // Polls the database and connection states every five seconds until OnStop
-                    // clears the flag.
-                    Thread.Sleep(5000);
                 }
-            }
-            catch
-            {
+                catch (Exception ex)
+                {
+                    m_LogMng_General.AddExceptionLog("ManageRecordServers: " + ex.Message);
+                }
+                // Polls the database and connection states every five seconds until OnStop
+                // clears the flag.
+                Thread.Sleep(5000);
             }
         }
         #endregion
