@@ -56,8 +56,8 @@ namespace LogService
 
             var tempPath = Path.GetDirectoryName(fileName);
             // GetDirectoryName returns null for a root path and an empty string for a bare file
-            // name; only the first is skipped here.
-            if (tempPath != null && !Directory.Exists(tempPath))
+            // name; both are skipped here.
+            if (!string.IsNullOrEmpty(tempPath) && !Directory.Exists(tempPath))
                 Directory.CreateDirectory(tempPath);
 
             _dateLog.Init(fileName, keepLogDayCount, maxFileSize);
@@ -89,13 +89,19 @@ namespace LogService
                     }
                 }
             }
-            catch (Exception)
+            catch (Exception ex)
             {
+                _dateLog.Log(DateTime.Now, Generals.CLogType.LogType.Exeption, "LogObject", ex.Message, "", "");
+                lock (_logEventLockObject)
+                {
+                    if (_logList.Count > 0)
+                        _logList.RemoveAt(0);
+                }
             }
             finally
             {
-                // Re-enabled even after a handler throws; the failing entry is then not yet
-                // removed and is delivered again on the next tick.
+                // Re-enabled even after a handler throws; the failing entry has been removed
+                // and the remaining entries are delivered on the next tick.
                 _timer.Enabled = true;
             }
         }

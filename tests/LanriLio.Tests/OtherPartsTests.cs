@@ -130,6 +130,25 @@ namespace LanriLio.Tests
         }
 
         [Fact]
+        public void Done_Returns_WhenAListenerThrows()
+        {
+            string strDir = Path.Combine(Path.GetTempPath(), "LogService.Tests." + Guid.NewGuid().ToString("N"));
+            LogService.LogObject log = LogService.LogObject.Instance;
+            log.Init(Path.Combine(strDir, "Service.log"));
+            LogService.LogObject.OnLogDelegate failing = (t, type, typeStr, sender, s) => { if (s == "listener fails") throw new InvalidOperationException("listener broke"); };
+            log.OnLog += failing;
+            try
+            {
+                log.LogInfo("listener fails");
+                // The failing entry is dropped and its error written to the file, so the queue drains.
+                Assert.True(System.Threading.Tasks.Task.Run(() => log.Done()).Wait(5000));
+            }
+            finally { log.OnLog -= failing; }
+            string strText = File.ReadAllText(Path.Combine(strDir, "Service_" + DateTime.Now.ToString("yyyy-MM-dd") + ".log"));
+            Assert.Contains("listener broke", strText);
+        }
+
+        [Fact]
         public void DailyLog_RollsToANewPart_PastItsSize()
         {
             string strDir = Path.Combine(Path.GetTempPath(), "CTxtDateLog.Tests." + Guid.NewGuid().ToString("N"));
