@@ -59,6 +59,9 @@ namespace BRIREVEL
         private volatile bool m_bIsDisposed = false; // Thread safety flag
         private readonly object m_lock = new object(); // Thread synchronization
         private int m_receivePending = 0; // 0 = no read pending, 1 = read pending
+        private bool m_bAwaitResponse = false; // Set by SendMsg: the next message received is kept for ReceiveResponse
+        private string m_strResponse = "";
+        private readonly ManualResetEvent m_responseReceived = new ManualResetEvent(false); // Set when m_strResponse holds it
         public clsAcceptableClient(TcpClient c, int iId, string strPassword)
         {
             // Debug counter - track created clients
@@ -229,6 +232,10 @@ namespace BRIREVEL
                     m_State = eClientState.eOk;
                     Log("Client <" + m_strIP + "> authenticated");
                 }
+                lock (m_lock)
+                {
+                    if (m_bAwaitResponse) { m_bAwaitResponse = false; m_strResponse = strMsg; m_responseReceived.Set(); }
+                }
                 m_eventReceived?.Invoke(this, strMsg);
 
             }
@@ -247,6 +254,8 @@ namespace BRIREVEL
                 {
                     if (m_bIsDisposed || m_networkStream == null) return;
                     
+                    // The next message received answers this one; the connection check echo asks nothing
+                    if (strMsg != "PACKET_FOR_CHECK_CONNECTION") { m_bAwaitResponse = true; m_responseReceived.Reset(); }
                     strMsg += "\r\n";
                     byte[] sendBytes = Encoding.UTF8.GetBytes(strMsg);
                     m_networkStream.Write(sendBytes, 0, sendBytes.Length);
@@ -260,70 +269,24 @@ namespace BRIREVEL
             }
         }
 
-        // Method for client to receive response from server
+        // Method for client to receive response from server. The receive loop (BeginReceive) owns the
+        // stream, so the response is the first message it received after the last SendMsg; a later
+        // call waits for the next message. It runs on the caller's thread, so an m_eventReceived
+        // handler (which runs on the receive loop) must not call it.
         public string ReceiveResponse(int timeoutMilliseconds = 5000)
         {
             try
             {
                 if (m_TCPClient == null || !m_TCPClient.Connected) return "";
-                
-                NetworkStream stream = m_TCPClient.GetStream();
-                int oldReadTimeout = stream.ReadTimeout;
-                stream.ReadTimeout = timeoutMilliseconds;
-                
-                byte[] tempBuffer = new byte[8192];
-                StringBuilder receivedData = new StringBuilder();
-                
-                try
+                if (!m_responseReceived.WaitOne(timeoutMilliseconds)) return "";
+                string response;
+                lock (m_lock)
                 {
-                    while (true)
-                    {
-                        int bytesRead = 0;
-                        try
-                        {
-                            bytesRead = stream.Read(tempBuffer, 0, tempBuffer.Length);
-                        }
-                        catch (System.IO.IOException ex) when (ex.InnerException is SocketException socketEx && socketEx.SocketErrorCode == SocketError.TimedOut)
-                        {
-                            // ReadTimeout on NetworkStream throws IOException with TimedOut SocketError as inner exception
-                            break;
-                        }
-                        
-                        if (bytesRead == 0)
-                        {
-                            // No more data
-                            break;
-                        }
-                        
-                        receivedData.Append(Encoding.UTF8.GetString(tempBuffer, 0, bytesRead));
-                        
-                        // If we got less than buffer size, we've likely read all available data
-                        if (bytesRead < tempBuffer.Length)
-                        {
-                            break;
-                        }
-                    }
+                    response = m_strResponse;
+                    m_bAwaitResponse = true;
+                    m_responseReceived.Reset();
                 }
-                finally
-                {
-                    // Restore original timeout - handle potential ObjectDisposedException
-                    try
-                    {
-                        stream.ReadTimeout = oldReadTimeout;
-                    }
-                    catch
-                    {
-                        // Ignore if stream is already disposed
-                    }
-                }
-                
-                string response = receivedData.ToString();
-                if (!string.IsNullOrEmpty(response))
-                {
-                    m_eventReceived?.Invoke(this, response);
-                    Log("Receive response: " + response.Length + " bytes");
-                }
-                
+                Log("Receive response: " + response.Length + " bytes");
                 return response;
             }
             catch (Exception ex)
