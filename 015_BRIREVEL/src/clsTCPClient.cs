@@ -50,6 +50,7 @@ namespace BRIREVEL
                 if (m_bEnableApplicationTimer)
                 {
                     Log("Application timer enabled (fallback mode)");
+                    if (m_bShouldGetAck) StartConnectionTimer();
                 }
                 else
                 {
@@ -189,10 +190,11 @@ namespace BRIREVEL
                             m_TCPClient = new TcpClient();
                             bool bConnected = InitTcpClient(m_strServer, m_iPort);
                             
-                            if (bConnected)
+                            if (!bConnected)
                             {
-                                StartConnectionTimer();
+                                Log("Reconnection failed - will retry on next check", 2);
                             }
+                            StartConnectionTimer();
                         }
                     }
                 }
@@ -310,6 +312,7 @@ namespace BRIREVEL
                 {
                     if (m_bIsDisposed) return false;
 
+                    m_bContiue = true;
                     this.m_TCPClient.Connect(strServer, iPortNum);
                     Log("Connected to " + strServer + " : " + iPortNum.ToString());
 
@@ -318,7 +321,6 @@ namespace BRIREVEL
 
                     if (!m_bHandShakingConnection)
                     {
-                        m_bContiue = true;
                         m_receiveBuffer = new Byte[1000000];
                         m_networkStream = m_TCPClient.GetStream();
 
