@@ -64,6 +64,7 @@ namespace BriraTix
         private string m_strFileName = "";
         private string m_strExtention = ".log";
         private StreamWriter m_streamWriter;
+        private readonly object m_lockWrite = new object();
         /// <summary>
         /// Producers enqueue here and the ReadBuffer thread drains it, so it must stay a
         /// thread-safe queue.
@@ -353,6 +354,7 @@ namespace BriraTix
                         string strTodayDir = GetTodayDirectory();
                         // On a new day the writer is closed and CreateFile opens a file in the new
                         // folder, which also deletes the previous day's folder.
+                        lock (m_lockWrite)
                         if (m_strTodayDirectory != strTodayDir)
                         {
                             m_streamWriter.Close();
@@ -387,11 +389,10 @@ namespace BriraTix
                         iStart += iLoop;
                     }
 
-                    // The wait is two 1-second sleeps so that a cleared m_bContinu is noticed
-                    // within about a second.
+                    // The wait is two 1-second waits that Close cuts short.
                     for (int i = 0; i < 2 && m_bContinu; ++i)
                     {
-                        Thread.Sleep(1000);
+                        lock (m_lockWrite) if (m_bContinu) Monitor.Wait(m_lockWrite, 1000);
                     }
                 }
                 catch { }
@@ -405,10 +406,11 @@ namespace BriraTix
         /// </summary>
         private string ConvertPasswordToStartIfHasPassword(string strLog)
         {
+            lock (m_lockWrite)
             try
             {
-                // The state lives in a field, so it is reset here for each call. It can carry over
-                // between batches written at the same time from different threads.
+                // The state lives in a field, so it is reset here for each call. Calls are
+                // serialised by m_lockWrite so that two threads never share it at once.
                 m_enumCharState = enumCharOfLogState.eNormal;
                 // This is a fast path: text without the word is returned as-is without scanning.
                 if (strLog.ToLower().Contains("password"))
@@ -526,6 +528,7 @@ namespace BriraTix
         }
         private void WriteToFile(string str)
         {
+            lock (m_lockWrite)
             try
             {
                 // This must build the same path that CreateFile opened. The size is read from
@@ -572,7 +575,7 @@ namespace BriraTix
                     }
                     // Live clients receive the line at once, in the same "date > type > log >
                     // sender" form.
-                    if (m_bByTcp) WriteToTcp(log.m_strDate + " > " + log.m_strType + " > " + log.m_strLog + " > " + log.m_strSender + Environment.NewLine);
+                    if (m_bByTcp) WriteToTcp(ConvertPasswordToStartIfHasPassword(log.m_strDate + " > " + log.m_strType + " > " + log.m_strLog + " > " + log.m_strSender + Environment.NewLine));
                 }
             }
             catch { }
@@ -593,7 +596,7 @@ namespace BriraTix
             try
             {
                 WriteToFile(strLog);
-                if (m_bByTcp) WriteToTcp(strLog);
+                if (m_bByTcp) WriteToTcp(ConvertPasswordToStartIfHasPassword(strLog));
             }
             catch { }
         }
@@ -629,8 +632,8 @@ namespace BriraTix
             AddLog("Exception", strLog, iLevel, iFrame);
         }
         /// <summary>
-        /// The stop banner is only queued here, while the writer is closed and the thread stopped
-        /// immediately afterwards.
+        /// The stop banner is queued here; in daily mode the thread is stopped and the queue is
+        /// drained to the file before the writer is closed.
         /// </summary>
         public void Close()
         {
@@ -639,10 +642,22 @@ namespace BriraTix
                 WriteToBuffer(new clsLogStruct("", "", "", "*************************"));
                 WriteToBuffer(new clsLogStruct("", "", "", "*         Stop          *"));
                 WriteToBuffer(new clsLogStruct("", "", "", "*************************"));
+                lock (m_lockWrite) { m_bContinu = false; Monitor.PulseAll(m_lockWrite); }
+                if (m_thLog != null)
+                {
+                    m_thLog.Join();
+                    string strAll = "";
+                    while (m_arrLog.TryDequeue(out clsLogStruct log))
+                    {
+                        strAll = strAll + log.m_strDate + " > " + log.m_strType + " > " + log.m_strLog + " > " + log.m_strSender + Environment.NewLine;
+                    }
+                    if (!string.IsNullOrEmpty(strAll))
+                    {
+                        WriteToFile(strAll);
+                    }
+                }
                 m_streamWriter.Close();
                 m_bFileIsCreated = false;
-                m_bContinu = false;
-                m_thLog.Abort();
                 if (m_bByTcp)
                 {
                     m_TcpServer.CloseTcpConnection();

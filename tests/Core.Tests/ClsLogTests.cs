@@ -52,6 +52,10 @@ public class ClsLogTests
             Assert.True(TestUtil.WaitFor(() => atClient.Contains("LogLevel set to 2")));
             log.AddReportLog("now detailed", 2);
             Assert.True(TestUtil.WaitFor(() => atClient.Any(m => m.Contains("now detailed"))));
+            // The live console gets a line with a password masked, as the file does.
+            log.AddErrorLog("login with password = abc1;done");
+            Assert.True(TestUtil.WaitFor(() => atClient.Any(m => m.Contains("login with password = ****;done"))));
+            Assert.DoesNotContain(atClient, m => m.Contains("abc1"));
             client.SendMsg("status?");
             Assert.True(TestUtil.WaitFor(() => commands.Contains("status?")));
         }
