@@ -76,6 +76,7 @@ namespace LanriLio
             {
                 if(log != null)
                     log.AddReportLog(((eCreator == eTypeProject.eNotImportant) ? "" : GetProjectString(eCreator)) + " create__ TextPacket: " + packet.m_TextPacket + ", It is sent by " + GetProjectString(eRefrence), 1, 3);
+                m_Group = packet.m_Group;
                 m_Subject = packet.m_Subject;
                 m_iCardJumper = packet.m_iCardJumper;
                 m_iIndexValue = packet.m_iIndexValue;
@@ -691,6 +692,7 @@ namespace LanriLio
                         // counted the run. The count is a byte, so more than 255 elements wraps
                         // around.
                         iArraySizePos = listByte.Count;
+                        iArraySizeCount = 0x00;
                         //--- 
                         listByte.Add(0x00);
                         while (iIndex < m_listData.Count)
@@ -1074,6 +1076,7 @@ namespace LanriLio
             }
             catch (Exception ex)
             {
+                m_bValid = false;
                 if(log != null)
                 {
                     log.AddExceptionLog("k_Error in Convert DataList to Binary, " + strSubjectName + ", " + dataModel.DataType.Name.ToUpper() + ", " + strValue + ", " + ex.Message, 1, 3);

@@ -89,7 +89,7 @@ namespace Telsa4Centralizer.Tests
                 Assert.True(WaitFor(() => received.Contains(m_cHeader + strRing)), string.Join("\n", received));
 
                 // A caller id is looked up two seconds after its last digits: the contact's mobile, in full.
-                string strNumber = m_F.Packet(33, 1, 2, new CDataStructure("NumberType", "1", "PRI_CID"), new CDataStructure("Digits", "09121234567"));
+                string strNumber = m_F.Packet(33, 1, 2, "09121234567".Select(c => new CDataStructure("Digits", c.ToString())).Prepend(new CDataStructure("NumberType", "1", "PRI_CID")).ToArray());
                 m_F.m_Recorder.SendMsgToAllAuthenticationClient(strNumber);
                 Assert.True(WaitFor(() => received.Contains(m_cHeader + strNumber)));
                 Assert.True(WaitFor(() => received.Any(s => s.Contains("| PhoneBook |"))), string.Join("\n", received));
@@ -190,7 +190,7 @@ namespace Telsa4Centralizer.Tests
                     System.Drawing.Rectangle screen = Screen.PrimaryScreen.WorkingArea;
                     Assert.Equal(new System.Drawing.Point(screen.Width - 260, screen.Height - 145), host.Ui(() => w.GetPsition()));
 
-                    m_F.m_Recorder.SendMsgToAllAuthenticationClient(m_F.Packet(33, 1, 2, new CDataStructure("NumberType", "1", "PRI_CID"), new CDataStructure("Digits", "09121234567")));
+                    m_F.m_Recorder.SendMsgToAllAuthenticationClient(m_F.Packet(33, 1, 2, "09121234567".Select(c => new CDataStructure("Digits", c.ToString())).Prepend(new CDataStructure("NumberType", "1", "PRI_CID")).ToArray()));
                     Assert.True(WaitFor(() => host.Text(w, "lblNumber") == "PRI_CID: 09121234567"));
                     Assert.True(WaitFor(() => host.Text(w, "lblPhoneBook") == "Sara Ahmadi (Mob, 100%)"), host.Text(w, "lblPhoneBook"));
 
