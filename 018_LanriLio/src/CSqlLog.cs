@@ -344,10 +344,12 @@ namespace LanriLio
                         myCommand.Parameters.AddWithValue("@DateTime", GetDateTime().Trim());
                         myCommand.Parameters.AddWithValue("@ServerName", Environment.MachineName.Trim());
 
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -384,10 +386,12 @@ namespace LanriLio
                         myCommand.Parameters.AddWithValue("@DateTime", GetDateTime().Trim());
                         myCommand.Parameters.AddWithValue("@ServerName", Environment.MachineName.Trim());
 
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -437,10 +441,12 @@ namespace LanriLio
                 {
                     myCommand.Parameters.AddWithValue("@DateTime", GetDateTime());
                     myCommand.Parameters.AddWithValue("@TF_Id", strTF_Id);
-                    myCommand.Connection = new SqlConnection(m_strConnectionString);
-                    myCommand.Connection.Open();
-                    myCommand.CommandText = strQuery;
-                    myCommand.ExecuteNonQuery();
+                    using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                    {
+                        myCommand.Connection.Open();
+                        myCommand.CommandText = strQuery;
+                        myCommand.ExecuteNonQuery();
+                    }
                 }
                 return true;
             }
@@ -511,10 +517,12 @@ namespace LanriLio
                     string strQuery = " delete from tblHW64Log ";
                     using (SqlCommand myCommand = new SqlCommand())
                     {
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -533,10 +541,12 @@ namespace LanriLio
                     using (SqlCommand myCommand = new SqlCommand())
                     {
                         myCommand.Parameters.AddWithValue("@TF_Id", strTF_Id);
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -562,10 +572,12 @@ namespace LanriLio
                     {
                         myCommand.Parameters.AddWithValue("@Value", newValue);
                         myCommand.Parameters.AddWithValue("@TF_Id", strTF_Id);
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -584,10 +596,12 @@ namespace LanriLio
                     using (SqlCommand myCommand = new SqlCommand())
                     {
                         myCommand.Parameters.AddWithValue("@TF_Id", strTF_Id);
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
