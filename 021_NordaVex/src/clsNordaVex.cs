@@ -7,7 +7,8 @@ namespace NordaVex
         {
             // Show is non-blocking, so 0 is returned while the form stays open.
             FormStoreFacture f1 = new FormStoreFacture(sConnectionString, iUsreID, sPassword);
-            f1.Show();
+            if (!f1.IsDisposed)
+                f1.Show();
             return 0;
         }
     }
