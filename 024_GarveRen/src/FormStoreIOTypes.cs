@@ -79,15 +79,15 @@ namespace GarveRen
             this.Close();
         }
         /// <summary>
-        /// The grid keeps a blank new-row line at the end, so only the row at index Count-2 can be
-        /// new. Every earlier row is updated by the ID in its ColumnID cell.
+        /// A row whose ColumnID cell is empty is new and is inserted first. Every row is then
+        /// updated by the ID in its ColumnID cell.
         /// </summary>
         private void buttonXSave_Click(object sender, EventArgs e)
         {
             bool IO = false;
             bool IsRelated = false;
+            bool saveFailed = false;
             int id = 0;   int MaxId=0;
-            DataTable dttemp = new DataTable();
             SqlConnection con2 = new SqlConnection(con);
             con2.Open();
             SqlCommand cmd =  con2.CreateCommand();
@@ -99,18 +99,12 @@ namespace GarveRen
                     if (dataGridViewXIOType.Rows[rows.Index].Cells[1].Value.ToString() != "")
                     {
 
-                        // Example: 4 grid rows means 3 data rows plus the blank line, so only row
-                        // index 2 reaches this branch.
-                        if ((dataGridViewXIOType.Rows.Count - 1) == (rows.Index + 1))
+                        // Only rows whose ID cell is still empty reach this branch.
+                        if (rows.Cells["ColumnID"].Value == null || rows.Cells["ColumnID"].Value == System.DBNull.Value)
                         {
-                            // The candidate ID is the previous row's ID plus one. For example, if
-                            // the previous row is 7, the code checks for ID 8 and inserts only
-                            // when no row has it. After this branch, the update below also runs
-                            // against ID=MaxId.
-                            MaxId = id + 1;
-                            SqlDataAdapter da = new SqlDataAdapter("SELECT * FROM tblSTORE_DynamicStoreIO where ID=" + MaxId, con);
-                            da.Fill(dttemp);
-                            if (dttemp.Rows.Count == 0)
+                            // The row is inserted and its generated ID is read back. After this
+                            // branch, the update below also runs against ID=MaxId.
+                            MaxId = 0;
                             {
                                 if (rows.Cells["ColumnIO"].Value != null)
                                     if (rows.Cells["ColumnIsRelated"].Value != null)
@@ -130,7 +124,7 @@ namespace GarveRen
                                 else
                                         IsRelated = true;
 
-                                // A failed insert is ignored and the loop moves on.
+                                // A failed insert is recorded and the loop moves on.
                                 try
                                 {
                                     string ST = rows.Cells["ColumnFType"].Value.ToString();
@@ -138,18 +132,19 @@ namespace GarveRen
                                     // use one form of the letter.
                                     ST = ST.Replace('ی', 'ي');
                                     rows.Cells["ColumnFType"].Value = (ST);
-                                    cmd.CommandText = "Insert into tblSTORE_DynamicStoreIO ([FType],[IO],[IsRelated]) values(@FType, @IO, @IsRelated)";
+                                    cmd.CommandText = "Insert into tblSTORE_DynamicStoreIO ([FType],[IO],[IsRelated]) values(@FType, @IO, @IsRelated); SELECT CAST(SCOPE_IDENTITY() AS int)";
                                     cmd.Parameters.Clear();
                                     cmd.Parameters.AddWithValue("@FType", rows.Cells[1].Value.ToString());
                                     // Flags are sent as the strings "True" or "False" produced by
                                     // bool.ToString().
                                     cmd.Parameters.AddWithValue("@IO", IO.ToString());
                                     cmd.Parameters.AddWithValue("@IsRelated", IsRelated.ToString());
-                    cmd.ExecuteNonQuery();
+                    MaxId = Convert.ToInt32(cmd.ExecuteScalar());
+                    rows.Cells["ColumnID"].Value = MaxId;
                                 }
                                 catch
                                 {
-
+                                    saveFailed = true;
                                 }
                             }
 
@@ -157,7 +152,7 @@ namespace GarveRen
                         else
                         {
                             // The ID is read as a 16-bit value, so IDs above 32767 throw
-                            // OverflowException. A null cell gives 0.
+                            // OverflowException.
                             id = Convert.ToInt16(dataGridViewXIOType.Rows[rows.Index].Cells["ColumnID"].Value);
                             MaxId = id;
                         }
@@ -190,8 +185,8 @@ namespace GarveRen
                             else
                                 IsRelated = true;
                         }
-                        // A failing row update is ignored. "Save Finished" is shown whether or not
-                        // any statement failed.
+                        // A failing row update is recorded. "Save Finished" is shown only when no
+                        // statement failed.
                         try
                         {
                             string ST = rows.Cells["ColumnFType"].Value.ToString();
@@ -207,13 +202,17 @@ namespace GarveRen
                             }
                             catch
                             {
-
+                                saveFailed = true;
                             }
 
                     }
                 }
             }
-            DevComponents.DotNetBar.MessageBoxEx.Show("Save Finished");
+            con2.Close();
+            if (saveFailed)
+                DevComponents.DotNetBar.MessageBoxEx.Show("Some rows could not be saved");
+            else
+                DevComponents.DotNetBar.MessageBoxEx.Show("Save Finished");
         }
 
         /// <summary>
@@ -224,7 +223,7 @@ namespace GarveRen
         {
             int Id;
             DialogResult r= DevComponents.DotNetBar.MessageBoxEx.Show("Are you sure?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Warning);
-            if (r == System.Windows.Forms.DialogResult.Yes)
+            if (r == System.Windows.Forms.DialogResult.Yes && dataGridViewXIOType.SelectedRows.Count > 0)
             {
                 Id = Convert.ToInt16(dataGridViewXIOType.SelectedRows[0].Cells[0].Value);
                 try
@@ -234,6 +233,7 @@ namespace GarveRen
                     SqlCommand cmd = con2.CreateCommand();
                     cmd.CommandText = "DELETE from tblSTORE_DynamicStoreIO where ID=" + Id;
                     cmd.ExecuteNonQuery();
+                    con2.Close();
 
                 }
                 catch
@@ -255,7 +255,8 @@ namespace GarveRen
         public int Main(string sConnectionString, int iUsreID, string sPassword)
         {
             FormStoreIOTypes G = new FormStoreIOTypes(sConnectionString, iUsreID, sPassword);
-            G.Show();
+            if (!G.IsDisposed)
+                G.Show();
             return 0; 
         }
     }

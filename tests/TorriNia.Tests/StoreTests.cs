@@ -98,6 +98,35 @@ namespace TorriNia.Tests
         }
 
         [Fact]
+        public void GarveRen_SavesEveryNewTypeOnce_AndKeepsTheOldOne()
+        {
+            m_Sql.Execute("DELETE FROM tblSTORE_DynamicStoreIO");
+            m_Sql.Execute("INSERT INTO [User] (Id, NickName, Password) VALUES (25, 'store2', 'pw')");
+            m_Sql.Execute("INSERT INTO tblSTORE_DynamicStoreIO (FType, IO, IsRelated) VALUES (N'ورود', 0, 0)");
+            int iId = Convert.ToInt32(m_Sql.Scalar("SELECT ID FROM tblSTORE_DynamicStoreIO WHERE FType = N'ورود'"));
+            GarveRen.FormStoreIOTypes frm = new GarveRen.FormStoreIOTypes(m_Sql.Connect, 25, "pw");
+            IntPtr h = frm.Handle;
+            DataGridView grid = clsReflect.Field<DataGridView>(frm, "dataGridViewXIOType");
+            // The stored type as Load lists it, then two types typed on new lines.
+            grid.Rows.Add(iId, "ورود", false, false, null);
+            grid.Rows.Add(null, "خروج", true, false, null);
+            grid.Rows.Add(null, "امانت", false, true, null);
+            // Saved twice: the second save of the same grid adds nothing.
+            for (int i = 0; i < 2; i++)
+            {
+                using (clsAnswerer ans = new clsAnswerer())
+                {
+                    clsReflect.Call(frm, "buttonXSave_Click", null, EventArgs.Empty);
+                    Assert.Contains("Save Finished", ans.m_listTexts.Single());
+                }
+                Assert.Equal("ورود:False:False|خروج:True:False|امانت:False:True", string.Join("|", new[] { "ورود", "خروج", "امانت" }.Select(n => n + ":" +
+                    m_Sql.Scalar("SELECT [IO] FROM tblSTORE_DynamicStoreIO WHERE FType = N'" + n + "'") + ":" + m_Sql.Scalar("SELECT IsRelated FROM tblSTORE_DynamicStoreIO WHERE FType = N'" + n + "'"))));
+                Assert.Equal(3, Convert.ToInt32(m_Sql.Scalar("SELECT COUNT(*) FROM tblSTORE_DynamicStoreIO")));
+            }
+            Assert.Equal(iId, Convert.ToInt32(m_Sql.Scalar("SELECT ID FROM tblSTORE_DynamicStoreIO WHERE FType = N'ورود'")));
+        }
+
+        [Fact]
         public void BankEditor_SavesANewBank_AndDeletesIt()
         {
             FormMain main = NewMain();
