@@ -14,7 +14,8 @@ namespace GarveRen
             bool isvalidateuser = false;
             try
             {
-            SqlConnection connection = new SqlConnection(connName);
+            using (SqlConnection connection = new SqlConnection(connName))
+            {
           
     SqlCommand cmd2 = new SqlCommand();
     
@@ -24,12 +25,13 @@ namespace GarveRen
     cmd2.Parameters.AddWithValue("@Password", Pass ?? "");
     connection.Open();
     cmd2.Connection = connection;
-    SqlDataReader rdr2 = cmd2.ExecuteReader();
+    using (SqlDataReader rdr2 = cmd2.ExecuteReader())
     
    if (rdr2.HasRows)
              {  
                       return (isvalidateuser= true);
              }
+            }
             }
     finally
             {
