@@ -103,7 +103,7 @@ namespace Telsa4Archive
                         strCallType_64 = "Outgoing_Call";
                         break;
                     case "MISSED":
-                        if (strStartSaveMode_64 == "Ring" && strStopSaveMode_64 == "OnHook")
+                        if (strStartSaveMode_64 == "PRI_Ring" && strStopSaveMode_64 == "OnHook")
                             strCallType_64 = "Incoming_Call";
                         else
                             strCallType_64 = "Incoming_Missed_Call";
