@@ -27,10 +27,10 @@ namespace ClientApp
 
             if (args.Length > 0)
             {
-                m_logger.AddReportLog("Arguments: " + string.Join(", ", args), 1, 3);
+                m_logger.AddReportLog("Arguments: (hidden)", 1, 3);
                 m_logger.AddReportLog("Arguments: " + args.Length.ToString() + " arguments", 1, 3);
                 g_strConnectionString = args[0];
-                m_logger.AddReportLog("g_strConnectionString: " + g_strConnectionString, 1, 3);
+                m_logger.AddReportLog("g_strConnectionString: " + (string.IsNullOrEmpty(g_strConnectionString) ? "(empty)" : "(hidden)"), 1, 3);
             }
             else
             {
