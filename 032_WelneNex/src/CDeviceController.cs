@@ -488,11 +488,14 @@ namespace WelneNex
         }
 
         /// <summary>
-        /// Any value that parses as UInt64 is matched only against card jumpers. A purely numeric
-        /// UsbId therefore never matches by UsbId.
+        /// The value is matched against UsbId first. If no UsbId matches and it parses as UInt64,
+        /// it is matched against card jumpers.
         /// </summary>
         public CDevice GetDevice(string usbIdOrCardJumper)
         {
+            var byUsbId = _deviceList.FirstOrDefault(d => d.DeviceInfo.UsbId == usbIdOrCardJumper);
+            if (byUsbId != null)
+                return byUsbId;
             if (UInt64.TryParse(usbIdOrCardJumper, out var cardJumper))
             {
                 return _deviceList.FirstOrDefault(d => d.DeviceInfo.CardJumper_UInt64 == cardJumper);
@@ -758,6 +761,10 @@ namespace WelneNex
         {
             try
             {
+                timerSearchCard.Stop();
+                timerSearchCard.Dispose();
+                timerIOCheck.Stop();
+                timerIOCheck.Dispose();
                 _Alarm.Close();
                 m_logger.AddReportLog("DeviceController Stopping", 1);
                 m_bTerminate = true;
