@@ -697,8 +697,7 @@ namespace WelneNex
         }
         /// <summary>
         /// If the key is missing, the built-in default is written to the registry and returned. If
-        /// the key exists but has no Password value, GetValue returns null and the ToString call
-        /// throws.
+        /// the key exists but has no Password value, the built-in default is returned.
         /// </summary>
         private static string ReadPasswordFromRegistry()
         {
@@ -706,7 +705,7 @@ namespace WelneNex
             Microsoft.Win32.RegistryKey key = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\\TelsaHW64");
             if (key != null)
             {
-                strPassword = key.GetValue("Password").ToString();
+                strPassword = key.GetValue("Password", strPassword).ToString();
                 key.Close();
             }
             else
