@@ -124,6 +124,7 @@ namespace WelneNex
         {
             if (m_Setting.m_listNumberAssign.FirstOrDefault(d => d.m_strSymbol == strNumber) != null)
             {
+                m_timer.Stop();
                 m_State = EState.HookFlash;
                 m_evtHookFlash?.Invoke(this, strNumber);
             }
