@@ -32,6 +32,13 @@ namespace WelneNex
             }
             else
             {
+                if (!aa.IsRunning)
+                {
+                    aa.Stop();
+                    m_ThreadList.Remove(aa);
+                    aa = new CIncProcess.CThreadIncProcess(iRdNumber, iBufferIndex, _device);
+                    m_ThreadList.Add(aa);
+                }
             }
         }
         /// <summary>
@@ -101,6 +108,7 @@ namespace WelneNex
             private readonly CReadBuffer _deviceBufferReader;
             private volatile bool _terminated;
             System.Threading.Thread _thread;
+            internal bool IsRunning { get { return _thread != null && _thread.IsAlive; } }
 
             public int _RdNumber = 0;
             public int _BufferIndex = 0;
