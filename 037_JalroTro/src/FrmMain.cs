@@ -44,6 +44,10 @@ namespace JalroTro
         }
         private void btnStop_Click(object sender, EventArgs e)
         {
+            if (m_thWork == null)
+            {
+                return;
+            }
             m_bContinue = false;
             try
             {
