@@ -33,11 +33,11 @@ namespace JalroTro
 
 	   public void Start()
 	   {
-		  // Any failure, including a missing clsMain, is swallowed, so Start gives no sign of
-		  // success.
+		  // Any failure, including a missing clsMain, is passed on to the caller.
 		  try
 		  {
 			 Type[] types = m_DLL.GetTypes();
+			 bool blnFound = false;
 			  foreach (Type type in types)
 			  {
 				 if (type.Name=="clsMain")
@@ -49,12 +49,18 @@ namespace JalroTro
 					// Every type named clsMain in the library gets a new instance and OnStart is
 					// called with four arguments: the connection string, 0, an empty string and 0.
 					method.Invoke(dllClass,new object[]{m_strTelsaCoConnectionString,0,"",0});
+					blnFound = true;
 				 }
+			  }
+			  if (!blnFound)
+			  {
+				 throw new TypeLoadException("clsMain was not found in " + m_strDllName);
 			  }
 			  
 		  }
 		  catch(Exception)
 		  {
+			 throw;
 		  }
 	      
 	   }
