@@ -82,6 +82,10 @@ namespace TorriNia.BasicInfo
                 }
                 catch
                 {
+                    foreach (DataRow deletedRow in norvivex_StoreDataSet.tblSTORE_DynamicBank.Select("", "", DataViewRowState.Deleted))
+                    {
+                        deletedRow.RejectChanges();
+                    }
                     MessageBox.Show("امکان حذف وجود ندارد");
                 }
             }
