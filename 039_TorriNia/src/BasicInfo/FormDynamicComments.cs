@@ -49,18 +49,24 @@ namespace TorriNia.BasicInfo
             DialogResult result = DevComponents.DotNetBar.MessageBoxEx.Show("Are you sure?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation);
             if (result == DialogResult.Yes)
             {
+                System.Data.DataRowView current = null;
                 try
                 {
                     // Pending edits are saved first; a failure here or at the delete shows the
                     // same message.
                     this.tblSTORE_DynamicCommentsTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicComments);
 
+                    current = this.tblSTOREDynamicCommentsBindingSource.Current as System.Data.DataRowView;
                     this.tblSTOREDynamicCommentsBindingSource.RemoveCurrent();
 
                     this.tblSTORE_DynamicCommentsTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicComments);
                 }
                 catch
                 {
+                    if (current != null && current.Row.RowState == System.Data.DataRowState.Deleted)
+                    {
+                        current.Row.RejectChanges();
+                    }
                     MessageBox.Show("امکان حذف وجود ندارد");
                 }
             }
