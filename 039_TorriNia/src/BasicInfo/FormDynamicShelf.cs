@@ -38,6 +38,7 @@ namespace TorriNia.BasicInfo
             }
             // Writes every pending insert, edit and delete on the shelf table in one call. The
             // grid edits above must finish first or the old spelling is saved.
+            this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource.EndEdit();
             this.tblSTORE_DynamicShelfTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicShelf);
             DevComponents.DotNetBar.MessageBoxEx.Show("Save Finished");
         }
@@ -56,7 +57,12 @@ namespace TorriNia.BasicInfo
                     this.fKtblSTOREDynamicShelftblSTOREDynamicStoresBindingSource.RemoveCurrent();
                     this.tblSTORE_DynamicShelfTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicShelf);
                 }
-                catch { MessageBox.Show("امکان حذف وجود ندارد"); }
+                catch
+                {
+                    foreach (System.Data.DataRow row in this.norvivex_StoreDataSet.tblSTORE_DynamicShelf.Select(null, null, System.Data.DataViewRowState.Deleted))
+                        row.RejectChanges();
+                    MessageBox.Show("امکان حذف وجود ندارد");
+                }
             }
         }
 
