@@ -301,6 +301,7 @@ namespace TorriNia.BasicInfo
             DialogResult t = MessageBoxEx.Show("Are you sure?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation);
             if (t == DialogResult.Yes)
             {
+                DataRowView current = this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.Current as DataRowView;
                 try
                 {
                     tblSTORE_DynamicStoreOperatorTableAdapter.Update(norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
@@ -313,6 +314,8 @@ namespace TorriNia.BasicInfo
                 {
                     // Reached when either Update throws, for example when the database refuses the
                     // delete.
+                    if (current != null && current.Row.RowState == DataRowState.Deleted)
+                        current.Row.RejectChanges();
                     MessageBox.Show("امکان حذف وجود ندارد");
                 }
             }
