@@ -357,7 +357,7 @@ namespace TorriNia.Common
                                 {
                                     if (rowd.Cells["ColumnXSerialNO"].Value != null && rowd.Cells["ColumnXSerialNO"].Value.ToString() != "")
                                     {
-                                        if (row.Cells["ColumnXSerialNO"].Value.ToString() == rowd.Cells["ColumnXSerialNO"].Value.ToString() && row.Index != rowd.Index && IsPreFactureCallFrom == false)
+                                        if (IsPreFactureCallFrom == false && row.Index != rowd.Index && row.Cells["ColumnXSerialNO"].Value.ToString() == rowd.Cells["ColumnXSerialNO"].Value.ToString())
                                         {
                                             MessageBox.Show("سریال " + row.Cells["ColumnXSerialNO"].Value.ToString() + " تکراری است");
                                             return;
