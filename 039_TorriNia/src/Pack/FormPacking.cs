@@ -361,19 +361,17 @@ namespace TorriNia.Pack
                 CommonClasses.CommonCommands.ExecuteTCommand(sqlcommand, sqlcommand1);
 
                 //دستور زیر کلید رکورد جدید را باز میگرداند
-                System.Data.SqlClient.SqlConnection sqlConnection = new System.Data.SqlClient.SqlConnection(Properties.Settings.Default.Norvivex_StoreConnectionString);
                 System.Data.SqlClient.SqlCommand sqlCommand = new System.Data.SqlClient.SqlCommand();
                 sqlCommand.CommandType = System.Data.CommandType.Text;
-                // IDENT_CURRENT returns the last identity value generated for tblSTORE_PackForm,
-                // read on a separate connection from the one holding the transaction. The details
+                // @@IDENTITY returns the last identity value generated in this session, read on
+                // the connection holding the transaction. The details
                 // below are linked to this value as their ParentFormID.
-                sqlCommand.CommandText = "SELECT IDENT_CURRENT('tblSTORE_PackForm') AS Expr1";
-                sqlCommand.Connection = sqlConnection;
-                sqlConnection.Open();
-                // IDENT_CURRENT comes back as a numeric SQL value, which maps to decimal here,
+                sqlCommand.CommandText = "SELECT @@IDENTITY AS Expr1";
+                sqlCommand.Connection = sqlcommand.Connection;
+                sqlCommand.Transaction = sqlcommand.Transaction;
+                // @@IDENTITY comes back as a numeric SQL value, which is converted to decimal here,
                 // matching the decimal FormID and ParentFormID.
-                decimal NewFormID = (decimal)sqlCommand.ExecuteScalar();
-                sqlConnection.Close();
+                decimal NewFormID = Convert.ToDecimal(sqlCommand.ExecuteScalar());
 
                 //مشخصات
                 SaveFactureDetails("Insert", NewFormID, sqlcommand);

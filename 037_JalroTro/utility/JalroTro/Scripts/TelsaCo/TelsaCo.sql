@@ -2020,7 +2020,7 @@ CREATE TABLE [dbo].[tblSTORE_StoreIOFactureDetails] (
 )
 GO
 
--- tblSTORE_PackForm: 039 reads the new FormID with IDENT_CURRENT('tblSTORE_PackForm') and deletes a form relying on the cascade to its details.
+-- tblSTORE_PackForm: 039 reads the new FormID with @@IDENTITY on its transaction's connection and deletes a form relying on the cascade to its details.
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblSTORE_PackForm')
 CREATE TABLE [dbo].[tblSTORE_PackForm] (
 	[FormID] decimal(18, 0) IDENTITY(1,1) NOT NULL,
