@@ -866,16 +866,15 @@ namespace TFLicenceGeneralTools
                             // The row built here is local and is never handed back, so callers
                             // learn only whether a matching row exists.
                             clsRow r = new clsRow();
-                            // Rows are indexed by i, the return code of the remote call, not by
-                            // zero; the row read depends on that code, and an index past the row
-                            // count throws and is swallowed by the catch below, giving false.
-                            r.m_strTF_Id = GetStringDataRowCell(dt.Rows[i], clsTblColumn.m_cId);
-                            r.m_strMachineCodePointer = GetStringDataRowCell(dt.Rows[i], clsTblColumn.m_cMachineCodePointer);
-                            r.m_strObjectName = GetStringDataRowCell(dt.Rows[i], clsTblColumn.m_cObjectName);
-                            r.m_strValue = GetStringDataRowCell(dt.Rows[i], clsTblColumn.m_cValue);
-                            r.m_iLocalModifiedDate = Convert.ToInt64(GetStringDataRowCell(dt.Rows[i], clsTblColumn.m_cLocalModifiedDate));
-                            r.m_iRemoteUpdateDate = Convert.ToInt64(GetStringDataRowCell(dt.Rows[i], clsTblColumn.m_cRemoteUpdateDate));
-                            r.m_strDescription = GetStringDataRowCell(dt.Rows[i], clsTblColumn.m_cDescription);
+                            // The first returned row is read, whatever the return code of the
+                            // remote call.
+                            r.m_strTF_Id = GetStringDataRowCell(dt.Rows[0], clsTblColumn.m_cId);
+                            r.m_strMachineCodePointer = GetStringDataRowCell(dt.Rows[0], clsTblColumn.m_cMachineCodePointer);
+                            r.m_strObjectName = GetStringDataRowCell(dt.Rows[0], clsTblColumn.m_cObjectName);
+                            r.m_strValue = GetStringDataRowCell(dt.Rows[0], clsTblColumn.m_cValue);
+                            r.m_iLocalModifiedDate = Convert.ToInt64(GetStringDataRowCell(dt.Rows[0], clsTblColumn.m_cLocalModifiedDate));
+                            r.m_iRemoteUpdateDate = Convert.ToInt64(GetStringDataRowCell(dt.Rows[0], clsTblColumn.m_cRemoteUpdateDate));
+                            r.m_strDescription = GetStringDataRowCell(dt.Rows[0], clsTblColumn.m_cDescription);
                             return true;
                         }
                     }
