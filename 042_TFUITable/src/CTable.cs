@@ -35,6 +35,7 @@ namespace TFUITable
         public void Read(string strConnectionString, string strTableTFId, string strWhere)
         {
             m_strConnectionString = strConnectionString;
+            m_strWhere = strWhere ?? "";
             m_TF = new clsTFMng(strConnectionString);
             m_strTableId = strTableTFId;
             m_strTableName = m_TF.GetData(strTableTFId);
