@@ -229,7 +229,7 @@ namespace TFUITable
             if (arrResult1.Count != 0)
             {
                 m_logger.AddReportLog("IsFK: FKShow field found, id: " + arrResult1[0].m_strId, 1, 3);
-                List<clsSharedColumnTelsaFrameWork_CacheRow> arrFKShowPropertiesResult = GetAllProperties(arrPropertiesResult[0].m_strId);
+                List<clsSharedColumnTelsaFrameWork_CacheRow> arrFKShowPropertiesResult = GetAllProperties(arrResult1[0].m_strId);
                 // The display column takes the referenced column's table id, so in CreateQuery it
                 // is compared against that table's name.
                 colFKShow = ReadColumn(arrResult1[0].m_strId, arrResult[0].m_strId, arrFKShowPropertiesResult, false); //reading prpoerty of the FK
