@@ -123,6 +123,8 @@ namespace TFUITable
                                 // پاک کردن آیتم های قبلی
                                 comboBox1.Items.Clear();
 
+                                comboBox1.Items.Add(new ComboBoxItem(strInitialTableName, strInitialTableName));
+
                                 // اضافه کردن جداول آرشیو شده به ComboBox
                                 foreach (DataRow row in dtArchiveTables.Rows)
                                 {
@@ -199,8 +201,8 @@ namespace TFUITable
                 string strNewTableName = selectedItem.Value;
                 string strOriginalTableName = m_TFMng.GetData(m_listInput[0].m_strTableId);
 
-                // Selecting the main table's own name reloads nothing.
-                if (strNewTableName != strOriginalTableName)
+                // Selecting the table that is already shown reloads nothing.
+                if (m_listTbl.Count > 0 && strNewTableName != m_listTbl[0].m_tblMain.m_strTableName)
                 {
                     // استفاده از TableName به عنوان نام جدول
                     if (m_listTbl.Count > 0)
@@ -332,11 +334,11 @@ namespace TFUITable
         {
             for (int i = 0; i < tabCtrlTable.TabPages.Count; i++)
             {
-                // The tab Tag holds the general id set in AddTable. A tab still titled with the
-                // plain search caption is a search tab that has not been counted yet.
+                // The tab Tag holds the general id set in AddTable. A search table keeps the
+                // search caption with its row count.
                 if (Convert.ToInt32(tabCtrlTable.TabPages[i].Tag.ToString()) == tbl.m_tblMain.m_iGeneralId)
                 {
-                    if (tabCtrlTable.TabPages[i].Text == "جستجو")
+                    if (tbl.m_tblMain.m_bSearch)
                     {
                         tabCtrlTable.TabPages[i].Text = "جستجو (" + tbl.m_tblMain.GetRowsCount().ToString() + ") ";
                     }
@@ -453,8 +455,8 @@ namespace TFUITable
             for (int i = 0; i < m_listTbl.Count; i++)
             {
                 m_listTbl[i].m_iRowPerPage= iRows;
-                m_listTbl[i].m_tblMain.ReloadRows(m_listTbl[i].m_iRowPerPage);
                 m_listTbl[i].m_tblMain.ResetPageIndex();
+                m_listTbl[i].m_tblMain.ReloadRows(m_listTbl[i].m_iRowPerPage);
             }
             // Button states are refreshed only for the active table.
             LoadStatusOfTableButton();
@@ -547,11 +549,12 @@ namespace TFUITable
 
         private void toolStripButtonRefresh_Click(object sender, EventArgs e)
         {
-            // Rows are reread with an empty condition, and the tab caption is updated with the new
-            // row count.
+            // Rows are reread with the tab's condition and the search condition the table keeps, and
+            // the tab caption and the paging buttons are updated with the new row count.
             m_ActiveTable.m_tblMain.RereadRows("",false);
             m_ActiveTable.m_tblMain.ReloadRows(m_ActiveTable.m_iRowPerPage);
             LoadTabText(m_ActiveTable);
+            LoadStatusOfTableButton();
         }
 
         private void toolStripButtonExportToExcel_Click(object sender, EventArgs e)
@@ -570,7 +573,8 @@ namespace TFUITable
                 m_ActiveTable.m_tblMain.m_strTableId, m_ActiveTable.m_tblMain.m_strTableName, m_ActiveTable.m_tblMain.m_strTableUIName, 
                 m_ActiveTable.m_tblMain.m_listColumn, null, "", "");
             // The dialog is modal, so m_strSearch is read only after it has closed.
-            frm.ShowDialog();
+            if (frm.ShowDialog() == DialogResult.Cancel)
+                return;
             string strSearch = frm.m_strSearch;
             ucTableAndDetail tbl = AddTable(m_ActiveTable.m_tblMain.m_strTableId,
                     m_ActiveTable.m_tblMain.m_strWhere, true);

@@ -112,10 +112,14 @@ namespace TorriNia.Tests
                 m_Sql.Execute("INSERT INTO TF_VIPSupport_1402 (CompanyPersonPointer, Description) VALUES ('" + m_arrCompany[0] + "', N'قدیمی')");
                 ucTableManager uc = Open(m_Sql.Connect, new clsInput(VIP, ""));
                 ComboBox archives = clsReflect.Field<ComboBox>(uc, "comboBox1");
-                Assert.Equal(new[] { "1402" }, archives.Items.Cast<object>().Select(o => o.ToString()));
-                clsReflect.Call(uc, "comboBox1_SelectedIndexChanged", archives, EventArgs.Empty);
+                Assert.Equal(new[] { "TF_VIPSupport", "1402" }, archives.Items.Cast<object>().Select(o => o.ToString()));
+                archives.SelectedIndex = 1;
                 Application.DoEvents();
                 Assert.Equal(new[] { "قدیمی" }, Column(Tabs(uc)[0].m_tblMain, "Description"));
+                // The main table is picked again.
+                archives.SelectedIndex = 0;
+                Application.DoEvents();
+                Assert.DoesNotContain("قدیمی", Column(Tabs(uc)[0].m_tblMain, "Description"));
             }
             finally { m_Sql.Execute("DROP TABLE TF_VIPSupport_1402"); }
         }
