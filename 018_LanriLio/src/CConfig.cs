@@ -380,7 +380,7 @@ namespace LanriLio
                 }
             }
             /// <summary>
-            /// The connection opened here is closed only on the success path.
+            /// The connection opened here is closed on every path.
             /// </summary>
             private bool Execut(string strExecute, params SqlParameter[] parameters)
             {
@@ -390,14 +390,13 @@ namespace LanriLio
                 try
                 {
                     using (System.Data.SqlClient.SqlCommand cmd = new System.Data.SqlClient.SqlCommand())
+                    using (cmd.Connection = new System.Data.SqlClient.SqlConnection(m_strConnectionString))
                     {
-                        cmd.Connection = new System.Data.SqlClient.SqlConnection(m_strConnectionString);
                         cmd.Connection.Open();
                         cmd.CommandText = strExecute;
                         if (parameters != null)
                             cmd.Parameters.AddRange(parameters);
                         cmd.ExecuteNonQuery();
-                        cmd.Connection.Close();
                         return true;
                     }
                 }
@@ -640,8 +639,8 @@ namespace LanriLio
                             // server in tblHW64Config, not only this machine's.
                             string strSQL = " delete from tblHW64Config ";
                             using (System.Data.SqlClient.SqlCommand cmd = new System.Data.SqlClient.SqlCommand())
+                            using (cmd.Connection = new System.Data.SqlClient.SqlConnection(m_strConnectionString))
                             {
-                                cmd.Connection = new System.Data.SqlClient.SqlConnection(m_strConnectionString);
                                 cmd.Connection.Open();
                                 cmd.CommandText = strSQL;
                                 cmd.ExecuteNonQuery();
