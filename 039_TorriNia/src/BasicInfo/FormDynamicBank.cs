@@ -61,6 +61,7 @@ namespace TorriNia.BasicInfo
                 {
                 }
             }
+            this.tblSTOREDynamicBankBindingSource.EndEdit();
             this.tblSTORE_DynamicBankTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicBank);
             MessageBoxEx.Show("Save Finished");
         }

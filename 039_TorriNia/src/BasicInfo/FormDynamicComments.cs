@@ -39,6 +39,7 @@ namespace TorriNia.BasicInfo
                 }
             }
             // Sends all added, edited and removed rows; database errors are not caught here.
+            this.tblSTOREDynamicCommentsBindingSource.EndEdit();
             this.tblSTORE_DynamicCommentsTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicComments);
 
             DevComponents.DotNetBar.MessageBoxEx.Show("Save Finished");

@@ -292,6 +292,7 @@ namespace TorriNia.BasicInfo
 
             // Writes every pending insert, edit and delete in the whole operator table, not only
             // the selected store's rows.
+            this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.EndEdit();
             this.tblSTORE_DynamicStoreOperatorTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
             MessageBoxEx.Show("Save Finished");
         }
