@@ -67,7 +67,7 @@ namespace PellaZo
 
                 // The third argument to memchr is an end index, not a count. For example, with 40
                 // bytes processed, bytes 5 to 35 are searched.
-                i = memchr(pBuffer, i, (int)0x8, pSharedData.m_nQ931ProcessIndex - 4);
+                i = memchr(pBuffer, i, 8, pSharedData.m_nQ931ProcessIndex - 4);
                 // The last two processed bytes are never parsed.
                 int k = pSharedData.m_nQ931ProcessIndex - 2;
 
@@ -90,8 +90,7 @@ namespace PellaZo
                     // side of the same call produce the same key.
                     for (byte n = 0; n < pBuffer[i]; n++)
                     {
-                        int res = (int)0x7F;
-                        pBuffer[i + n + 1] &= (byte)res;
+                        pBuffer[i + n + 1] &= 0x7F;
                     }
 
                     // The array is one byte longer than the reference, so its last byte stays 0,
