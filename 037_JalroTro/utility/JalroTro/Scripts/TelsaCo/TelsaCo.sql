@@ -2424,7 +2424,7 @@ IF NOT EXISTS (SELECT * FROM [dbo].[GeneralSetting] WHERE [SettingId] = N'edb5c9
 INSERT INTO [dbo].[GeneralSetting] ([SettingId], [Pointer], [Sequence], [IntValue], [StrValue]) VALUES (N'edb5c9dc-7e89-4117-b239-333b6345384a', NULL, 1, 0, N'')
 GO
 
--- Issue 18 (023 EvteTix, NorvivexCoDataBaseManagement): each user's contact-manager client settings
+-- 023 EvteTix and NorvivexCoDataBaseManagement: each user's contact-manager client settings
 -- (clstblClientSetting, one row per user), and the built-in ADMIN user (Id 1, Administrator level, no password
 -- set) that 023 keeps from being renamed.
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblClientSetting')
@@ -2465,7 +2465,7 @@ IF NOT EXISTS (SELECT * FROM [dbo].[tblIMS_Personnel] WHERE [iUserId] = 1)
 INSERT INTO [dbo].[tblIMS_Personnel] ([iUserId], [chUserName], [bActive]) VALUES (1, N'ADMIN', 1)
 GO
 
--- Issue 9 (037 JalroTro): the alarms of TelsaAlarm.clsMain.NewAlarm, and the helper programs JalroTro starts.
+-- 037 JalroTro: the alarms of TelsaAlarm.clsMain.NewAlarm, and the helper programs JalroTro starts.
 -- TF_Alarm: an alarm to the user: its kind, the program that raised it, the text, a parameter and the action of its Run button.
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'TF_Alarm')
 CREATE TABLE [dbo].[TF_Alarm] (
@@ -2499,7 +2499,7 @@ IF NOT EXISTS (SELECT * FROM [dbo].[SharedColumnTelsaFrameWork] WHERE [RowPointe
 INSERT INTO [dbo].[SharedColumnTelsaFrameWork] ([RowPointer], [ColumnPointer], [ValuePointer], [Data]) VALUES ('39f24065-6e67-47a4-8814-2b3cc7a410fa', NULL, 'd84c0025-1008-4a22-80f7-dcea552f78d3', N'')
 GO
 
--- Issue 14, 006 BravoVio and its modules: the code/description lists, the bylaw tree, the bug and login logs of
+-- 006 BravoVio and its modules: the code/description lists, the bylaw tree, the bug and login logs of
 -- BravoVioClass, and the tables of the office windows (support, meetings, employment forms, notebook, pay slips,
 -- attendance clocks and their records).
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblIMS_Inventory')
@@ -2704,7 +2704,7 @@ CREATE TABLE [dbo].[tblIMS_ClockRecord] (
 )
 GO
 
--- Issue 16 (042 TFUITable): the VIP support table that 006 and 020 open (e07eb834...), the update report that 006 opens
+-- 042 TFUITable: the VIP support table that 006 and 020 open (e07eb834...), the update report that 006 opens
 -- (d9db8566...), and their metadata: each table and column a framework row (its name), the table's columns, UI names,
 -- key, hidden, order and type properties, and the foreign key to the contacts (tblIMS_CompanyPerson, described too).
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'TF_VIPSupport')
