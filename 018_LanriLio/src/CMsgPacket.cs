@@ -38,7 +38,7 @@ namespace LanriLio
         /// <summary>
         /// -1 means no index. GetTextMessage prints it as "-".
         /// </summary>
-        public int m_iIndexValue = -1;
+        public int m_iIndexValue = m_iIndexInit;
         public List<CDataStructure> m_listData = new List<CDataStructure>();
 
         public bool m_bValid = true;
