@@ -279,7 +279,7 @@ namespace LanriLio
                     int iIndex = 0;
                     //----------
                     int iGroupCode = 0;
-                    iGroupCode = Convert.ToInt32(binaryPacket[iIndex]);
+                    iGroupCode = binaryPacket[iIndex];
                     iIndex++;
 
                     m_Group = GetXmlGroup(log, listGroup, iGroupCode);
@@ -290,12 +290,12 @@ namespace LanriLio
                     string strTemp = Convert.ToString(binaryPacket[iIndex], 2).PadLeft(8, '0');
                     if (strTemp[0] == '1')
                     {
-                        iSubjectCode = Convert.ToInt32(binaryPacket[iIndex] - 0x80);
+                        iSubjectCode = binaryPacket[iIndex] - 0x80;
                         m_bIsQuestion = true;
                     }
                     else
                     {
-                        iSubjectCode = Convert.ToInt32(binaryPacket[iIndex]);
+                        iSubjectCode = binaryPacket[iIndex];
                         m_bIsQuestion = false;
                     }
                     iIndex++;
@@ -309,14 +309,14 @@ namespace LanriLio
                     int iEndOfByteIndex = ((m_Subject.Index.Name != "Card") && (m_Subject.Index.Name != "Service")) ? binaryPacket.Length - 2 : binaryPacket.Length - 1;
                     for (int i = iStartOfByteIndex; i <= iEndOfByteIndex; i++)
                     {
-                        m_listBinaryData.Add((byte)binaryPacket[i]);
+                        m_listBinaryData.Add(binaryPacket[i]);
                     }
                     //---
                     if ((m_Subject.Index.Name != "Card") && (m_Subject.Index.Name != "Service"))
                     {
                         if (binaryPacket.Length >= 2)
                         {
-                            m_iIndexValue = Convert.ToInt32(binaryPacket[binaryPacket.Length - 1]);
+                            m_iIndexValue = binaryPacket[binaryPacket.Length - 1];
 
                         }
                     }
