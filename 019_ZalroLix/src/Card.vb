@@ -27,8 +27,8 @@ Public Class Card
         AddHandler X.changeSize, AddressOf OnChangeSize
         AddHandler X.OnSelect, AddressOf OnSelectChannel
         Try
-            ' If image 19 cannot be loaded, the default image stays.
-            X.picState.Image = frmMain.This.ImgRecorders.Images(19)
+            ' If the ChannelOffline image cannot be loaded, the default image stays.
+            X.picState.Image = frmMain.This.ImgRecorders.Images(enmTHWObjects.ChannelOffline)
         Catch ex As Exception
 
         End Try
@@ -73,7 +73,7 @@ Public Class Card
                 For i As Integer = 0 To ActivechannelsCount - 1
                     arChannels.Item(i).State = enmTHWObjects.ChannelOffline
                 Next
-                picState.Image = frmMain.This.ImgRecorders.Images(18)
+                picState.Image = frmMain.This.ImgRecorders.Images(enmTHWObjects.CardQuestion)
                 state = enmTHWObjects.CardQuestion
                 Return
             End If
@@ -247,7 +247,7 @@ Public Class Card
                     ChannelZero0.Dock = DockStyle.Top
                     ChannelZero0.lblChannelName.Text = "Channel Zero"
                     ChannelZero0.channelid = 1000
-                    ChannelZero0.picState.Image = frmMain.This.ImgRecorders.Images(17)
+                    ChannelZero0.picState.Image = frmMain.This.ImgRecorders.Images(enmTHWObjects.ChannelZero)
                     arChannels.Add(ChannelZero0)
                     heght += ChannelZero0.Height
                 End If
@@ -258,7 +258,7 @@ Public Class Card
                         ChannelZero1 = New Channel
                         AddHandler ChannelZero1.OnSelect, AddressOf OnSelectChannel
                         ChannelZero1.Card = Me
-                        ChannelZero1.picState.Image = frmMain.This.ImgRecorders.Images(17)
+                        ChannelZero1.picState.Image = frmMain.This.ImgRecorders.Images(enmTHWObjects.ChannelZero)
                         ChannelZero0.lblChannelName.Text = "Channel(Zero - 1)"
                         ChannelZero1.lblChannelName.Text = "Channel(Zero - 2)"
 
@@ -275,7 +275,7 @@ Public Class Card
                     AddHandler Channel16_0.OnSelect, AddressOf OnSelectChannel
                     Channel16_0.Card = Me
                     Channel16_0.Dock = DockStyle.Top
-                    Channel16_0.picState.Image = frmMain.This.ImgRecorders.Images(8)
+                    Channel16_0.picState.Image = frmMain.This.ImgRecorders.Images(enmTHWObjects.Channel16)
                     Channel16_0.lblChannelName.Text = "Channel 16"
                     Channel16_0.channelid = 16000
                     arChannels.Add(Channel16_0)
@@ -286,7 +286,7 @@ Public Class Card
                         Channel16_1 = New Channel
                         AddHandler Channel16_1.OnSelect, AddressOf OnSelectChannel
                         Channel16_1.Card = Me
-                        Channel16_1.picState.Image = frmMain.This.ImgRecorders.Images(8)
+                        Channel16_1.picState.Image = frmMain.This.ImgRecorders.Images(enmTHWObjects.Channel16)
                         Channel16_0.lblChannelName.Text = "Channel(16 - 1)"
                         Channel16_1.lblChannelName.Text = "Channel(16 - 2)"
 
