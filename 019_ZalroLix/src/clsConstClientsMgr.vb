@@ -335,7 +335,7 @@ Public Class clsChannelClient
             Case 2
                 Dim dc As CDC2 = Nothing
                 dc = New CDC2
-                CType(dc, CDC).nChannelsCount = CType(m_nch, Byte)
+                dc.nChannelsCount = CType(m_nch, Byte)
 
                 Dim iResult As TCompileResult = TCompileResult.C255
                 dc.initalize()
@@ -366,8 +366,8 @@ Public Class clsChannelClient
 
                         ' The decoder is re-initialised whenever m_nch changes while running, so
                         ' its channel count always matches the interleaving used in ShowDC.
-                        If (CType(dc, CDC).nChannelsCount <> m_nch) Then
-                            CType(dc, CDC).nChannelsCount = m_nch
+                        If (dc.nChannelsCount <> m_nch) Then
+                            dc.nChannelsCount = m_nch
                             dc.initalize()
                         End If
                         ' With 28 or more channels the frame is not decoded, and nRet keeps its
