@@ -249,7 +249,7 @@ namespace LanriLio
         /// Joins the items as "name:value", separated by " | ". The value name is used when there
         /// is one, otherwise the raw value, for example "ProjectName:TelsaRecycle | Status:Start".
         /// </summary>
-        string GetDateString(CMsgPacket p)
+        string GetDataString(CMsgPacket p)
         {
             string strData = "";
             foreach (CDataStructure d in p.m_listData)
@@ -338,7 +338,7 @@ namespace LanriLio
                         myCommand.Parameters.AddWithValue("@CardJumper", CGeneral.ConvertToHex(p.m_iCardJumper).Trim());
                         myCommand.Parameters.AddWithValue("@IndexName", p.m_Subject.Index.Name.Trim());
                         myCommand.Parameters.AddWithValue("@IndexValue", p.m_iIndexValue);
-                        myCommand.Parameters.AddWithValue("@AllData", GetDateString(p).Trim());
+                        myCommand.Parameters.AddWithValue("@AllData", GetDataString(p).Trim());
                         myCommand.Parameters.AddWithValue("@Sender", GetMainObjectString(Sender).Trim());
                         myCommand.Parameters.AddWithValue("@Receiver", GetMainObjectString(Receiver).Trim());
                         myCommand.Parameters.AddWithValue("@DateTime", GetDateTime().Trim());
@@ -380,7 +380,7 @@ namespace LanriLio
                         myCommand.Parameters.AddWithValue("@CardJumper", CGeneral.ConvertToHex(p.m_iCardJumper).Trim());
                         myCommand.Parameters.AddWithValue("@IndexName", p.m_Subject.Index.Name.Trim());
                         myCommand.Parameters.AddWithValue("@IndexValue", p.m_iIndexValue);
-                        myCommand.Parameters.AddWithValue("@AllData", GetDateString(p).Trim());
+                        myCommand.Parameters.AddWithValue("@AllData", GetDataString(p).Trim());
                         myCommand.Parameters.AddWithValue("@Sender", GetMainObjectString(Sender).Trim());
                         myCommand.Parameters.AddWithValue("@Receiver", GetMainObjectString(Receiver).Trim());
                         myCommand.Parameters.AddWithValue("@DateTime", GetDateTime().Trim());
