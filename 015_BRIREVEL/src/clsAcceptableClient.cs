@@ -97,12 +97,12 @@ namespace BRIREVEL
                 if (m_TCPClient == null || m_TCPClient.Client == null) return;
                 // Enable KeepAlive
                 m_TCPClient.Client.SetSocketOption(SocketOptionLevel.Socket, SocketOptionName.KeepAlive, true);
-                uint dummy = 1; // whether on
+                uint keepAliveOn = 1;
                 uint keepAliveInterval = 30000; // 30 seconds
                 uint retryInterval = 5000; // 5 seconds
                 // SIO_KEEPALIVE_VALS = 0x98000004, size = 12
                 byte[] inOptionValues = new byte[12];
-                BitConverter.GetBytes(dummy).CopyTo(inOptionValues, 0);
+                BitConverter.GetBytes(keepAliveOn).CopyTo(inOptionValues, 0);
                 BitConverter.GetBytes(keepAliveInterval).CopyTo(inOptionValues, 4);
                 BitConverter.GetBytes(retryInterval).CopyTo(inOptionValues, 8);
                 m_TCPClient.Client.IOControl(IOControlCode.KeepAliveValues, inOptionValues, null);

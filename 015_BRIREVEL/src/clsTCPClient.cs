@@ -234,12 +234,12 @@ namespace BRIREVEL
 
                 // Configure KeepAlive parameters using IOControl
                 // SIO_KEEPALIVE_VALS constant = 0x98000004
-                uint dummy = 1; // whether on
+                uint keepAliveOn = 1;
                 uint keepAliveInterval = 30000; // 30 seconds
                 uint retryInterval = 5000; // 5 seconds
 
                 byte[] inOptionValues = new byte[12]; // 3 * 4 bytes (unsigned int)
-                BitConverter.GetBytes(dummy).CopyTo(inOptionValues, 0);
+                BitConverter.GetBytes(keepAliveOn).CopyTo(inOptionValues, 0);
                 BitConverter.GetBytes(keepAliveInterval).CopyTo(inOptionValues, 4);
                 BitConverter.GetBytes(retryInterval).CopyTo(inOptionValues, 8);
 
