@@ -71,10 +71,7 @@ namespace LanriLio
 
         string CreateGuid()
         {
-            // This value is overwritten straight away. Only the NewGuid result is ever returned.
-            System.Guid id = new System.Guid("dddddddd-dddd-dddd-dddd-dddddddddddd");
-            id = System.Guid.NewGuid();
-            return id.ToString();
+            return System.Guid.NewGuid().ToString();
         }
 
         /// <summary>
