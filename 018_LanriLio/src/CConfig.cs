@@ -905,7 +905,7 @@ namespace LanriLio
                         oMessage.CardJumper = iCard.ToString();
 
                         //   ↓↓↓↓↓↓↓遇到 BitField 時會有很多筆資料將被While Loop 加入
-                        string strData5 = "";
+                        string strDataLog = "";
                         for (int i = 0; i < listData.Count; i++)
                         {
                             CConfigXmlModel.DataModel _oData = new CConfigXmlModel.DataModel();    //封包內容
@@ -917,12 +917,12 @@ namespace LanriLio
                             oMessage.DataList.Add(_oData);
 
                             // this loop will be processing while data have BitField},
-                            strData5 += $"-{_oData.Name}-{_oData.Value}-{_oData.ValueName}//";
+                            strDataLog += $"-{_oData.Name}-{_oData.Value}-{_oData.ValueName}//";
                         }
 
                         //將新訊息寫入
                         m_Xml.SubjectList.Add(oMessage);
-                        m_logConfig.AddReportLog($"add to m_xml: {strCardJumper} - {iIndex} - {strSubjectName}  Data: {strData5} - New config data - m_Xml Count: {m_Xml?.SubjectList?.Count ?? 0}", 1, 3);
+                        m_logConfig.AddReportLog($"add to m_xml: {strCardJumper} - {iIndex} - {strSubjectName}  Data: {strDataLog} - New config data - m_Xml Count: {m_Xml?.SubjectList?.Count ?? 0}", 1, 3);
                     }
 
                     return true;
