@@ -18,7 +18,7 @@ namespace TorriNia.Pack
 
         decimal thisFormID;
 
-        bool NumericEntered = false;
+        bool NonNumericEntered = false;
 
         //دیتاست خارجی جدول کالاها و قطعات اسمبل در آن ذخیره شده است
         DataSet myForeignDataset;
@@ -85,21 +85,21 @@ namespace TorriNia.Pack
         private void TextBox_keyDown(object sender, KeyEventArgs e)
         {
             // The flag is reset on every key so KeyPress blocks only the key just pressed.
-            NumericEntered = false;
+            NonNumericEntered = false;
             // Only top-row digits, keypad digits and Backspace pass; everything else is marked for
-            // blocking. Despite its name, NumericEntered is true for non-digit keys.
+            // blocking.
             if ((e.KeyCode < Keys.D0 || e.KeyCode > Keys.D9) &&
                 (e.KeyCode < Keys.NumPad0 || e.KeyCode > Keys.NumPad9) &&
                 e.KeyCode != Keys.Back)
             {
-                NumericEntered = true;
+                NonNumericEntered = true;
             }
 
         }
 
         private void TextBox_keyPress(object sender, KeyPressEventArgs e)
         {
-            if (NumericEntered == true)
+            if (NonNumericEntered == true)
             {
                 // Marking KeyPress handled drops the character so it never reaches the text box.
                 e.Handled = true;

@@ -9,7 +9,7 @@ namespace TorriNia.Reports
     {
         private TorriNia.Common.FormWait myFormWait = new TorriNia.Common.FormWait();
         private DataSet MyForeignDataSet = new DataSet();
-        private bool NumericEntered;
+        private bool NonNumericEntered;
 
         public FormFinanceHistoryReport()
         {
@@ -149,16 +149,16 @@ namespace TorriNia.Reports
         {
             // The flag is reset on every key. It becomes true for any key that is not a top-row
             // digit, keypad digit or Backspace.
-            this.NumericEntered = false;
+            this.NonNumericEntered = false;
             if ((((e.KeyCode < Keys.D0) || (e.KeyCode > Keys.D9)) && ((e.KeyCode < Keys.NumPad0) || (e.KeyCode > Keys.NumPad9))) && (e.KeyCode != Keys.Back))
             {
-                this.NumericEntered = true;
+                this.NonNumericEntered = true;
             }
         }
 
         private void TextBox_keyPress(object sender, KeyPressEventArgs e)
         {
-            if (this.NumericEntered)
+            if (this.NonNumericEntered)
             {
                 // Swallows the character when KeyDown set the flag, so only digits and Backspace
                 // reach the invoice box.
