@@ -32,11 +32,11 @@ namespace TorriNia.Reports
                 // column 3 is non-empty. For example, "A" and "B" give "A ، B", which GetCPID splits.
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString() + " ، " + row1.ItemArray[3].ToString());
                 }
                 else
                 {
-                    this.comboBoxExCP.Items.Add((string) row1.ItemArray[2].ToString());
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString());
                 }
                 // Pumps messages after each row so the window keeps repainting while a long list
                 // is added.
@@ -55,11 +55,11 @@ namespace TorriNia.Reports
             {
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString() + " ، " + row1.ItemArray[3].ToString());
                 }
                 else
                 {
-                    this.comboBoxExCP.Items.Add((string) row1.ItemArray[2].ToString());
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString());
                 }
                 System.Windows.Forms.Application.DoEvents();
             }
@@ -134,11 +134,11 @@ namespace TorriNia.Reports
             {
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString() + " ، " + row1.ItemArray[3].ToString());
                 }
                 else
                 {
-                    this.comboBoxExCP.Items.Add((string) row1.ItemArray[2].ToString());
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString());
                 }
                 System.Windows.Forms.Application.DoEvents();
             }
