@@ -357,7 +357,7 @@ namespace TorriNia.Pack
                 packFormRow.Comments = textBoxXComments.Text;
 
                 //ثبت رکورد در دیتابیس
-                SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateInsertCommand((DataRow)packFormRow);
+                SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateInsertCommand(packFormRow);
                 CommonClasses.CommonCommands.ExecuteTCommand(sqlcommand, sqlcommand1);
 
                 //دستور زیر کلید رکورد جدید را باز میگرداند
@@ -415,7 +415,7 @@ namespace TorriNia.Pack
                 packFormRow.Comments = textBoxXComments.Text;
 
                 //ثبت رکورد در دیتابیس
-                SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateUpdateCommand((DataRow)packFormRow);
+                SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateUpdateCommand(packFormRow);
                 CommonClasses.CommonCommands.ExecuteTCommand(sqlcommand, sqlcommand1);
 
                 //مشخصات
@@ -490,7 +490,7 @@ namespace TorriNia.Pack
 
 
                     //ثبت رکورد در دیتابیس
-                    SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateInsertCommand((DataRow)packFormDetailRow);
+                    SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateInsertCommand(packFormDetailRow);
                     CommonClasses.CommonCommands.ExecuteTCommand(sqlcommand, sqlcommand1);
                 }
             }
