@@ -167,8 +167,7 @@ namespace TFUITable
         {
             Collection<Telsa4FrameWork.sTelsaFrameWorkInputs> arrlstToTelsa = new Collection<sTelsaFrameWorkInputs>();
             arrlstToTelsa.Add(new sTelsaFrameWorkInputs(eCommandType.GetSharedTableValue, strId, ""));   //frid of the table
-            List<clsSharedColumnTelsaFrameWork_CacheRow> arrReturn = m_TF.MainFunc(arrlstToTelsa, null);
-            return arrReturn;
+            return m_TF.MainFunc(arrlstToTelsa, null);
         }
         /// <summary>
         /// Returns an empty string when the column has no default value, so callers cannot tell an
@@ -468,8 +467,8 @@ namespace TFUITable
             for (int i = 0; i < arrResult.Count; i++)
             {
                 List<clsSharedColumnTelsaFrameWork_CacheRow> arrPropertiesResult = GetAllProperties(arrResult[i].m_strId);
-                clsColumn colFK = ReadColumn(arrResult[i].m_strId, strTableId, arrPropertiesResult, bReadAllFKList);
-                arrRes.Add(colFK);
+                clsColumn col = ReadColumn(arrResult[i].m_strId, strTableId, arrPropertiesResult, bReadAllFKList);
+                arrRes.Add(col);
             }
             return arrRes;
         }
