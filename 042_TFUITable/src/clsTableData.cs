@@ -92,16 +92,13 @@ namespace TFUITable
             m_bShowInTableByTF = bShowInTabeByTF;
             m_bShowInTableByUser = bShowInTableByUser;
             m_bFk = bFK;
-            // The column passed in replaces the newly created one, so m_FKRef and m_FKShow end up
-            // referring to the caller's objects. The same holds for m_FKShow below.
+            // m_FKRef and m_FKShow refer to the caller's objects, not to copies.
             if (FKRef != null)
             {
-                m_FKRef = new clsColumn();
                 m_FKRef = FKRef;
             }
             if (FKShow != null)
             {
-                m_FKShow = new clsColumn();
                 m_FKShow = FKShow;
             }
             // The list is stored as the same instance. Passing null replaces the empty list
