@@ -1323,17 +1323,17 @@ namespace BrabeZa
                 // Logs are keyed by card and channel and created on first use. The list is touched
                 // only from the GUI thread through OnMainJobDelegate.
                 // clsChannelLog keeps the channel one-based.
-                clsChannelLog clsLog = m_listPerChannelLog.FirstOrDefault(m => m.m_iCardNumber == iCard && m.m_iChannelNumber == iChannel + 1);
-                if (clsLog != null)
+                clsChannelLog channelLog = m_listPerChannelLog.FirstOrDefault(m => m.m_iCardNumber == iCard && m.m_iChannelNumber == iChannel + 1);
+                if (channelLog != null)
                 {
-                    clsLog.m_LogFile.AddReportLog(strLog, 1, 3);
+                    channelLog.m_LogFile.AddReportLog(strLog, 1, 3);
                 }
                 else
                 {
-                    clsLog = new clsChannelLog(iCard, iChannel);
-                    m_listPerChannelLog.Add(clsLog);
+                    channelLog = new clsChannelLog(iCard, iChannel);
+                    m_listPerChannelLog.Add(channelLog);
 
-                    clsLog.m_LogFile.AddReportLog(strLog, 1, 3);
+                    channelLog.m_LogFile.AddReportLog(strLog, 1, 3);
                 }
             }
             catch
