@@ -94,7 +94,7 @@ namespace AllaRo
             try
             {
                 MSITelsaCoDBMng.clsGeneralSetting clsGSetting = new MSITelsaCoDBMng.clsGeneralSetting(g_strConnectionString);
-                string serverName = clsGSetting.GetStrValue_WithoutEncription("69be0beb-c101-4c00-99f3-cb5067f0bacd", 1);
+                string userName = clsGSetting.GetStrValue_WithoutEncription("69be0beb-c101-4c00-99f3-cb5067f0bacd", 1);
                 string passWordServer = clsGSetting.GetStrValue_WithEncription("342c0211-6e0d-49d4-a366-46946009584d", 1);
                 // Authentication against the file server is skipped when ServerName is this
                 // machine or contains "local". The comparison ignores case.
@@ -102,7 +102,7 @@ namespace AllaRo
                 {
                     // The credentials come from the general settings store. A failed
                     // authentication returns false, and Main then stops the service.
-                    return MSIAuthentication.clsAuthentication.IsAuthenticated(Config.ServerName, serverName, passWordServer, true, false);
+                    return MSIAuthentication.clsAuthentication.IsAuthenticated(Config.ServerName, userName, passWordServer, true, false);
                 }
                 return true;
             }
@@ -218,8 +218,8 @@ namespace AllaRo
                             if (resultData1.ContainsKey("gpu_time"))
                                 resultData["gpu_time"] = resultData1["gpu_time"];
 
-                            string json10 = Path.ChangeExtension(file, ".json");
-                            File.WriteAllText(json10, JsonConvert.SerializeObject(resultData));
+                            string jsonPath = Path.ChangeExtension(file, ".json");
+                            File.WriteAllText(jsonPath, JsonConvert.SerializeObject(resultData));
                             // The source is deleted only after the .json is written. If the write
                             // fails, the .ai stays and is retried on the next pass.
                             File.Delete(file);
