@@ -1263,24 +1263,24 @@ namespace JalroTro
                     sReader.Close();
 
                     string[] separators = { "GO" };
-                    string[] years = str.Split(separators, StringSplitOptions.RemoveEmptyEntries);
+                    string[] batches = str.Split(separators, StringSplitOptions.RemoveEmptyEntries);
 
                     string strDatabaseName = "TelsaCo";
-                    for (int i = 0; i < years.Count() && m_bContinue == true; i++)
+                    for (int i = 0; i < batches.Count() && m_bContinue == true; i++)
                     {
-                        string strdd = years[i];
-                        if (strdd.Length > 0)
+                        string strBatch = batches[i];
+                        if (strBatch.Length > 0)
                         {
-                            strdd = strdd.Replace("#SQLPATH", strDatabaseDirectory);
-                            if (strdd.ToUpper().Contains("USE ["))
+                            strBatch = strBatch.Replace("#SQLPATH", strDatabaseDirectory);
+                            if (strBatch.ToUpper().Contains("USE ["))
                             {
-                                string[] str2 = strdd.Split(' ');
+                                string[] str2 = strBatch.Split(' ');
                                 strDatabaseName = str2[1].Trim().Replace("[", "").Replace("]", "");
                             }
                             else
                             {
-                                m_LogFile.AddReportLog("script : " + strdd, (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
-                                if (MSISQL.clsGeneralTools.ExecuteCommand(m_strTelsaCoConnectionString, strdd, ref strErrorLocal, strDatabaseName))
+                                m_LogFile.AddReportLog("script : " + strBatch, (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
+                                if (MSISQL.clsGeneralTools.ExecuteCommand(m_strTelsaCoConnectionString, strBatch, ref strErrorLocal, strDatabaseName))
                                 {
                                     m_LogFile.AddSuccessfullyLog("Execute script", (int)clsLog.eLogType.MSG, (int)eComponent.TelsaIVR);
                                 }
@@ -1428,11 +1428,11 @@ namespace JalroTro
 
         private void SetJalroTroName(string strConnectionString)
         {
-            MSITelsaCoDBMng.clsGeneralSetting genermalSetting = new MSITelsaCoDBMng.clsGeneralSetting(strConnectionString);
-            string strTelsaName = genermalSetting.GetStrValue_WithoutEncription("4a07c1b0-e6f4-4223-9212-528896c228b8", (int)MSITelsaCoDBMng.clsTelsaFramWork.eTableShared_Versioning.eTfrMw);
+            MSITelsaCoDBMng.clsGeneralSetting generalSetting = new MSITelsaCoDBMng.clsGeneralSetting(strConnectionString);
+            string strTelsaName = generalSetting.GetStrValue_WithoutEncription("4a07c1b0-e6f4-4223-9212-528896c228b8", (int)MSITelsaCoDBMng.clsTelsaFramWork.eTableShared_Versioning.eTfrMw);
             if (strTelsaName.ToUpper() != Environment.MachineName && strTelsaName.ToUpper() != GetIP(strTelsaName))
             {
-                genermalSetting.UpdateStrValue_WithoutEncription("4a07c1b0-e6f4-4223-9212-528896c228b8", Environment.MachineName, (int)MSITelsaCoDBMng.clsTelsaFramWork.eTableShared_Versioning.eTfrMw);
+                generalSetting.UpdateStrValue_WithoutEncription("4a07c1b0-e6f4-4223-9212-528896c228b8", Environment.MachineName, (int)MSITelsaCoDBMng.clsTelsaFramWork.eTableShared_Versioning.eTfrMw);
             }
         }
 
