@@ -381,12 +381,12 @@ namespace TelsaHWClient
                 case "VOX_Adjust":
                     if (bJustForUI)
                     {
-                        // In UI-only mode, a new packet for subject code 50 with a single data
+                        // In UI-only mode, a new ShowSignal packet with a single data
                         // value "1" is sent for the same card and index. The trailing true becomes
                         // objParam, which ShowSignal reads as the vox flag.
                         List<CDataStructure> listData = new List<CDataStructure>();
-                        listData.Add(CMsgPacket.CreateData(null, ((ucChannel)ctrl).m_XmlGroupSubjects.GroupList, CTFConst.m_GroupCode_TelsaRecorder, 50, 0, "1"));
-                        CMsgPacket newPacket = new CMsgPacket(null, CMsgPacket.eTypeProject.Client, CMsgPacket.eTypeProject.Client, ((ucChannel)ctrl).m_XmlGroupSubjects.GroupList, CTFConst.m_GroupCode_TelsaRecorder, 50, packet.m_iCardJumper, packet.m_iIndexValue, false, listData, true);
+                        listData.Add(CMsgPacket.CreateData(null, ((ucChannel)ctrl).m_XmlGroupSubjects.GroupList, CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_ShowSignalRdVoiceChannel, 0, "1"));
+                        CMsgPacket newPacket = new CMsgPacket(null, CMsgPacket.eTypeProject.Client, CMsgPacket.eTypeProject.Client, ((ucChannel)ctrl).m_XmlGroupSubjects.GroupList, CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_ShowSignalRdVoiceChannel, packet.m_iCardJumper, packet.m_iIndexValue, false, listData, true);
                         // This re-enters SendToService with bMustbeSend set to true, so the new
                         // packet is decoded and sent rather than handled as UI-only again.
                         SendToService(parentCtrl, ctrl, tcp, newPacket, true, true, true);
@@ -405,10 +405,10 @@ namespace TelsaHWClient
                 case "Hook_Adjust":
                     if (bJustForUI)
                     {
-                        // This is the same pattern as VOX_Adjust, using subject code 56.
+                        // This is the same pattern as VOX_Adjust, using the ShowDC subject.
                         List<CDataStructure> listData = new List<CDataStructure>();
-                        listData.Add(CMsgPacket.CreateData(null, ((ucChannel)ctrl).m_XmlGroupSubjects.GroupList, CTFConst.m_GroupCode_TelsaRecorder, 56, 0, "1"));
-                        CMsgPacket newPacket = new CMsgPacket(null, CMsgPacket.eTypeProject.Client, CMsgPacket.eTypeProject.Client, ((ucChannel)ctrl).m_XmlGroupSubjects.GroupList, CTFConst.m_GroupCode_TelsaRecorder, 56, packet.m_iCardJumper, packet.m_iIndexValue, false, listData, true);
+                        listData.Add(CMsgPacket.CreateData(null, ((ucChannel)ctrl).m_XmlGroupSubjects.GroupList, CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_ShowDC, 0, "1"));
+                        CMsgPacket newPacket = new CMsgPacket(null, CMsgPacket.eTypeProject.Client, CMsgPacket.eTypeProject.Client, ((ucChannel)ctrl).m_XmlGroupSubjects.GroupList, CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_ShowDC, packet.m_iCardJumper, packet.m_iIndexValue, false, listData, true);
                         SendToService(parentCtrl, ctrl, tcp, newPacket, true, true, true);
                     }
                     else
