@@ -160,7 +160,7 @@ namespace TelsaHWClient
                 // A card jumper or index of 254 addresses every item: the packet is split into one
                 // packet per card, channel or buffer and each is sent through this method again
                 // with the matching control.
-                if (packet.m_iIndexValue == 254 || packet.m_iCardJumper == 254UL)
+                if (packet.m_iIndexValue == CMsgPacket.m_iAll || packet.m_iCardJumper == CMsgPacket.m_iAll)
                 {
                     List<CMsgPacket> listCmPacket = CreatePacketListForAllIndex(parentCtrl, packet, bDataMustBeInculde);
                     for (int iIndex = 0; iIndex < listCmPacket.Count; iIndex++)
@@ -201,8 +201,8 @@ namespace TelsaHWClient
         {
             if (packet.m_bValid)
             {
-                if (packet.m_iIndexValue == 254 ||
-                    packet.m_iCardJumper == 254UL)
+                if (packet.m_iIndexValue == CMsgPacket.m_iAll ||
+                    packet.m_iCardJumper == CMsgPacket.m_iAll)
                 {
                     List<CMsgPacket> listCmPacket = CreatePacketListForAllIndex(parentCtrl, packet, bDataMustBeInclude);
                     for (int iIndex = 0; iIndex < listCmPacket.Count; iIndex++)
