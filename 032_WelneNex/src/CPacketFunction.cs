@@ -110,7 +110,7 @@ namespace WelneNex
                     break;
                 case "Channel":
                     List<CDevice> listChDevice = CMainControl.Mc.GetDeviceList();
-                    if (packet.m_iCardJumper == 254)
+                    if (packet.m_iCardJumper == CMsgPacket.m_iAll)
                     {//for all cards
                         foreach (CDevice device in listChDevice)
                         {
@@ -138,7 +138,7 @@ namespace WelneNex
                     break;
                 case "WriteVoiceChannel":
                     List<CDevice> listWrCh = CMainControl.Mc.GetDeviceList();
-                    if (packet.m_iCardJumper == 254)
+                    if (packet.m_iCardJumper == CMsgPacket.m_iAll)
                     {//for all cards
                         foreach (CDevice device in listWrCh)
                         {
@@ -166,7 +166,7 @@ namespace WelneNex
                     break;
                 case "ReadDataChannel":
                     List<CDevice> listReadDataCh = CMainControl.Mc.GetDeviceList();
-                    if (packet.m_iCardJumper == 254)
+                    if (packet.m_iCardJumper == CMsgPacket.m_iAll)
                     {//for all cards
                         foreach (CDevice device in listReadDataCh)
                         {
@@ -194,7 +194,7 @@ namespace WelneNex
                     break;
                 case "WriteDataChannel":
                     List<CDevice> listWrDataCh = CMainControl.Mc.GetDeviceList();
-                    if (packet.m_iCardJumper == 254)
+                    if (packet.m_iCardJumper == CMsgPacket.m_iAll)
                     {//for all cards
                         foreach (CDevice device in listWrDataCh)
                         {
@@ -222,7 +222,7 @@ namespace WelneNex
                     break;
                 case "RdBuffer":
                     List<CDevice> listRdBuff = CMainControl.Mc.GetDeviceList();
-                    if (packet.m_iCardJumper == 254)
+                    if (packet.m_iCardJumper == CMsgPacket.m_iAll)
                     {//for all cards
                         foreach (CDevice device in listRdBuff)
                         {
@@ -250,7 +250,7 @@ namespace WelneNex
                     break;
                 case "WrBuffer":
                     List<CDevice> listWrBuff = CMainControl.Mc.GetDeviceList();
-                    if (packet.m_iCardJumper == 254)
+                    if (packet.m_iCardJumper == CMsgPacket.m_iAll)
                     {//for all cards
                         foreach (CDevice device in listWrBuff)
                         {
@@ -284,7 +284,7 @@ namespace WelneNex
         {
             if (packet.m_bValid)
             {
-                if (packet.m_iIndexValue == 254 || packet.m_iCardJumper == 254)
+                if (packet.m_iIndexValue == CMsgPacket.m_iAll || packet.m_iCardJumper == CMsgPacket.m_iAll)
                 {
                     List<CMsgPacket> listPacket = CreatePacketListForAllIndex(packet);
                     for (int i = 0; i < listPacket.Count; i++)
@@ -317,7 +317,7 @@ namespace WelneNex
         {
             if (packet.m_bValid)
             {
-                if (packet.m_iIndexValue == 254 || packet.m_iCardJumper == 254)
+                if (packet.m_iIndexValue == CMsgPacket.m_iAll || packet.m_iCardJumper == CMsgPacket.m_iAll)
                 {
                     bool bResult = true;
                     List<CMsgPacket> listPacket = CreatePacketListForAllIndex(packet);
@@ -353,7 +353,7 @@ namespace WelneNex
             {
                 if (packet.m_bValid)
                 {
-                    if (packet.m_iIndexValue == 254 || packet.m_iCardJumper == 254)
+                    if (packet.m_iIndexValue == CMsgPacket.m_iAll || packet.m_iCardJumper == CMsgPacket.m_iAll)
                     {
                         bool bResult = true;
                         listTempPacket.Add(CreatePacketListForAllIndex(packet));
@@ -393,7 +393,7 @@ namespace WelneNex
         {
             if (packet.m_bValid)
             {
-                if (packet.m_iIndexValue == 254 || packet.m_iCardJumper == 254)
+                if (packet.m_iIndexValue == CMsgPacket.m_iAll || packet.m_iCardJumper == CMsgPacket.m_iAll)
                 {
                     List<CMsgPacket> listPacket = CreatePacketListForAllIndex(packet);
                     for (int i = 0; i < listPacket.Count; i++)
@@ -424,7 +424,7 @@ namespace WelneNex
         {
             if (packet.m_bValid)
             {
-                if (packet.m_iIndexValue == 254 || packet.m_iCardJumper == 254)
+                if (packet.m_iIndexValue == CMsgPacket.m_iAll || packet.m_iCardJumper == CMsgPacket.m_iAll)
                 {
                     List<CMsgPacket> listPacket = CreatePacketListForAllIndex(packet);
                     for (int i = 0; i < listPacket.Count; i++)
