@@ -81,7 +81,7 @@ namespace WelneNex
         private void _Alarm_m_evtTick(List<CDataStructure> listData)
         {
             CMsgPacket packet = new CMsgPacket(CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral, CMsgPacket.eTypeProject.Self, CMsgPacket.eTypeProject.Self, CMainControl.Mc._XmlGroupSubject.GroupList,
-                CTFConst.m_GroupCode_TelsaRecorder, 108, ulong.MaxValue, -1, false, listData, true);
+                CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_Alarm, ulong.MaxValue, -1, false, listData, true);
 
             CPacketFunction.SendToClient(null, packet);
         }
@@ -428,12 +428,12 @@ namespace WelneNex
         {
             List<CDataStructure> listData = new List<CDataStructure>();
             listData.Add(CMsgPacket.CreateData( CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral, CMainControl.Mc._XmlGroupSubject.GroupList,
-                                    CTFConst.m_GroupCode_TelsaRecorder, 81, 0, Convert.ToInt32(status).ToString()));
+                                    CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_CyDevice, 0, Convert.ToInt32(status).ToString()));
             listData.Add(CMsgPacket.CreateData(CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral,  CMainControl.Mc._XmlGroupSubject.GroupList,
-                                   CTFConst.m_GroupCode_TelsaRecorder, 81, 1, strUsbIndex));
+                                   CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_CyDevice, 1, strUsbIndex));
 
             CMsgPacket packet = new CMsgPacket(CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral, CMsgPacket.eTypeProject.Self, CMsgPacket.eTypeProject.Self,  CMainControl.Mc._XmlGroupSubject.GroupList,
-                CTFConst.m_GroupCode_TelsaRecorder, 81, ulong.MaxValue, -1, false, listData, true);
+                CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_CyDevice, ulong.MaxValue, -1, false, listData, true);
 
             CPacketFunction.SendToClient(null, packet);
         }
@@ -445,14 +445,14 @@ namespace WelneNex
         {
             List<CDataStructure> listData = new List<CDataStructure>();
             listData.Add(CMsgPacket.CreateData(CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral,  CMainControl.Mc._XmlGroupSubject.GroupList,
-                                    CTFConst.m_GroupCode_TelsaRecorder, 68, 0, cardJumper.ToString()));
+                                    CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_ServiceCardIni, 0, cardJumper.ToString()));
             listData.Add(CMsgPacket.CreateData(CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral,  CMainControl.Mc._XmlGroupSubject.GroupList,
-                                   CTFConst.m_GroupCode_TelsaRecorder, 68, 1, value.ToString()));
+                                   CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_ServiceCardIni, 1, value.ToString()));
 
             listData.Add(CMsgPacket.CreateData(CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral,  CMainControl.Mc._XmlGroupSubject.GroupList,
-                                   CTFConst.m_GroupCode_TelsaRecorder, 68, 2, usbAddress.ToString()));
+                                   CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_ServiceCardIni, 2, usbAddress.ToString()));
             CMsgPacket packet = new CMsgPacket(CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral, CMsgPacket.eTypeProject.Self, CMsgPacket.eTypeProject.Self, CMainControl.Mc._XmlGroupSubject.GroupList,
-                CTFConst.m_GroupCode_TelsaRecorder, 68, ulong.MaxValue, -1, false, listData, true);
+                CTFConst.m_GroupCode_TelsaRecorder, CTFConst.CSubjectCost.m_SubjectCode_ServiceCardIni, ulong.MaxValue, -1, false, listData, true);
 
              CPacketFunction.SendToClient(null, packet);
 
