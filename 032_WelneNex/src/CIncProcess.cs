@@ -277,7 +277,7 @@ namespace WelneNex
                     var m_pNewPacket = new CMsgPacket(!CMainControl.m_bStopLog ? CMainControl.m_logGeneral : null,
                     CMsgPacket.eTypeProject.Client, CMsgPacket.eTypeProject.Client,
                     CMainControl.Mc._XmlGroupSubject.GroupList, CTFConst.m_GroupCode_TelsaRecorder,
-                    16,
+                    CTFConst.CSubjectCost.m_SubjectCode_IncResult,
                     _device.DeviceInfo.CardJumper_UInt64, _BufferIndex,
                     false,
                     inclist, true);

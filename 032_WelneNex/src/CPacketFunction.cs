@@ -538,10 +538,10 @@ namespace WelneNex
         {
             List<CDataStructure> listData = new List<CDataStructure>();
             listData.Add(CMsgPacket.CreateData((!CMainControl.m_bStopLog ? CMainControl.m_logGeneral : null), CMainControl.Mc._XmlGroupSubject.GroupList,
-            CTFConst.m_GroupCode_NorvivexRecorder, 76, 0, GetRecordingFileName(iCardJumper, iChannelIndex)));
+            CTFConst.m_GroupCode_NorvivexRecorder, CTFConst.CSubjectCost.m_SubjectCode_RecordingFileName, 0, GetRecordingFileName(iCardJumper, iChannelIndex)));
 
             CMsgPacket packet = new CMsgPacket((!CMainControl.m_bStopLog ? CMainControl.m_logGeneral : null), CMsgPacket.eTypeProject.Card2Service, CMsgPacket.eTypeProject.Card2Service,
-            CMainControl.Mc._XmlGroupSubject.GroupList, CTFConst.m_GroupCode_NorvivexRecorder, 76, iCardJumper, iChannelIndex, false, listData, true);
+            CMainControl.Mc._XmlGroupSubject.GroupList, CTFConst.m_GroupCode_NorvivexRecorder, CTFConst.CSubjectCost.m_SubjectCode_RecordingFileName, iCardJumper, iChannelIndex, false, listData, true);
 
             SendToClient(client, packet);
         }
@@ -2039,12 +2039,12 @@ namespace WelneNex
 						List<CMsgPacket> listQueeryPacket = new List<CMsgPacket>();
 						listSyncTime.Add(new CDataStructure("Cntr", "1", "", null));
 						listQueeryPacket.Add(new CMsgPacket((!CMainControl.m_bStopLog ? CMainControl.m_logGeneral : null), CMsgPacket.eTypeProject.Card2Service, CMsgPacket.eTypeProject.Card2Service,
-                            CMainControl.Mc._XmlGroupSubject.GroupList, CTFConst.m_GroupCode_NorvivexRecorder, 23, iCardJumper, -1, false,
+                            CMainControl.Mc._XmlGroupSubject.GroupList, CTFConst.m_GroupCode_NorvivexRecorder, CTFConst.CSubjectCost.m_SubjectCode_CheckSyncTime, iCardJumper, -1, false,
                             listSyncTime, true));
 						listSyncTime.Clear();
 						listSyncTime.Add(new CDataStructure("Cntr", "2", "", null));
 						listQueeryPacket.Add(new CMsgPacket((!CMainControl.m_bStopLog ? CMainControl.m_logGeneral : null), CMsgPacket.eTypeProject.Card2Service, CMsgPacket.eTypeProject.Card2Service,
-							CMainControl.Mc._XmlGroupSubject.GroupList, CTFConst.m_GroupCode_NorvivexRecorder, 23, iCardJumper, -1, false,
+							CMainControl.Mc._XmlGroupSubject.GroupList, CTFConst.m_GroupCode_NorvivexRecorder, CTFConst.CSubjectCost.m_SubjectCode_CheckSyncTime, iCardJumper, -1, false,
 							listSyncTime, true));
 
 						SendToCard(device, listQueeryPacket);
