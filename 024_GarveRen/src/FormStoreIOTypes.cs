@@ -24,10 +24,8 @@ namespace GarveRen
         public FormStoreIOTypes(string connName, int User, string Pass)
         {
             bool isvalidauser;
-            int TempUser = User;
-            string TempPass = Pass;
             con = connName;
-            isvalidauser = clsValidateUserPass.validateuserPassword(con, TempUser, TempPass);
+            isvalidauser = clsValidateUserPass.validateuserPassword(con, User, Pass);
             if (isvalidauser)
             {
         InitializeComponent();
