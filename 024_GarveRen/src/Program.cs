@@ -17,12 +17,12 @@ namespace GarveRen
                                                                                                              
           Application.EnableVisualStyles();
             Application.SetCompatibleTextRenderingDefault(false);
-       FormStoreIOTypes posAutoProductionConsumption = new FormStoreIOTypes(sConnectionString, iUsreID, sPassword);
+       FormStoreIOTypes formStoreIOTypes = new FormStoreIOTypes(sConnectionString, iUsreID, sPassword);
                   // After failed credentials the constructor has already called Close, so
                   // Application.Run is called only if the form is not disposed.
-                  if (!posAutoProductionConsumption.IsDisposed)
+                  if (!formStoreIOTypes.IsDisposed)
                 {
-                    Application.Run(posAutoProductionConsumption);
+                    Application.Run(formStoreIOTypes);
                 }
         }
     }
