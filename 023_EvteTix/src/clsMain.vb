@@ -21,8 +21,8 @@ Public Class clsMain
     ''' "testserver1"; a malformed string throws ArgumentException.
     ''' </summary>
     Private Function GetServerName(ByVal sconnectionString As String) As String
-        Dim Servername As New SqlClient.SqlConnectionStringBuilder(sconnectionString)
-        Return Servername.DataSource
+        Dim ConStringBuilder As New SqlClient.SqlConnectionStringBuilder(sconnectionString)
+        Return ConStringBuilder.DataSource
     End Function
     Public Sub Main(ByVal iUserId As Integer, ByVal sConnectionString As String, ByVal sPassword As String)
         NorvivexSecurityManager.clsSQLConnection.sConnectionString = sConnectionString
