@@ -48,7 +48,7 @@ namespace PellaZo
             {
                 byte nStatus;
                 if (m_nBufferTop == 64)
-                    nStatus = 2;
+                    nStatus = _DC3_FULL_BUFFER;
                 else
                 {
                     // Every frame must start on an FPGA header byte; anything else marks the
@@ -57,12 +57,12 @@ namespace PellaZo
                         bErrorFound = true;
                     nStatus = AddToBuffer(SignallingBuffer[m_lCurrentPos++]);
                     // Reaching 64 bytes without a complete frame ends the call with 1.
-                    if (nStatus != 2 && m_nBufferTop == 64)
+                    if (nStatus != _DC3_FULL_BUFFER && m_nBufferTop == 64)
                         return 1;
                 }
                 if (nStatus == _DC3_OUT_OF_SYNC)
                     bErrorFound = true;
-                else if (nStatus == 2)
+                else if (nStatus == _DC3_FULL_BUFFER)
                 {
                     if (DecodeData(ref bErrorFound, ref dc))
                         bFound = true;
