@@ -38,7 +38,7 @@ namespace PellaZo
             m_nMspCount = (byte)((nChannelsCount + 7) >> 3);
             // A group never holds more than 8 channels; with fewer channels the single group holds
             // them all.
-            m_nMspChannelsCount = (byte)Math.Min(nChannelsCount, (sbyte)8);
+            m_nMspChannelsCount = (byte)Math.Min(nChannelsCount, 8);
             // Each channel takes two bytes in a group record, so 8 channels give a 16-byte record.
             m_nMspDataSize = (byte)(nChannelsCount << 1);
             m_nDateTimeout = (byte)((nChannelsCount * m_nMspCount) >> 3);
@@ -84,7 +84,7 @@ namespace PellaZo
                     if (nStepResult + nStartIndex + 2 >= pBuffer.Length)
                         return -1;
                     if ((pBuffer[nStepResult + nStartIndex] + 1 != pBuffer[nStepResult + nStartIndex + 2]) &&
-                        (pBuffer[nStepResult + nStartIndex] != pBuffer[2 + nStepResult + nStartIndex] + (byte)nBottomFirst))
+                        (pBuffer[nStepResult + nStartIndex] != pBuffer[2 + nStepResult + nStartIndex] + nBottomFirst))
                     {
                         // A break on one of the last two steps that wraps back to the first byte
                         // of this phase counts as a full cycle, not a mismatch.
@@ -125,7 +125,7 @@ namespace PellaZo
             byte nMspDelimitter;
             int nStepCount;
             // The cycle is two bytes per channel, capped at DC2_STEPCNT.
-            nStepCount = Math.Min((int)nChannelsCount << 1, (int)DC2_STEPCNT);
+            nStepCount = Math.Min(nChannelsCount << 1, DC2_STEPCNT);
             nMspDelimitter = (byte)((nMspNumber << 3) + 1);
             // The wrap is one less than the channel count here, so with 5 channels the top value
             // sits 4 above the delimiter.
@@ -208,13 +208,13 @@ namespace PellaZo
                 // The highest channel number must have the one before it nChannelsCount bytes
                 // back; other values need a neighbour two bytes away that is one below or one
                 // above.
-                if ((int)SignallingBuffer[nIndex] == nChannelsCount)
+                if (SignallingBuffer[nIndex] == nChannelsCount)
                 {
-                    if ((int)SignallingBuffer[nIndex - nChannelsCount] == nChannelsCount - 1)
+                    if (SignallingBuffer[nIndex - nChannelsCount] == nChannelsCount - 1)
                         return true;
                 }
-                else if (SignallingBuffer[nIndex - 2] == ((int)SignallingBuffer[nIndex] - 1) ||
-                         SignallingBuffer[nIndex + 2] == ((int)SignallingBuffer[nIndex] + 1))
+                else if (SignallingBuffer[nIndex - 2] == (SignallingBuffer[nIndex] - 1) ||
+                         SignallingBuffer[nIndex + 2] == (SignallingBuffer[nIndex] + 1))
                     return true;
                 return false;
             }
