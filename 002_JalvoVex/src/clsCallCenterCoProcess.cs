@@ -229,8 +229,8 @@ namespace JalvoVex
                     
                     // TotalHours is fractional, so "older" means strictly more than 60 minutes
                     // before the local clock.
-                    var iMin = (DateTime.Now - dt).TotalHours;
-                    if (iMin > 1)
+                    var dHours = (DateTime.Now - dt).TotalHours;
+                    if (dHours > 1)
                     {
                         return true;
                     }
