@@ -225,7 +225,7 @@ namespace JalvoVex
             try
             {
                 int iDate = Convert.ToInt32(strDate);
-                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog(String.Format("Date : {0}", (int)iDate), (int)clsLog.level.normal, (int)clsLog.type.file);
+                svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog(String.Format("Date : {0}", iDate), (int)clsLog.level.normal, (int)clsLog.type.file);
                 StreamReader receiveStream = new StreamReader(strFileName);
                 // If Close is called while reading, the loop stops early, but the code below still
                 // closes and deletes the file, so its unread lines are lost.
