@@ -121,9 +121,9 @@ namespace RalmeTro
             // The fresh collection is replaced at once by the table read.
             Collection<clsCallCenterPhysicalLayer.clsRow> arrRow = new Collection<clsCallCenterPhysicalLayer.clsRow>();
             arrRow = m_CallCenterPhysicaLayer.GetTable();
-            // The same iError goes by ref to every read and is never reset, so whatever earlier
+            // The same iSequence goes by ref to every read and is never reset, so whatever earlier
             // reads leave in it carries into later rows and controls.
-            int iError = 0;
+            int iSequence = 0;
             for (int i = 0; i < arrRow.Count; i++)
             {
                 // Any type other than "SerialPort" is built as a TCP row, which covers the "TcpIp"
@@ -131,22 +131,22 @@ namespace RalmeTro
                 if (arrRow[i].m_strType == "SerialPort")
                 {
                     string strComputerName = arrRow[i].m_strComputerName;
-                    string m_strPortName = arrRow[i].m_strPort;
-                    int m_bIsActive = m_GeneralSetting.GetIntValue("f3ee8ae4-c905-4cce-89b7-a13f806b5d43", arrRow[i].m_strId, ref iError);
-                    int m_iDataBit = m_GeneralSetting.GetIntValue("572be68c-e540-4f19-9555-ab310297a0b3", arrRow[i].m_strId, ref iError);
-                    int m_iBaudRate = m_GeneralSetting.GetIntValue("950939d4-da2b-41c0-9f68-56d6837cca45", arrRow[i].m_strId, ref iError);
-                    int m_iStopBit = m_GeneralSetting.GetIntValue("7b84c7cb-c804-45c9-8eb5-87aa2f4c7d72", arrRow[i].m_strId, ref iError);
-                    int m_iParity = m_GeneralSetting.GetIntValue("77e505f8-b8c3-4306-89be-f0dfff67d649", arrRow[i].m_strId, ref iError);
-                    int m_iHandShake = m_GeneralSetting.GetIntValue("67589098-c9a5-449d-a22f-c956f387dd2c", arrRow[i].m_strId, ref iError);
-                    int m_iDtr = m_GeneralSetting.GetIntValue("99f02f49-500d-4d2b-9a03-88d272b7e8f4", arrRow[i].m_strId, ref iError);
-                    int m_iRts = m_GeneralSetting.GetIntValue("464e5f23-b5ae-41f4-aa55-f6df71e8f149C", arrRow[i].m_strId, ref iError);
+                    string strPortName = arrRow[i].m_strPort;
+                    int iIsActive = m_GeneralSetting.GetIntValue("f3ee8ae4-c905-4cce-89b7-a13f806b5d43", arrRow[i].m_strId, ref iSequence);
+                    int iBaudRate = m_GeneralSetting.GetIntValue("572be68c-e540-4f19-9555-ab310297a0b3", arrRow[i].m_strId, ref iSequence);
+                    int iParity = m_GeneralSetting.GetIntValue("950939d4-da2b-41c0-9f68-56d6837cca45", arrRow[i].m_strId, ref iSequence);
+                    int iDataBit = m_GeneralSetting.GetIntValue("7b84c7cb-c804-45c9-8eb5-87aa2f4c7d72", arrRow[i].m_strId, ref iSequence);
+                    int iStopBit = m_GeneralSetting.GetIntValue("77e505f8-b8c3-4306-89be-f0dfff67d649", arrRow[i].m_strId, ref iSequence);
+                    int iHandShake = m_GeneralSetting.GetIntValue("67589098-c9a5-449d-a22f-c956f387dd2c", arrRow[i].m_strId, ref iSequence);
+                    int iDtr = m_GeneralSetting.GetIntValue("99f02f49-500d-4d2b-9a03-88d272b7e8f4", arrRow[i].m_strId, ref iSequence);
+                    int iRts = m_GeneralSetting.GetIntValue("464e5f23-b5ae-41f4-aa55-f6df71e8f149C", arrRow[i].m_strId, ref iSequence);
 
                     // Inserting at 0 keeps the designer's page last, where the click handlers
                     // treat it as the add-new tab, and shows rows in reverse table order. The
                     // number counts rows of both types, so rows Serial, Tcp, Serial give
                     // SerialPort1, Tcp2, SerialPort3.
                     tcSerialPort.TabPages.Insert(0, "SerialPort" + (i + 1).ToString());
-                    ucSerialPort s = new ucSerialPort(strComputerName, m_bIsActive == 1, arrRow[i].m_strId, iError, m_strPortName, m_iDataBit, m_iStopBit, m_iHandShake, m_iBaudRate, m_iParity, m_iDtr, m_iRts);
+                    ucSerialPort s = new ucSerialPort(strComputerName, iIsActive == 1, arrRow[i].m_strId, iSequence, strPortName, iBaudRate, iDataBit, iHandShake, iParity, iStopBit, iDtr, iRts);
                     tcSerialPort.TabPages[0].Controls.Add(s);
                     m_arrSerialPort.Add(s);
                     // Mono lays out an inserted page only when the selection changes.
@@ -160,14 +160,14 @@ namespace RalmeTro
                     string strComputerName = arrRow[i].m_strComputerName;
                     // For TCP rows the port column holds the server IP; AdducTcpInSql stores
                     // GetServerIP there.
-                    string m_strIP = arrRow[i].m_strPort;
-                    int m_bIsActive = m_GeneralSetting.GetIntValue("f878b3b0-d4c4-4ec4-9d56-3c521e2ee6d5", arrRow[i].m_strId, ref iError);
-                    string m_strPort = m_GeneralSetting.GetIntValue("8550bf24-628a-424e-b763-570ff662b617", arrRow[i].m_strId, ref iError).ToString();
-                    string m_strPassword = m_GeneralSetting.GetStrValue_WithoutEncription("164956ae-7302-496b-90b1-093defa2c551", arrRow[i].m_strId, ref iError).ToString();
+                    string strIP = arrRow[i].m_strPort;
+                    int iIsActive = m_GeneralSetting.GetIntValue("f878b3b0-d4c4-4ec4-9d56-3c521e2ee6d5", arrRow[i].m_strId, ref iSequence);
+                    string strPort = m_GeneralSetting.GetIntValue("8550bf24-628a-424e-b763-570ff662b617", arrRow[i].m_strId, ref iSequence).ToString();
+                    string strPassword = m_GeneralSetting.GetStrValue_WithoutEncription("164956ae-7302-496b-90b1-093defa2c551", arrRow[i].m_strId, ref iSequence).ToString();
 
 
                     tcTcp.TabPages.Insert(0, "Tcp" + (i + 1).ToString());
-                    ucTcp s = new ucTcp(strComputerName, m_bIsActive == 1, iError, arrRow[i].m_strId, m_strIP, m_strPort, m_strPassword);
+                    ucTcp s = new ucTcp(strComputerName, iIsActive == 1, iSequence, arrRow[i].m_strId, strIP, strPort, strPassword);
                     tcTcp.TabPages[0].Controls.Add(s);
                     m_arrTcp.Add(s);
                     tcTcp.SelectedIndex = -1;
