@@ -154,28 +154,27 @@ Partial Public Class frmPersonnelStrap
     Private Sub Sum()
         Try
             Dim s As String()
-            Dim h, m As Integer
+            Dim iMinutes, iHours As Integer
             For i As Integer = 0 To dgTime.Rows.Count - 1
                 If InStr(dgTime.Rows(i).Cells("chDef").Value, ":") <> 0 Then
                     s = Split(dgTime.Rows(i).Cells("chDef").Value, ":")
-                    ' m collects the part before the colon and h the part after it. Rows without a
-                    ' colon are skipped, and non-numeric parts add 0.
-                    m = m + Val(s(0))
-                    h = h + Val(s(1))
+                    ' iHours collects the part before the colon and iMinutes the part after it. Rows
+                    ' without a colon are skipped, and non-numeric parts add 0.
+                    iHours = iHours + Val(s(0))
+                    iMinutes = iMinutes + Val(s(1))
                 End If
             Next i
 
-            ' Whole sixties of h are carried into m. For example, "2:45" and "1:30" give m=3 and
-            ' h=75, which becomes m=4 and h=15.
-            If h >= 60 Then
-                Dim higherH As Integer = h \ 60
-                h = h - higherH * 60
-                m = m + higherH
+            ' Whole sixties of iMinutes are carried into iHours. For example, "2:45" and "1:30" give
+            ' iHours=3 and iMinutes=75, which becomes iHours=4 and iMinutes=15.
+            If iMinutes >= 60 Then
+                Dim iCarriedHours As Integer = iMinutes \ 60
+                iMinutes = iMinutes - iCarriedHours * 60
+                iHours = iHours + iCarriedHours
             End If
 
-            ' m4 receives h and h4 receives m, so the carried total ends up in h4.
-            m4.Text = h
-            h4.Text = m
+            m4.Text = iMinutes
+            h4.Text = iHours
         Catch ex As Exception
             bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\Sum", "", "", 7, 0, "", True, 0)
         End Try
