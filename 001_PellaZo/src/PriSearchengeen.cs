@@ -184,7 +184,7 @@ namespace PellaZo
                             case EnumPriInformationElementIDs.pri_ieCallIdentity:
                                 // The first content byte is used as the length of the ASCII text
                                 // after it.
-                                pCallControl.m_strCallIdentity = pCallControl.Set(pBuffer, (x + 1), (int)pBuffer[x]);
+                                pCallControl.m_strCallIdentity = pCallControl.Set(pBuffer, (x + 1), pBuffer[x]);
                                 break;
                             case EnumPriInformationElementIDs.pri_ieChannelIdentification:
                                 {
@@ -724,8 +724,7 @@ namespace PellaZo
 
             public string Set(byte[] pBuffer, int iStart, int iLen)
             {
-                string text = Encoding.ASCII.GetString(pBuffer, iStart, iLen);
-                return text;
+                return Encoding.ASCII.GetString(pBuffer, iStart, iLen);
             }
 
             public enum TCallState
