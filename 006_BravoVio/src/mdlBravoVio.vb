@@ -54,7 +54,7 @@ Module mdlBravoVio
             e.Handled = True
         End If
         Select Case iCd
-            Case 8, 13
+            Case Keys.Back, Keys.Enter
                 Exit Sub
             Case Is < 47
         End Select
