@@ -38,7 +38,7 @@ namespace PellaZo
             m_nMspCount = (byte)((nChannelsCount + 7) >> 3);
             // A group never holds more than 8 channels; with fewer channels the single group holds
             // them all.
-            m_nMspChannelsCount = (byte)Math.Min(nChannelsCount, (sbyte)8);
+            m_nMspChannelsCount = (byte)Math.Min(nChannelsCount, 8);
             // Each channel takes two bytes in a group record, so 8 channels give a 16-byte record.
             m_nMspDataSize = (byte)(nChannelsCount << 1);
             m_nDateTimeout = (byte)((nChannelsCount * m_nMspCount) >> 3);
@@ -84,7 +84,7 @@ namespace PellaZo
                     if (nStepResult + nStartIndex + 2 >= pBuffer.Length)
                         return -1;
                     if ((pBuffer[nStepResult + nStartIndex] + 1 != pBuffer[nStepResult + nStartIndex + 2]) &&
-                        (pBuffer[nStepResult + nStartIndex] != pBuffer[2 + nStepResult + nStartIndex] + (byte)nBottomFirst))
+                        (pBuffer[nStepResult + nStartIndex] != pBuffer[2 + nStepResult + nStartIndex] + nBottomFirst))
                     {
                         // A break on one of the last two steps that wraps back to the first byte
                         // of this phase counts as a full cycle, not a mismatch.
@@ -125,7 +125,7 @@ namespace PellaZo
             byte nMspDelimitter;
             int nStepCount;
             // The cycle is two bytes per channel, capped at DC2_STEPCNT.
-            nStepCount = Math.Min((int)nChannelsCount << 1, (int)DC2_STEPCNT);
+            nStepCount = Math.Min(nChannelsCount << 1, DC2_STEPCNT);
             nMspDelimitter = (byte)((nMspNumber << 3) + 1);
             // The wrap is one less than the channel count here, so with 5 channels the top value
             // sits 4 above the delimiter.
@@ -208,13 +208,13 @@ namespace PellaZo
                 // The highest channel number must have the one before it nChannelsCount bytes
                 // back; other values need a neighbour two bytes away that is one below or one
                 // above.
-                if ((int)SignallingBuffer[nIndex] == nChannelsCount)
+                if (SignallingBuffer[nIndex] == nChannelsCount)
                 {
-                    if ((int)SignallingBuffer[nIndex - nChannelsCount] == nChannelsCount - 1)
+                    if (SignallingBuffer[nIndex - nChannelsCount] == nChannelsCount - 1)
                         return true;
                 }
-                else if (SignallingBuffer[nIndex - 2] == ((int)SignallingBuffer[nIndex] - 1) ||
-                         SignallingBuffer[nIndex + 2] == ((int)SignallingBuffer[nIndex] + 1))
+                else if (SignallingBuffer[nIndex - 2] == (SignallingBuffer[nIndex] - 1) ||
+                         SignallingBuffer[nIndex + 2] == (SignallingBuffer[nIndex] + 1))
                     return true;
                 return false;
             }
@@ -255,6 +255,7 @@ namespace PellaZo
 
                 while (lSize > 0)
                 {
+                    nStart = -1;
                     for (nCounter = 0; nCounter < m_nMspCount; nCounter++)
                     {
                             m_pMspFirstData[nCounter] =TestDc2Header2(ref SignallingBuffer, nCounter, lsig,
@@ -279,12 +280,14 @@ namespace PellaZo
                                 }
                                 else
                                 {
-                                    lSize -= lsig;
+                                    lSize -= nResult + 1;
                                     lsig += nResult + 1;
                                 }
                             }
                     }
-                    bFound = true;
+                    // A lone group (up to 8 channels) that was not found also resumes the search
+                    // one byte later.
+                    bFound = m_nProcess[0].nMspIndex != -1;
                     if (nCounter == m_nMspCount)
                     {
                         for (int cnt = 1; cnt < m_nMspCount; cnt++)
@@ -305,7 +308,7 @@ namespace PellaZo
                     lsig = lsig + 1;
                     lSize = lSize - 1;
                 }
-                if ((lSize <= 0) && (nCounter != m_nMspCount))
+                if ((lSize <= 0) && !bFound)
                 {
                     plCompileResult = TCompileResult.crCantCompile;
                     return 1;
@@ -365,7 +368,7 @@ namespace PellaZo
                     return -1;
                 nResult = m_nProcess[0].nStartIndex;
                 bFound = true;
-                lSize = lsig;
+                lsig = lSize - nStart;
                 for (nCounter = 0; nCounter < m_nMspCount; nCounter++)
                 {
                     byte nIndex = (byte)((nCounter << 3) + 1);
@@ -462,6 +465,7 @@ namespace PellaZo
 
                 while (lSize > 0)
                 {
+                    nStart = -1;
                     for (nCounter = 0; nCounter < m_nMspCount; nCounter++)
                     {
                         if (m_nProcess[nCounter].nStartIndex == -1)
@@ -477,7 +481,7 @@ namespace PellaZo
                                 }
                                 else
                                 {
-                                    lSize -= lsig;
+                                    lSize -= nResult + 1;
                                     lsig += nResult + 1;
                                 }
                                 m_nProcess[nCounter].nStartIndex = nStart;
@@ -485,7 +489,7 @@ namespace PellaZo
                             }
                         }
                     }
-                    bFound = true;
+                    bFound = m_nProcess[0].nMspIndex != -1;
                     if (nCounter == m_nMspCount)
                     {
                         for (int cnt = 1; cnt < m_nMspCount; cnt++)
@@ -502,7 +506,7 @@ namespace PellaZo
                     lsig = lsig + 1;
                     lSize = lSize - 1;
                 }
-                if ((lSize <= 0) && (nCounter != m_nMspCount))
+                if ((lSize <= 0) && !bFound)
                 {
                     plCompileResult = TCompileResult.crCantCompile;
                     return 1;
@@ -614,7 +618,6 @@ namespace PellaZo
 
                 nResult = m_nProcess[0].nStartIndex;
                 bFound = true;
-                lSize = lsig;
                 for (nCounter = 0; nCounter < m_nMspCount; nCounter++)
                 {
                     byte nIndex = (byte)((nCounter << 3) + 1);
@@ -733,9 +736,9 @@ namespace PellaZo
                             continue;
                         }
                         // The block ends at marker + 129. Decoding goes on there when another
-                        // marker sits there; otherwise the next marker is searched from the
-                        // current record.
-                        if (SignallingBuffer[nMspStart2 + 129] != 0xff)
+                        // marker sits there; otherwise, or when the data ends there, the next
+                        // marker is searched from the current record.
+                        if (nMspStart2 + 129 >= lSize || SignallingBuffer[nMspStart2 + 129] != 0xff)
                         {
                             nMspStart2 = FindStartMspBuffer(SignallingBuffer, nStart2);
                             if (nMspStart2 < 0)

@@ -50,6 +50,7 @@ namespace BRIREVEL
                 if (m_bEnableApplicationTimer)
                 {
                     Log("Application timer enabled (fallback mode)");
+                    if (m_bShouldGetAck) StartConnectionTimer();
                 }
                 else
                 {
@@ -189,10 +190,11 @@ namespace BRIREVEL
                             m_TCPClient = new TcpClient();
                             bool bConnected = InitTcpClient(m_strServer, m_iPort);
                             
-                            if (bConnected)
+                            if (!bConnected)
                             {
-                                StartConnectionTimer();
+                                Log("Reconnection failed - will retry on next check", 2);
                             }
+                            StartConnectionTimer();
                         }
                     }
                 }
@@ -232,12 +234,12 @@ namespace BRIREVEL
 
                 // Configure KeepAlive parameters using IOControl
                 // SIO_KEEPALIVE_VALS constant = 0x98000004
-                uint dummy = 1; // whether on
+                uint keepAliveOn = 1;
                 uint keepAliveInterval = 30000; // 30 seconds
                 uint retryInterval = 5000; // 5 seconds
 
                 byte[] inOptionValues = new byte[12]; // 3 * 4 bytes (unsigned int)
-                BitConverter.GetBytes(dummy).CopyTo(inOptionValues, 0);
+                BitConverter.GetBytes(keepAliveOn).CopyTo(inOptionValues, 0);
                 BitConverter.GetBytes(keepAliveInterval).CopyTo(inOptionValues, 4);
                 BitConverter.GetBytes(retryInterval).CopyTo(inOptionValues, 8);
 
@@ -310,6 +312,7 @@ namespace BRIREVEL
                 {
                     if (m_bIsDisposed) return false;
 
+                    m_bContiue = true;
                     this.m_TCPClient.Connect(strServer, iPortNum);
                     Log("Connected to " + strServer + " : " + iPortNum.ToString());
 
@@ -318,7 +321,6 @@ namespace BRIREVEL
 
                     if (!m_bHandShakingConnection)
                     {
-                        m_bContiue = true;
                         m_receiveBuffer = new Byte[1000000];
                         m_networkStream = m_TCPClient.GetStream();
 

@@ -38,7 +38,7 @@ namespace LanriLio
         /// <summary>
         /// -1 means no index. GetTextMessage prints it as "-".
         /// </summary>
-        public int m_iIndexValue = -1;
+        public int m_iIndexValue = m_iIndexInit;
         public List<CDataStructure> m_listData = new List<CDataStructure>();
 
         public bool m_bValid = true;
@@ -76,6 +76,7 @@ namespace LanriLio
             {
                 if(log != null)
                     log.AddReportLog(((eCreator == eTypeProject.eNotImportant) ? "" : GetProjectString(eCreator)) + " create__ TextPacket: " + packet.m_TextPacket + ", It is sent by " + GetProjectString(eRefrence), 1, 3);
+                m_Group = packet.m_Group;
                 m_Subject = packet.m_Subject;
                 m_iCardJumper = packet.m_iCardJumper;
                 m_iIndexValue = packet.m_iIndexValue;
@@ -278,7 +279,7 @@ namespace LanriLio
                     int iIndex = 0;
                     //----------
                     int iGroupCode = 0;
-                    iGroupCode = Convert.ToInt32(binaryPacket[iIndex]);
+                    iGroupCode = binaryPacket[iIndex];
                     iIndex++;
 
                     m_Group = GetXmlGroup(log, listGroup, iGroupCode);
@@ -289,12 +290,12 @@ namespace LanriLio
                     string strTemp = Convert.ToString(binaryPacket[iIndex], 2).PadLeft(8, '0');
                     if (strTemp[0] == '1')
                     {
-                        iSubjectCode = Convert.ToInt32(binaryPacket[iIndex] - 0x80);
+                        iSubjectCode = binaryPacket[iIndex] - 0x80;
                         m_bIsQuestion = true;
                     }
                     else
                     {
-                        iSubjectCode = Convert.ToInt32(binaryPacket[iIndex]);
+                        iSubjectCode = binaryPacket[iIndex];
                         m_bIsQuestion = false;
                     }
                     iIndex++;
@@ -308,14 +309,14 @@ namespace LanriLio
                     int iEndOfByteIndex = ((m_Subject.Index.Name != "Card") && (m_Subject.Index.Name != "Service")) ? binaryPacket.Length - 2 : binaryPacket.Length - 1;
                     for (int i = iStartOfByteIndex; i <= iEndOfByteIndex; i++)
                     {
-                        m_listBinaryData.Add((byte)binaryPacket[i]);
+                        m_listBinaryData.Add(binaryPacket[i]);
                     }
                     //---
                     if ((m_Subject.Index.Name != "Card") && (m_Subject.Index.Name != "Service"))
                     {
                         if (binaryPacket.Length >= 2)
                         {
-                            m_iIndexValue = Convert.ToInt32(binaryPacket[binaryPacket.Length - 1]);
+                            m_iIndexValue = binaryPacket[binaryPacket.Length - 1];
 
                         }
                     }
@@ -691,6 +692,7 @@ namespace LanriLio
                         // counted the run. The count is a byte, so more than 255 elements wraps
                         // around.
                         iArraySizePos = listByte.Count;
+                        iArraySizeCount = 0x00;
                         //--- 
                         listByte.Add(0x00);
                         while (iIndex < m_listData.Count)
@@ -1074,6 +1076,7 @@ namespace LanriLio
             }
             catch (Exception ex)
             {
+                m_bValid = false;
                 if(log != null)
                 {
                     log.AddExceptionLog("k_Error in Convert DataList to Binary, " + strSubjectName + ", " + dataModel.DataType.Name.ToUpper() + ", " + strValue + ", " + ex.Message, 1, 3);

@@ -249,7 +249,7 @@ namespace LanriLio
         /// Joins the items as "name:value", separated by " | ". The value name is used when there
         /// is one, otherwise the raw value, for example "ProjectName:TelsaRecycle | Status:Start".
         /// </summary>
-        string GetDateString(CMsgPacket p)
+        string GetDataString(CMsgPacket p)
         {
             string strData = "";
             foreach (CDataStructure d in p.m_listData)
@@ -338,16 +338,18 @@ namespace LanriLio
                         myCommand.Parameters.AddWithValue("@CardJumper", CGeneral.ConvertToHex(p.m_iCardJumper).Trim());
                         myCommand.Parameters.AddWithValue("@IndexName", p.m_Subject.Index.Name.Trim());
                         myCommand.Parameters.AddWithValue("@IndexValue", p.m_iIndexValue);
-                        myCommand.Parameters.AddWithValue("@AllData", GetDateString(p).Trim());
+                        myCommand.Parameters.AddWithValue("@AllData", GetDataString(p).Trim());
                         myCommand.Parameters.AddWithValue("@Sender", GetMainObjectString(Sender).Trim());
                         myCommand.Parameters.AddWithValue("@Receiver", GetMainObjectString(Receiver).Trim());
                         myCommand.Parameters.AddWithValue("@DateTime", GetDateTime().Trim());
                         myCommand.Parameters.AddWithValue("@ServerName", Environment.MachineName.Trim());
 
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -378,16 +380,18 @@ namespace LanriLio
                         myCommand.Parameters.AddWithValue("@CardJumper", CGeneral.ConvertToHex(p.m_iCardJumper).Trim());
                         myCommand.Parameters.AddWithValue("@IndexName", p.m_Subject.Index.Name.Trim());
                         myCommand.Parameters.AddWithValue("@IndexValue", p.m_iIndexValue);
-                        myCommand.Parameters.AddWithValue("@AllData", GetDateString(p).Trim());
+                        myCommand.Parameters.AddWithValue("@AllData", GetDataString(p).Trim());
                         myCommand.Parameters.AddWithValue("@Sender", GetMainObjectString(Sender).Trim());
                         myCommand.Parameters.AddWithValue("@Receiver", GetMainObjectString(Receiver).Trim());
                         myCommand.Parameters.AddWithValue("@DateTime", GetDateTime().Trim());
                         myCommand.Parameters.AddWithValue("@ServerName", Environment.MachineName.Trim());
 
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -437,10 +441,12 @@ namespace LanriLio
                 {
                     myCommand.Parameters.AddWithValue("@DateTime", GetDateTime());
                     myCommand.Parameters.AddWithValue("@TF_Id", strTF_Id);
-                    myCommand.Connection = new SqlConnection(m_strConnectionString);
-                    myCommand.Connection.Open();
-                    myCommand.CommandText = strQuery;
-                    myCommand.ExecuteNonQuery();
+                    using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                    {
+                        myCommand.Connection.Open();
+                        myCommand.CommandText = strQuery;
+                        myCommand.ExecuteNonQuery();
+                    }
                 }
                 return true;
             }
@@ -511,10 +517,12 @@ namespace LanriLio
                     string strQuery = " delete from tblHW64Log ";
                     using (SqlCommand myCommand = new SqlCommand())
                     {
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -533,10 +541,12 @@ namespace LanriLio
                     using (SqlCommand myCommand = new SqlCommand())
                     {
                         myCommand.Parameters.AddWithValue("@TF_Id", strTF_Id);
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -562,10 +572,12 @@ namespace LanriLio
                     {
                         myCommand.Parameters.AddWithValue("@Value", newValue);
                         myCommand.Parameters.AddWithValue("@TF_Id", strTF_Id);
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }
@@ -584,10 +596,12 @@ namespace LanriLio
                     using (SqlCommand myCommand = new SqlCommand())
                     {
                         myCommand.Parameters.AddWithValue("@TF_Id", strTF_Id);
-                        myCommand.Connection = new SqlConnection(m_strConnectionString);
-                        myCommand.Connection.Open();
-                        myCommand.CommandText = strQuery;
-                        myCommand.ExecuteNonQuery();
+                        using (myCommand.Connection = new SqlConnection(m_strConnectionString))
+                        {
+                            myCommand.Connection.Open();
+                            myCommand.CommandText = strQuery;
+                            myCommand.ExecuteNonQuery();
+                        }
                     }
                     return true;
                 }

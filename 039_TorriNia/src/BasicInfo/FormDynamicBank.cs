@@ -61,6 +61,7 @@ namespace TorriNia.BasicInfo
                 {
                 }
             }
+            this.tblSTOREDynamicBankBindingSource.EndEdit();
             this.tblSTORE_DynamicBankTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicBank);
             MessageBoxEx.Show("Save Finished");
         }
@@ -82,6 +83,10 @@ namespace TorriNia.BasicInfo
                 }
                 catch
                 {
+                    foreach (DataRow deletedRow in norvivex_StoreDataSet.tblSTORE_DynamicBank.Select("", "", DataViewRowState.Deleted))
+                    {
+                        deletedRow.RejectChanges();
+                    }
                     MessageBox.Show("امکان حذف وجود ندارد");
                 }
             }

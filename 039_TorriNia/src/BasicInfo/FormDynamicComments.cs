@@ -39,6 +39,7 @@ namespace TorriNia.BasicInfo
                 }
             }
             // Sends all added, edited and removed rows; database errors are not caught here.
+            this.tblSTOREDynamicCommentsBindingSource.EndEdit();
             this.tblSTORE_DynamicCommentsTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicComments);
 
             DevComponents.DotNetBar.MessageBoxEx.Show("Save Finished");
@@ -49,18 +50,24 @@ namespace TorriNia.BasicInfo
             DialogResult result = DevComponents.DotNetBar.MessageBoxEx.Show("Are you sure?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation);
             if (result == DialogResult.Yes)
             {
+                System.Data.DataRowView current = null;
                 try
                 {
                     // Pending edits are saved first; a failure here or at the delete shows the
                     // same message.
                     this.tblSTORE_DynamicCommentsTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicComments);
 
+                    current = this.tblSTOREDynamicCommentsBindingSource.Current as System.Data.DataRowView;
                     this.tblSTOREDynamicCommentsBindingSource.RemoveCurrent();
 
                     this.tblSTORE_DynamicCommentsTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicComments);
                 }
                 catch
                 {
+                    if (current != null && current.Row.RowState == System.Data.DataRowState.Deleted)
+                    {
+                        current.Row.RejectChanges();
+                    }
                     MessageBox.Show("امکان حذف وجود ندارد");
                 }
             }

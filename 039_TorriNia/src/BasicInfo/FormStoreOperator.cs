@@ -292,6 +292,7 @@ namespace TorriNia.BasicInfo
 
             // Writes every pending insert, edit and delete in the whole operator table, not only
             // the selected store's rows.
+            this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.EndEdit();
             this.tblSTORE_DynamicStoreOperatorTableAdapter.Update(this.norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
             MessageBoxEx.Show("Save Finished");
         }
@@ -301,6 +302,7 @@ namespace TorriNia.BasicInfo
             DialogResult t = MessageBoxEx.Show("Are you sure?", "", MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation);
             if (t == DialogResult.Yes)
             {
+                DataRowView current = this.fKtblSTOREDynamicStoreOperatortblSTOREDynamicStoresBindingSource.Current as DataRowView;
                 try
                 {
                     tblSTORE_DynamicStoreOperatorTableAdapter.Update(norvivex_StoreDataSet.tblSTORE_DynamicStoreOperator);
@@ -313,6 +315,8 @@ namespace TorriNia.BasicInfo
                 {
                     // Reached when either Update throws, for example when the database refuses the
                     // delete.
+                    if (current != null && current.Row.RowState == DataRowState.Deleted)
+                        current.Row.RejectChanges();
                     MessageBox.Show("امکان حذف وجود ندارد");
                 }
             }

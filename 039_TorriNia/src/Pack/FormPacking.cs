@@ -18,7 +18,7 @@ namespace TorriNia.Pack
 
         decimal thisFormID;
 
-        bool NumericEntered = false;
+        bool NonNumericEntered = false;
 
         //دیتاست خارجی جدول کالاها و قطعات اسمبل در آن ذخیره شده است
         DataSet myForeignDataset;
@@ -85,21 +85,21 @@ namespace TorriNia.Pack
         private void TextBox_keyDown(object sender, KeyEventArgs e)
         {
             // The flag is reset on every key so KeyPress blocks only the key just pressed.
-            NumericEntered = false;
+            NonNumericEntered = false;
             // Only top-row digits, keypad digits and Backspace pass; everything else is marked for
-            // blocking. Despite its name, NumericEntered is true for non-digit keys.
+            // blocking.
             if ((e.KeyCode < Keys.D0 || e.KeyCode > Keys.D9) &&
                 (e.KeyCode < Keys.NumPad0 || e.KeyCode > Keys.NumPad9) &&
                 e.KeyCode != Keys.Back)
             {
-                NumericEntered = true;
+                NonNumericEntered = true;
             }
 
         }
 
         private void TextBox_keyPress(object sender, KeyPressEventArgs e)
         {
-            if (NumericEntered == true)
+            if (NonNumericEntered == true)
             {
                 // Marking KeyPress handled drops the character so it never reaches the text box.
                 e.Handled = true;
@@ -357,23 +357,21 @@ namespace TorriNia.Pack
                 packFormRow.Comments = textBoxXComments.Text;
 
                 //ثبت رکورد در دیتابیس
-                SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateInsertCommand((DataRow)packFormRow);
+                SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateInsertCommand(packFormRow);
                 CommonClasses.CommonCommands.ExecuteTCommand(sqlcommand, sqlcommand1);
 
                 //دستور زیر کلید رکورد جدید را باز میگرداند
-                System.Data.SqlClient.SqlConnection sqlConnection = new System.Data.SqlClient.SqlConnection(Properties.Settings.Default.Norvivex_StoreConnectionString);
                 System.Data.SqlClient.SqlCommand sqlCommand = new System.Data.SqlClient.SqlCommand();
                 sqlCommand.CommandType = System.Data.CommandType.Text;
-                // IDENT_CURRENT returns the last identity value generated for tblSTORE_PackForm,
-                // read on a separate connection from the one holding the transaction. The details
+                // @@IDENTITY returns the last identity value generated in this session, read on
+                // the connection holding the transaction. The details
                 // below are linked to this value as their ParentFormID.
-                sqlCommand.CommandText = "SELECT IDENT_CURRENT('tblSTORE_PackForm') AS Expr1";
-                sqlCommand.Connection = sqlConnection;
-                sqlConnection.Open();
-                // IDENT_CURRENT comes back as a numeric SQL value, which maps to decimal here,
+                sqlCommand.CommandText = "SELECT @@IDENTITY AS Expr1";
+                sqlCommand.Connection = sqlcommand.Connection;
+                sqlCommand.Transaction = sqlcommand.Transaction;
+                // @@IDENTITY comes back as a numeric SQL value, which is converted to decimal here,
                 // matching the decimal FormID and ParentFormID.
-                decimal NewFormID = (decimal)sqlCommand.ExecuteScalar();
-                sqlConnection.Close();
+                decimal NewFormID = Convert.ToDecimal(sqlCommand.ExecuteScalar());
 
                 //مشخصات
                 SaveFactureDetails("Insert", NewFormID, sqlcommand);
@@ -417,7 +415,7 @@ namespace TorriNia.Pack
                 packFormRow.Comments = textBoxXComments.Text;
 
                 //ثبت رکورد در دیتابیس
-                SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateUpdateCommand((DataRow)packFormRow);
+                SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateUpdateCommand(packFormRow);
                 CommonClasses.CommonCommands.ExecuteTCommand(sqlcommand, sqlcommand1);
 
                 //مشخصات
@@ -492,7 +490,7 @@ namespace TorriNia.Pack
 
 
                     //ثبت رکورد در دیتابیس
-                    SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateInsertCommand((DataRow)packFormDetailRow);
+                    SqlCommand sqlcommand1 = Evrirel.GenerateSQL.CreateInsertCommand(packFormDetailRow);
                     CommonClasses.CommonCommands.ExecuteTCommand(sqlcommand, sqlcommand1);
                 }
             }

@@ -9,7 +9,7 @@ namespace TorriNia.Reports
     {
         private TorriNia.Common.FormWait myFormWait = new TorriNia.Common.FormWait();
         private DataSet MyForeignDataSet = new DataSet();
-        private bool NumericEntered;
+        private bool NonNumericEntered;
 
         public FormFinanceHistoryReport()
         {
@@ -32,11 +32,11 @@ namespace TorriNia.Reports
                 // column 3 is non-empty. For example, "A" and "B" give "A ، B", which GetCPID splits.
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString() + " ، " + row1.ItemArray[3].ToString());
                 }
                 else
                 {
-                    this.comboBoxExCP.Items.Add((string) row1.ItemArray[2].ToString());
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString());
                 }
                 // Pumps messages after each row so the window keeps repainting while a long list
                 // is added.
@@ -55,11 +55,11 @@ namespace TorriNia.Reports
             {
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString() + " ، " + row1.ItemArray[3].ToString());
                 }
                 else
                 {
-                    this.comboBoxExCP.Items.Add((string) row1.ItemArray[2].ToString());
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString());
                 }
                 System.Windows.Forms.Application.DoEvents();
             }
@@ -134,11 +134,11 @@ namespace TorriNia.Reports
             {
                 if ((row1.ItemArray[3].ToString() != ""))
                 {
-                    this.comboBoxExCP.Items.Add((string) ((row1.ItemArray[2].ToString() + " ، ") + row1.ItemArray[3].ToString()));
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString() + " ، " + row1.ItemArray[3].ToString());
                 }
                 else
                 {
-                    this.comboBoxExCP.Items.Add((string) row1.ItemArray[2].ToString());
+                    this.comboBoxExCP.Items.Add(row1.ItemArray[2].ToString());
                 }
                 System.Windows.Forms.Application.DoEvents();
             }
@@ -149,16 +149,16 @@ namespace TorriNia.Reports
         {
             // The flag is reset on every key. It becomes true for any key that is not a top-row
             // digit, keypad digit or Backspace.
-            this.NumericEntered = false;
+            this.NonNumericEntered = false;
             if ((((e.KeyCode < Keys.D0) || (e.KeyCode > Keys.D9)) && ((e.KeyCode < Keys.NumPad0) || (e.KeyCode > Keys.NumPad9))) && (e.KeyCode != Keys.Back))
             {
-                this.NumericEntered = true;
+                this.NonNumericEntered = true;
             }
         }
 
         private void TextBox_keyPress(object sender, KeyPressEventArgs e)
         {
-            if (this.NumericEntered)
+            if (this.NonNumericEntered)
             {
                 // Swallows the character when KeyDown set the flag, so only digits and Backspace
                 // reach the invoice box.
