@@ -363,31 +363,7 @@ namespace BriraTix
                         }
                     }
 
-                    // Only the count taken here is drained. Entries added during the drain wait
-                    // for the next pass.
-                    int iSize = m_arrLog.Count;
-                    int iStart = 0;
-                    while (iStart < iSize)
-                    {
-                        string strAll = "";
-                        // Lines are joined and written in batches of at most 100. For example, 250
-                        // queued entries give writes of 100, 100 and 50.
-                        int iLoop = Math.Min(100, iSize - iStart);
-                        for (int i = 0; i < iLoop; ++i)
-                        {
-                            m_arrLog.TryDequeue(out clsLogStruct log);
-                            if (log != null)
-                            {
-                                strAll = strAll + log.m_strDate + " > " + log.m_strType + " > " + log.m_strLog + " > " + log.m_strSender + Environment.NewLine;
-                            }
-                        }
-                        if (!string.IsNullOrEmpty(strAll))
-                        {
-                            WriteToFile(strAll);
-                        }
-
-                        iStart += iLoop;
-                    }
+                    WriteQueuedLogs();
 
                     // The wait is two 1-second waits that Close cuts short.
                     for (int i = 0; i < 2 && m_bContinu; ++i)
@@ -632,6 +608,37 @@ namespace BriraTix
             AddLog("Exception", strLog, iLevel, iFrame);
         }
         /// <summary>
+        /// Writes the queued entries to the file.
+        /// </summary>
+        private void WriteQueuedLogs()
+        {
+            // Only the count taken here is drained. Entries added during the drain wait
+            // for the next pass.
+            int iSize = m_arrLog.Count;
+            int iStart = 0;
+            while (iStart < iSize)
+            {
+                string strAll = "";
+                // Lines are joined and written in batches of at most 100. For example, 250
+                // queued entries give writes of 100, 100 and 50.
+                int iLoop = Math.Min(100, iSize - iStart);
+                for (int i = 0; i < iLoop; ++i)
+                {
+                    m_arrLog.TryDequeue(out clsLogStruct log);
+                    if (log != null)
+                    {
+                        strAll = strAll + log.m_strDate + " > " + log.m_strType + " > " + log.m_strLog + " > " + log.m_strSender + Environment.NewLine;
+                    }
+                }
+                if (!string.IsNullOrEmpty(strAll))
+                {
+                    WriteToFile(strAll);
+                }
+
+                iStart += iLoop;
+            }
+        }
+        /// <summary>
         /// The stop banner is queued here; in daily mode the thread is stopped and the queue is
         /// drained to the file before the writer is closed.
         /// </summary>
@@ -646,15 +653,7 @@ namespace BriraTix
                 if (m_thLog != null)
                 {
                     m_thLog.Join();
-                    string strAll = "";
-                    while (m_arrLog.TryDequeue(out clsLogStruct log))
-                    {
-                        strAll = strAll + log.m_strDate + " > " + log.m_strType + " > " + log.m_strLog + " > " + log.m_strSender + Environment.NewLine;
-                    }
-                    if (!string.IsNullOrEmpty(strAll))
-                    {
-                        WriteToFile(strAll);
-                    }
+                    WriteQueuedLogs();
                 }
                 m_streamWriter.Close();
                 m_bFileIsCreated = false;
