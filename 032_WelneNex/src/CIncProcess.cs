@@ -25,6 +25,13 @@ namespace WelneNex
         public void StartIncProcess(int iRdNumber, int iBufferIndex)
         {
             var aa = m_ThreadList.FirstOrDefault(d => d._RdNumber == iRdNumber && d._BufferIndex == iBufferIndex);
+            // A checker whose thread has ended is dropped, so the pair is started again.
+            if (aa != null && !aa.IsRunning)
+            {
+                aa.Stop();
+                m_ThreadList.Remove(aa);
+                aa = null;
+            }
             if (aa == null)
             {
                 aa = new CIncProcess.CThreadIncProcess(iRdNumber, iBufferIndex, _device);
@@ -32,13 +39,6 @@ namespace WelneNex
             }
             else
             {
-                if (!aa.IsRunning)
-                {
-                    aa.Stop();
-                    m_ThreadList.Remove(aa);
-                    aa = new CIncProcess.CThreadIncProcess(iRdNumber, iBufferIndex, _device);
-                    m_ThreadList.Add(aa);
-                }
             }
         }
         /// <summary>
