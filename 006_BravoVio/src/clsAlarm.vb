@@ -68,6 +68,7 @@ Public Class clsAlarm
     ''' "Z1" when there are none.
     ''' </summary>
     Public Function Load_AlarmTime(ByVal iUId As Integer, ByVal sConnect As String, ByVal sAlarmDate As String, ByVal chAlarmTime As String)
+        sResult = ""
         Try
             cn = Connect.ConnectDB(sConnect)
             ' Blank times are excluded because '' compares lower than any time.
@@ -93,6 +94,7 @@ Public Class clsAlarm
             End If
             Return sResult
         Catch ex As Exception
+            bug.Save(iUId, sConnect, My.User.Name, "clsAlarm\Load_AlarmTime", "iUId:" & iUId & " ,sFarsiDate=" & sAlarmDate & " ,chAlarmTime=" & chAlarmTime, sSQL, 7, 1, "", True, 0)
             Return "Error"
         Finally
             If cn.State = ConnectionState.Open Then cn.Close()
