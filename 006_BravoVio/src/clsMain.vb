@@ -17,12 +17,12 @@ Public Class clsMain
             sServerName = _strServerName
             sUserPasswordDll = _strPassword
             chVersion = "13930415"
-            ' Any exception while creating or showing the main window is swallowed.
+            ' Any exception while creating or showing the main window is shown in a message.
             Try
                 g_mdi = New mdiMain
                 g_mdi.Show()
             Catch ex As Exception
-
+                MsgBox(ex.Message)
             End Try
         End If
     End Sub
