@@ -297,7 +297,7 @@ Partial Public Class mdiMain
                 mdiChildForm.MdiParent = Me
                 mdiChildForm.Show()
             Else
-                Me.Close()
+                frmProduct.Close()
                 Exit Sub
             End If
         Catch ex As Exception
