@@ -8,12 +8,12 @@ Partial Public Class mdiMain
     ''' connection cannot be opened, it returns without showing anything.
     ''' </summary>
     Public Sub Show_Msg()
+        Dim dr As SqlClient.SqlDataReader = Nothing
+        Dim SQLConnect As New SqlClient.SqlConnection
         Try
-            Dim dr As SqlClient.SqlDataReader
             Dim sSelect, chSel As String
             sSelect = ""
             chSel = ""
-            Dim SQLConnect As New SqlClient.SqlConnection
             SQLConnect = New SqlClient.SqlConnection(sConnect)
             Try
                 If SQLConnect.State = ConnectionState.Closed Then
@@ -123,7 +123,10 @@ Partial Public Class mdiMain
             End If
             SQLConnect.Close()
         Catch ex As Exception
+            bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\Show_Msg", "", "", 7, 0, ex.Message, True, 0)
         Finally
+            If dr IsNot Nothing Then dr.Close()
+            SQLConnect.Close()
         End Try
 
     End Sub
