@@ -27,7 +27,8 @@ Partial Public Class frmPersonnelStrap
 
                 '-------------------------------------------Show Version-------------------------------------------------------
                 Dim ver As New NorvivexShowVerion.Version
-                Me.Text = Me.Text & " نسخه :" & ver.VersionCaption("EvlaNix")
+                Dim sVer As String = " نسخه :" & ver.VersionCaption("EvlaNix")
+                Me.Text = Me.Text & sVer
                 '-------------------------------------------------------------------------------------------------
 
                 If InStr(sUserAccess, "~bFullAccess|3") <> 0 Then
@@ -89,7 +90,7 @@ Partial Public Class frmPersonnelStrap
                 ' cmbU. cmbU's handler then loads the data. cmbUCd items must equal
                 ' iUserId.ToString, or nothing is selected.
                 cmbUCd.SelectedItem = iUserId.ToString
-                Me.Text = Me.Text & cmbU.SelectedItem
+                Me.Text = Replace(Me.Text, sVer, "") & sVer
                 cmbUCd.Enabled = False
             Catch ex As Exception
                 bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\frmPersonnelStrap_Load", "", "", 7, 0, "", True, 0)
