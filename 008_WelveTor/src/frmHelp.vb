@@ -110,11 +110,11 @@ Public Class frmHelp
     End Sub
 
     Private Sub bwInit_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwInit.DoWork
+        Dim cnSimple As SqlClient.SqlConnection = Nothing
         Try
             ' This local shadows the form's m_sql field, so the worker uses its own connection
             ' object.
             Dim m_sql As New clsSQLConnection
-            Dim cnSimple As SqlClient.SqlConnection = Nothing
 
             cnSimple = m_sql.SimpleConnectToDB(cnSimple, "NorvivexCo")
             Dim dtDeActiveAdapter As New SqlClient.SqlDataAdapter
@@ -127,6 +127,10 @@ Public Class frmHelp
             e.Result = dtDeactive
         Catch ex As Exception
             e.Result = Nothing
+        Finally
+            If cnSimple IsNot Nothing Then
+                cnSimple.Dispose()
+            End If
         End Try
     End Sub
 
