@@ -42,6 +42,7 @@ Public Class clsLogManager
     End Sub
 
     Private Sub CheckLogName(ByVal state As Object)
+        If m_fileStream Is Nothing OrElse m_strName Is Nothing Then Return
         m_fileStream.Close()
         ' Expects m_strName to begin with dot-separated parts before the first underscore;
         ' "a.b.15_x" gives SDate(2) = "15".
