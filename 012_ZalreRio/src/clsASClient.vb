@@ -154,7 +154,7 @@ Public Class clsASClient
     ''' </summary>
     Public Property EnableMsg() As Boolean
         Get
-            Return m_trConnect.IsAlive
+            Return m_trMsg.IsAlive
         End Get
         Set(ByVal value As Boolean)
             If value = True Then
@@ -949,9 +949,9 @@ Public Class clsASClient
                 ' For FindContact, field 5 replaces the server name passed on.
                 If et = EventType.FindContact Then
                     sRServer = st(5)
-                    m_parent.RaiseOnEvent(et, sRServer, st(0), st(1), ss, st(3), st(6), "")
+                    m_parent.RaiseOnEvent(et, sRServer, st(2), st(3), ss, st(4), st(6), "")
                 Else
-                    m_parent.RaiseOnEvent(et, sRServer, st(0), st(1), ss, st(3), st(6), "")
+                    m_parent.RaiseOnEvent(et, sRServer, st(2), st(3), ss, st(4), st(6), "")
                 End If
             Else
                 ' With exactly six fields, field 4 is sent if anything is left after removing CR
@@ -1013,6 +1013,10 @@ Public Class clsASClient
         If st.Length < 4 Then
             Return
         End If
+        If st.Length = 4 Then
+            ReDim Preserve st(4)
+            st(4) = ""
+        End If
         ' Exact match. A frame with no service marker arrives as "Archive Server", which does not
         ' match and goes to PackTHW.
         If sServer = "ARCHIVESERVER" Then
@@ -1035,7 +1039,7 @@ Public Class clsASClient
                 If st.Length > 6 Then
                     If et = EventType.FindContact Then
                         sServer = st(5)
-                        m_parent.RaiseOnEvent(et, Server, st(0), st(1), ss, st(3), st(6), "")
+                        m_parent.RaiseOnEvent(et, sServer, st(0), st(1), ss, st(3), st(6), "")
                     Else
                         m_parent.RaiseOnEvent(et, Server, st(0), st(1), ss, st(3), st(6), "")
                     End If
@@ -1046,17 +1050,17 @@ Public Class clsASClient
                     If st(4).Length > 0 Then
 
 
-                        m_parent.RaiseOnEvent(et, Server, st(2), st(3), ss, st(4), "", "")
+                        m_parent.RaiseOnEvent(et, Server, st(0), st(1), ss, st(4), "", "")
                     Else
 
 
-                        m_parent.RaiseOnEvent(et, Server, st(2), st(3), ss, st(4), st(5), "")
+                        m_parent.RaiseOnEvent(et, Server, st(0), st(1), ss, st(4), st(5), "")
                     End If
                 End If
             ElseIf st.Length > 3 Then
 
 
-                m_parent.RaiseOnEvent(et, Server, st(2), st(3), ss, st(4), st(4), "")
+                m_parent.RaiseOnEvent(et, Server, st(0), st(1), ss, st(4), st(4), "")
             End If
 
         Else
@@ -1104,7 +1108,7 @@ Public Class clsASClient
                         If sLines(n).Length > 2 Then
                             sLine = sLines(n).Split(",")
                             If sLine.Length > 1 Then
-                                If sLine(1).Contains("CONNECTED") Then
+                                If sLine(1).Contains("CONNECTED") AndAlso Not sLine(1).Contains("DISCONNECTED") Then
                                     Dim ss As String = sLine(0).Split(":")(0)
                                     ss = ss.Replace(" ", "")
                                     m_parent.RaiseOnEvent(EventType.RefreshServerState, ss, -1, -1, "", "", "", "")
@@ -1193,6 +1197,7 @@ Public Class clsASClient
 
             Try
 
+                mt = enmMsgType.Unknown
                 s = sMsgs(n)
                 ' Strips leading NBSP, CR and LF but always leaves at least one character.
                 While s.Length > 1
