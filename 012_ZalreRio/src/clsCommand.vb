@@ -219,7 +219,7 @@ Partial Public Class clsASClient
                         sCheck = "STARTONLINEPLAY"
                     ElseIf scommand.Contains("STOPONLINEPLAY(") Then
                         sCheck = "STOPONLINEPLAY"
-                    ElseIf scommand.Contains("SAVEMODE(") Then
+                    ElseIf scommand.Contains("SAVEMODE(") AndAlso (Not scommand.Contains("GETSAVEMODE(")) Then
                         sCheck = "SAVEMODE"
 
                     ElseIf scommand.Contains("GETSAVEMODE(") Then
