@@ -122,6 +122,7 @@ Public Class ucZalreRio
             ' The reply is compared in upper case, so any casing of "SUCCESS" counts as a match.
             If Not sRes.ToUpper.Contains("SUCCESS") Then Throw New Exception(sRes)
         Catch ex As Exception
+            RaiseOnMessage(enmMsgType.Report, ex.Message)
         End Try
     End Sub
 
