@@ -29,7 +29,7 @@ Public Class clsOnlinePlay
             m_nPort = port
 
         Catch ex As Exception
-
+            Throw
         End Try
 
 
@@ -111,6 +111,7 @@ Public Class clsOnlinePlay
                     ' the receiver's next Set.
                     If (m_Q.Count = 0) Then
                         m_evt.Reset()
+                        If Not m_bActive Then Exit While
                     End If
                     m_evt.WaitOne()
                     m_client.m_iomutex.WaitOne()
