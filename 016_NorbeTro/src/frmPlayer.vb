@@ -10,7 +10,7 @@ Public Class frmPlayer
         Me.TimerOnlineplay.Enabled = False
         Dim l As Integer
         Try
-            If ucOnlinePlayer.this.m_play Is Nothing Then Return
+            If ucOnlinePlayer.this.m_play Is Nothing Then Me.TimerOnlineplay.Enabled = True : Return
 
             If Me.pnlOnlinePlay.Enabled Then
                 ' TrackBar.Value throws when set outside Minimum..Maximum, so the range is widened
