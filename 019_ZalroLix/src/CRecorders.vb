@@ -23,6 +23,7 @@ Public Class CRecorders
             End If
             rec.RefreshState(sinfo, -1)
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError("RefreshItem failed for " & Name & ": " & ex.ToString())
 
         End Try
 
@@ -46,6 +47,7 @@ Public Class CRecorders
                 rec.RefreshCardItem(Card, state)
             End If
         Catch ex As Exception
+            System.Diagnostics.Trace.TraceError("RefreshChannelItem failed for " & Name & " card " & Card & " channel " & Channel & ": " & ex.ToString())
 
         End Try
 
