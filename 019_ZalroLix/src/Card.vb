@@ -85,12 +85,13 @@ Public Class Card
                         arChannels.Item(n).State = enmTHWObjects.ChannelOnline
                     End If
                 Else
-                    ' insertPos is the index of the last channel that is neither Channel 16 nor
-                    ' Channel Zero, found from the end. It stays 0 when there is none.
+                    ' insertPos is the index just after the last channel that is neither Channel 16
+                    ' nor Channel Zero, found from the end. It stays 0 when there is none. Channels
+                    ' added here have no row, so they are told from Channel Zero by the object itself.
                     Dim insertPos As Integer = 0
                     For ii As Integer = arChannels.Count - 1 To 0 Step -1
-                        If Not arChannels.Item(ii).IsChannel16 AndAlso Not arChannels.Item(ii).IsChannelZero Then
-                            insertPos = ii
+                        If Not arChannels.Item(ii).IsChannel16 AndAlso arChannels.Item(ii) IsNot ChannelZero0 AndAlso arChannels.Item(ii) IsNot ChannelZero1 Then
+                            insertPos = ii + 1
                             Exit For
                         End If
                     Next
@@ -180,13 +181,13 @@ Public Class Card
                     If CDbl(stsInfo(1)) = 1 Then
                         Select Case stsInfo(2)
                             Case 0
-                                arChannels.Item(hr - 1).State = enmTHWObjects.ChannelOffHookBigRecording
+                                arChannels.Item(hr + Shift - 1).State = enmTHWObjects.ChannelOffHookBigRecording
                             Case 1
-                                arChannels.Item(hr - 1).State = enmTHWObjects.ChannelOnHookBigRecording
+                                arChannels.Item(hr + Shift - 1).State = enmTHWObjects.ChannelOnHookBigRecording
                             Case 3
-                                arChannels.Item(hr - 1).State = enmTHWObjects.ChannelRingBigRecording
+                                arChannels.Item(hr + Shift - 1).State = enmTHWObjects.ChannelRingBigRecording
                             Case 2
-                                arChannels.Item(hr - 1).State = enmTHWObjects.ChannelRecording
+                                arChannels.Item(hr + Shift - 1).State = enmTHWObjects.ChannelRecording
                         End Select
                     Else
                         Select Case stsInfo(2)
