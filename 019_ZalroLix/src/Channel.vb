@@ -50,8 +50,9 @@ Public Class Channel
             Return _Expand
         End Get
         Set(value As Boolean)
-            ' Listeners of changeSize resize or relayout rows; the flag itself is not changed
-            ' here.
+            ' Listeners of changeSize resize or relayout rows; the flag is stored before the
+            ' event is raised.
+            _Expand = value
             RaiseEvent changeSize()
         End Set
     End Property
