@@ -109,6 +109,7 @@ Public Class clsChannelClient
                         End If
                         Try
                             bytes = stream.Read(temp, 0, nSize - nSize Mod 2)
+                            If (bytes Mod 2 = 1) Then bytes += stream.Read(temp, bytes, 1)
                         Catch e As Exception
                             Return
                         End Try
@@ -153,7 +154,7 @@ Public Class clsChannelClient
         Dim nPrev As Integer
         Dim nh As Integer
 
-        g_main.m_frmSignal.m_mutex.WaitOne(100, True)
+        If (Not g_main.m_frmSignal.m_mutex.WaitOne(100, True)) Then Return
 
         Try
 
@@ -176,6 +177,7 @@ Public Class clsChannelClient
 
                 End Try
 
+                pen.Dispose()
                 m_g = g_main.m_frmSignal.m_g
 
 
@@ -231,6 +233,7 @@ Public Class clsChannelClient
 
                 End Try
 
+                pen.Dispose()
                 m_g = g_main.m_frmSignal.m_g
 
             End If
@@ -383,7 +386,6 @@ Public Class clsChannelClient
                             ShowAlawSignal(nRet, True)
                         End If
                     Catch e As Exception
-                        m_iomutex.ReleaseMutex()
                         Exit While
                     Finally
                         m_iomutex.ReleaseMutex()
@@ -512,6 +514,8 @@ Public Class clsChannelClient
             Console.WriteLine("ArgumentNullException: {0}", e)
         Catch e As SocketException
             Console.WriteLine("SocketException: {0}", e)
+        Finally
+            If (m_client IsNot Nothing) Then m_client.Close()
         End Try
     End Sub
 
@@ -704,6 +708,7 @@ Public Class clsChannelClient
 
                 End Try
 
+                pen.Dispose()
                 m_gDC = g_main.m_frmDC.m_g
             End If
             g_main.m_frmDC.m_mutex.ReleaseMutex()
