@@ -94,15 +94,20 @@ Public Class frmRecorderSetting
                 End If
             End If
             If Not picDriverMonitoring.Image Is Nothing Then
-                ' The reply is not checked here, so the check icon is set whatever the server
-                ' returns.
+                ' The reply is checked the same way as the other rows.
                 If cmbDriverMonitoring.Text = "Yes" Then
                     sResult = frmMain.UcZalreRio1.UsbWatcher(m_sRecorderName, "TRUE")
                 Else
                     sResult = frmMain.UcZalreRio1.UsbWatcher(m_sRecorderName, "FALSE")
                 End If
-                picDriverMonitoring.Image = My.Resources.Check_16x16
-                Refresh()
+                If sResult.ToUpper.Contains("SUCCESS") = True Then
+                    picDriverMonitoring.Image = My.Resources.Check_16x16
+                    Refresh()
+                Else
+                    picDriverMonitoring.Image = My.Resources.Cancel_16x16
+                    Refresh()
+                    If MsgBox("An Error:" & sResult & vbCrLf & "do you want to continue?", MsgBoxStyle.YesNo) = MsgBoxResult.No Then Exit Sub
+                End If
             End If
             If Not picStereo.Image Is Nothing Then
                 sResult = ""
@@ -162,6 +167,8 @@ Public Class frmRecorderSetting
         Catch ex As Exception
             Cursor = Cursors.Default
             MsgBox(ex.Message)
+        Finally
+            Cursor = Cursors.Default
         End Try
     End Sub
 
@@ -405,11 +412,10 @@ Public Class frmRecorderSetting
     End Sub
 
     ''' <summary>
-    ''' Any key pressed in any setting control runs a full Apply while changes are pending, not only
-    ''' Enter.
+    ''' Pressing Enter in any setting control runs a full Apply while changes are pending.
     ''' </summary>
     Private Sub nudFlashTime_KeyDown(sender As Object, e As KeyEventArgs) Handles cmbOfflineDetection.KeyDown, nudFlashTime.KeyDown, nudMaxRecordTime.KeyDown, nudNumberClearTimeOut.KeyDown, nudStateClearTimeOut.KeyDown, cmbDriverMonitoring.KeyDown, cmbStereoRecoring.KeyDown, nudCidTimeOut.KeyDown, nudRealighnTime.KeyDown, nudResetMSP.KeyDown, nudRingPatternCount.KeyDown
-        If btnApply.Enabled = True Then btnSave_Click(Me, Nothing)
+        If e.KeyCode = Keys.Enter AndAlso btnApply.Enabled = True Then btnSave_Click(Me, Nothing)
     End Sub
 
     Private Sub cmbDriverMonitoring_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cmbDriverMonitoring.SelectedIndexChanged
