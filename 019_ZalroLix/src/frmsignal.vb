@@ -9,9 +9,9 @@ Public Class frmSignal
     Public m_brsh As New SolidBrush(Color.AliceBlue)
 
     Private Sub frmSignal_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
-        ' Closing is cancelled and the window only hidden, so this form instance stays alive and
-        ' can be shown again with new channels.
-        e.Cancel = True
+        ' When the user closes it, closing is cancelled and the window only hidden, so this form
+        ' instance stays alive and can be shown again with new channels.
+        e.Cancel = (e.CloseReason = CloseReason.UserClosing)
         Me.Hide()
         g_main.StopAllShowsignals()
         For j = 0 To m_Purechannels.Count - 1
@@ -93,14 +93,17 @@ Public Class frmSignal
     End Sub
 
     Private Sub SaveToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveToolStripMenuItem.Click
-        m_bitmap.Save("c:\tst.bmp")
+        SaveFileDialog1.Filter = "Bitmap (*.bmp)|*.bmp"
+        If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            m_bitmap.Save(SaveFileDialog1.FileName, System.Drawing.Imaging.ImageFormat.Bmp)
+        End If
     End Sub
 
     Private Sub frmSignal_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Try
             ' The 100 ms wait keeps a repaint from blocking the UI thread for long while the mutex
-            ' is held elsewhere.
-            m_mutex.WaitOne(100, True)
+            ' is held elsewhere; if it times out, this frame is skipped.
+            If Not m_mutex.WaitOne(100, True) Then Exit Sub
             Try
                 For j = 0 To m_Purechannels.Count - 1
                     m_brsh.Color = m_Purechannels(j).m_color
@@ -111,7 +114,10 @@ Public Class frmSignal
                 e.Graphics.DrawImageUnscaled(m_bitmap, 0, 10)
                 ' Each frame is drawn once, then swapped for a blank bitmap, so plots and names
                 ' start empty on the next tick.
-                m_bitmap = New Bitmap(Me.Width, Me.Height - 46, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+                Dim bmp As New Bitmap(Me.Width, Me.Height - 46, System.Drawing.Imaging.PixelFormat.Format32bppRgb)
+                m_g.Dispose()
+                m_bitmap.Dispose()
+                m_bitmap = bmp
                 m_bitmap.MakeTransparent()
                 m_g = Graphics.FromImage(m_bitmap)
             Catch ex As Exception
