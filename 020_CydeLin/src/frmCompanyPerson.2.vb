@@ -69,17 +69,16 @@ Partial Public Class frmCompanyPerson
             If Environment.OSVersion.Platform = PlatformID.Win32NT Then LoadKeyboardLayout("00000429", 1)
 
             Call Fill_User(3)
-            ' If the quarantine form id cannot be found, the button is disabled and the load
-            ' returns early. The job groups, sFilePath, hiding grpWait and the focus on txtName
-            ' are then all skipped, although Finally still runs.
+            ' If the quarantine form id cannot be found, the button is disabled and the rest of
+            ' the load still runs.
             If btnQurantine.Enabled = True Then
                 ss = ThisGenaral.GeneralQuery_asM(iUserId, sConnect, " select iId as M from tblIMS_Tables" & _
                 " where chEFormName='frmQuarantine'")
                 If ss = "Z1" Or ss = "Error" Then
                     btnQurantine.Enabled = False
-                    Exit Sub
+                Else
+                    iFormId = CInt(ss)
                 End If
-                iFormId = CInt(ss)
             End If
             Me.Cursor = Cursors.Default
             cn = Connect.ConnectDB(sConnect)
