@@ -92,7 +92,10 @@ Partial Public Class frmCompanyPerson
             tv.EndUpdate()
 
         Catch ex As Exception
+            bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\SearchById",
+                     "strTFId:" & strTFId, sQuery & "sQuery:" & sq2, 7, 1, "", True, 0)
         Finally
+            Me.Cursor = Cursors.Default
             If cn.State = ConnectionState.Open Then cn.Close()
         End Try
     End Sub
@@ -130,10 +133,12 @@ Partial Public Class frmCompanyPerson
                     sq2 = " where P.bDelete=0 " & sGroup & " and (P.chName like '%" & sTemp & "%' or P.chPFName like '%" & sTemp & "%' or P.chFax like '%" & sTemp & "%' or P.chTel1 like '%" & sTemp & "%' or P.chTel2 like '%" & sTemp & "%' or P.chTel3 like '%" & sTemp & "%' or P.chTel4 like '%" & sTemp & "%' or P.chTel5 like '%" & sTemp & "%' or P.chTel6 like '%" & sTemp & "%' or P.chTel7 like '%" & sTemp & "%' or P.chTel8 like '%" & sTemp & "%' or P.chTel9 like '%" & sTemp & "%' or P.chTel10 like '%" & sTemp & "%' or P.chMobile like '%" & sTemp & "%' or P.chE_Mail like '%" & sTemp & "%' or P.chWeb_Page like '%" & sTemp & "%' or P.chPostalCode like '%" & sTemp & "%' or P.chAddress like '%" & sTemp & "%' or P.chNote like '%" & sTemp & "%')"
                 Else
                     If chkComplate.Checked Then
-                        sq2 = SearchComplate() & sGroup
+                        sq2 = SearchComplate()
                     Else
-                        sq2 = SearchHalf() & sGroup
+                        sq2 = SearchHalf()
                     End If
+                    If sq2 = "Error" Then Exit Sub
+                    sq2 &= sGroup
                 End If
                 Me.Cursor = Cursors.WaitCursor
                 lblTime.Text = ""
@@ -196,6 +201,7 @@ Partial Public Class frmCompanyPerson
             bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\btnSearchCP_Click",
                      "Sender:" & sender.ToString, sQuery & "sQuery:" & sq2, 7, 1, "", True, 0)
         Finally
+            Me.Cursor = Cursors.Default
             If cn.State = ConnectionState.Open Then cn.Close()
         End Try
 
@@ -340,7 +346,7 @@ Partial Public Class frmCompanyPerson
             End If
 
             If sQuery = "" Then
-                If chkP.Checked And (cmbC.SelectedIndex <> 0 Or (cmbC.SelectedIndex <> -1)) Then
+                If chkP.Checked And (cmbC.SelectedIndex <> 0 And (cmbC.SelectedIndex <> -1)) Then
                     sQuery = "  where P.iCId=" & cmbCCd.SelectedItem
                 Else
                     msg.ShowMessage(0, ".لطفاًً موردی را برای جستجو مشخص نماييد", "خطا", "تاًييد", "", "", Windows.Forms.MessageBoxButtons.OK, Windows.Forms.MessageBoxIcon.Warning, Windows.Forms.MessageBoxDefaultButton.Button1, Windows.Forms.MessageBoxOptions.RightAlign)
