@@ -68,6 +68,7 @@ Partial Public Class frmCompanyPerson
                             ' and the count becomes 5.
                             If InStr(sQAdminUserId, "," & iId & ",") = 0 And iTotalF >= iMaxFixQNo Then
                                 msg.ShowMessage(0, "  حداکثر تعداد مالکیت مشتری های دائم  " & iMaxFixQNo & "  می باشد . ", "خطا", "تاًييد", "", " ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign)
+                                chkQ.Checked = False
                                 Return
                             End If
                             iTotalF = iTotalF + 1
@@ -86,8 +87,21 @@ Partial Public Class frmCompanyPerson
                         Else
                             msg.ShowMessage(0, "  این شرکت به مالکیت مشتری دائم شما درآمد  ", "اطلاع", "تاًييد", "", " ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign)
                         End If
+                    Else
+                        chkQ.Tag = IIf(chkQ.Tag = 1, 2, 1)
+                        chkQ.Checked = (chkQ.Tag = 2)
+                        msg.ShowMessage(0, " .بروز خطا ، لطفا مجدداً اقدام نمایید", "خطا", "تاًييد", "", " ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign)
+                        Using cn As SqlConnection = Connect.ConnectDB(sConnect)
+                            Dim cmd As New SqlCommand("update tblIMS_Quarantine set iQ=@iQ where iCPId=@iCPId and iPId=@iPId", cn)
+                            cmd.Parameters.AddWithValue("@iQ", chkQ.Tag)
+                            cmd.Parameters.AddWithValue("@iCPId", Val(lblId.Text))
+                            cmd.Parameters.AddWithValue("@iPId", iId)
+                            cmd.ExecuteNonQuery()
+                        End Using
                     End If
                 Else
+                    chkQ.Tag = IIf(chkQ.Tag = 1, 2, 1)
+                    chkQ.Checked = (chkQ.Tag = 2)
                     msg.ShowMessage(0, " .بروز خطا ، لطفا مجدداً اقدام نمایید", "خطا", "تاًييد", "", " ", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1, MessageBoxOptions.RightAlign)
                 End If
             End If
