@@ -65,9 +65,15 @@ Public Class frmChackStore
     Private Sub btnOk_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOk.Click
         Dim NCSI As New TNeededCheckStoreItems()
         NCSI.bIsDeleted = False
-        ' Both boxes must hold whole numbers. Integer.Parse throws on empty or non-numeric text.
-        NCSI.iCountWithoutPack = Integer.Parse(txtBoxWithoutPack.Text)
-        NCSI.iCountPack = Integer.Parse(TxtBoxPack.Text)
+        ' Both boxes must hold whole numbers. Empty or non-numeric text is reported and nothing is saved.
+        Dim iWithoutPack As Integer
+        Dim iPack As Integer
+        If Not Integer.TryParse(txtBoxWithoutPack.Text, iWithoutPack) OrElse Not Integer.TryParse(TxtBoxPack.Text, iPack) Then
+            MsgBox("مقدار وارد شده معتبر نیست")
+            Return
+        End If
+        NCSI.iCountWithoutPack = iWithoutPack
+        NCSI.iCountPack = iPack
         ' The expected figures are the stock values passed in when the form opened. They are not
         ' reread here.
         NCSI.iECountWithoutPack = m_iCountWithoutPack
@@ -108,6 +114,7 @@ Public Class frmChackStore
     End Function
 
     Private Sub ToolStripMenuItemDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ToolStripMenuItemDelete.Click
+        If DGViewCheckStoreDetails.SelectedRows.Count = 0 Then Return
         Dim saveId As Long = DGViewCheckStoreDetails.SelectedRows(0).Tag
         If g_DatabaseMng.Delete_tblCheckStore(saveId) Then
             DGViewCheckStoreDetails.Rows.Remove(DGViewCheckStoreDetails.SelectedRows(0))
