@@ -367,7 +367,7 @@ Partial Public Class frmSetting
             Me.chkChangePassword.Text = "Can change password"
             Me.chkAddCartable.Text = "Access to Edit Cartables"
             Me.btnCopyAccesses.Text = "Copy Accesses"
-            Me.btnCopyAccesses.Text = "Paste Accesses"
+            Me.btnPasteAccess.Text = "Paste Accesses"
             Me.chkAccessToIconWindows.Text = "Access to IconWindow"
             Me.chkPBLimited.Text = "Limited"
         Else
