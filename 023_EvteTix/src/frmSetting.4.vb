@@ -63,6 +63,7 @@ Partial Public Class frmSetting
                 btnNewUser_Click(Me, Nothing)
             End If
         Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
 
         End Try
 
@@ -201,7 +202,7 @@ Partial Public Class frmSetting
             End If
         End If
 
-        u.Update(username, NorvivexSecurityManager.enmSecurityUserLevel.Custom)
+        If chkFullControl.Checked Then u.Update(username, NorvivexSecurityManager.enmSecurityUserLevel.Administrator) Else u.Update(username, NorvivexSecurityManager.enmSecurityUserLevel.Custom)
 
         ' change password if it is not as same as before
         If Not txtUserPass.Tag Is Nothing Then
@@ -297,9 +298,9 @@ Partial Public Class frmSetting
                     Me.EditSelectedUser(CType(gbPermissions.Tag, TreeNode).Text, CType(gbPermissions.Tag, TreeNode).Tag(0))
                 End If
             Catch ex As Exception
-
+                MsgBox(ex.Message, MsgBoxStyle.Exclamation)
             End Try
-            ' Exceptions are swallowed above, so the cursor is always restored here.
+            ' Exceptions are caught above, so the cursor is always restored here.
             Cursor = Cursors.Default
         End If
 
