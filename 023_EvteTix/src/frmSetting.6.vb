@@ -354,6 +354,7 @@ Partial Public Class frmSetting
     End Sub
     Private Sub bwRefresh_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwGlobalRefresh.RunWorkerCompleted
         Try
+            If e.Error IsNot Nothing Then Throw e.Error
             If e.Result Is Nothing Then Exit Sub
             Dim obj() As Object = e.Result
 
@@ -452,7 +453,7 @@ Partial Public Class frmSetting
 
             End If
         Catch ex As Exception
-
+            MessageBox.Show(ex.Message)
         End Try
         btnDBApply.Enabled = True
 
