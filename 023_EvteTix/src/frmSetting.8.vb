@@ -133,7 +133,10 @@ Partial Public Class frmSetting
         Return True
     End Function
     Private Sub btnSchedulerNew_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSchedulerNew.Click
-        CheckSchedulerChange()
+        If btnAddSchedule.Enabled AndAlso CheckSchedulerChange() Then
+            btnAddSchedule_Click(Me, Nothing)
+            Exit Sub
+        End If
 
         ' Start and stop are set to the same moment so a fresh entry passes the ordering check.
         dtpScheduleStartTime.Value = Now
@@ -239,12 +242,12 @@ Partial Public Class frmSetting
 
     Private Sub dgvOfflineServiceSchedluer_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles dgvOfflineServiceSchedluer.SelectionChanged
         If dgvOfflineServiceSchedluer.SelectedRows.Count > 0 Then
+            ' Loading a row into the editor fires change handlers that enable btnAddSchedule
+            ' and, through its EnabledChanged handler, ApplyButton. The earlier ApplyButton
+            ' state is kept here so that selecting a row alone does not leave the form marked
+            ' as changed.
+            Dim bTemp As Boolean = ApplyButton.Enabled
             Try
-                ' Loading a row into the editor fires change handlers that enable btnAddSchedule
-                ' and, through its EnabledChanged handler, ApplyButton. The earlier ApplyButton
-                ' state is kept here so that selecting a row alone does not leave the form marked
-                ' as changed.
-                Dim bTemp As Boolean = ApplyButton.Enabled
                 Dim iSchedulerId As Integer = dgvOfflineServiceSchedluer.SelectedRows(0).Cells(0).Value
                 gbNewScheduler.Tag = iSchedulerId
                 If UcSettingManagement1.m_db.iLanguage.Contains("English") Then btnAddSchedule.Text = "Update" Else btnAddSchedule.Text = "ذخیره"
@@ -263,7 +266,7 @@ Partial Public Class frmSetting
 
                 ' iWeekDay is a seven-character mask ordered Saturday to Friday, for example
                 ' "1000001" for Saturday and Friday. A shorter value throws, and the catch below
-                ' leaves the remaining fields as they were.
+                ' clears the editor.
                 Dim wDay As String = dgvOfflineServiceSchedluer.SelectedRows(0).Cells("iWeekDay").Value
                 chkSchedulerSaturday.Checked = (wDay(0) = "1")
                 chkSchedulerSunday.Checked = (wDay(1) = "1")
@@ -279,6 +282,10 @@ Partial Public Class frmSetting
                 If btnAddSchedule.Enabled Then btnAddSchedule.Enabled = False
                 If bTemp = False Then ApplyButton.Enabled = False
             Catch ex As Exception
+                btnAddSchedule.Enabled = False
+                btnSchedulerNew_Click(Me, Nothing)
+                btnSchedulerRemove.Enabled = True
+                If bTemp = False Then ApplyButton.Enabled = False
 
             End Try
         End If
@@ -324,6 +331,7 @@ Partial Public Class frmSetting
         ' A row deleted from the grid with the keyboard goes through the same removal path as the
         ' Remove button.
         btnSchedulerRemove_Click(Me, Nothing)
+        e.Cancel = True
     End Sub
 
     Private Sub txtSchedulerDescription_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles dtpScheduleStartTime.KeyDown, dtpScheduleStopTime.KeyDown, chkSchedulerSaturday.KeyDown, chkSchedulerSunday.KeyDown, chkSchedulerMonday.KeyDown, chkSchedulerTuesday.KeyDown, chkSchedulerWednesday.KeyDown, chkSchedulerThursday.KeyDown, chkSchedulerFriday.KeyDown, chkSchedulerAllWeekday.KeyDown, txtSchedulerDescription.KeyDown
