@@ -77,6 +77,7 @@ Public Class ucSettingManagement
     ''' a set to learn whether the call reached the database.
     ''' </summary>
     Public sLastError As String = ""
+    Private ReadOnly oSettingLock As New Object()
     Public Sub New()
 
         ' This call is required by the Windows Form Designer.
@@ -144,8 +145,10 @@ Public Property UserId() As Integer
             ' one database write each. Without a user id the value is dropped and nothing is
             ' stored.
             If iUserId > 0 Then
-                m_db.iLanguage = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iLanguage = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -166,8 +169,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As enmIconType)
             If iUserId > 0 Then
-                m_db.iShowIconWindow = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iShowIconWindow = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -185,8 +190,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Short)
             If iUserId > 0 Then
-                m_db.iTimeAdjustMode = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iTimeAdjustMode = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -203,8 +210,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As enmLogState)
             If iUserId > 0 Then
-                m_db.iLogMode = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iLogMode = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -221,8 +230,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Boolean)
             If iUserId > 0 Then
-                m_db.bAlarmingNewRecord = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.bAlarmingNewRecord = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -239,8 +250,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Boolean)
             If iUserId > 0 Then
-                m_db.bDecodeFsk = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.bDecodeFsk = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -257,8 +270,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Boolean)
             If iUserId > 0 Then
-                m_db.bAutoRun = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.bAutoRun = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -275,8 +290,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Boolean)
             If iUserId > 0 Then
-                m_db.bDefaultGoldwave = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.bDefaultGoldwave = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -293,8 +310,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Short)
             If iUserId > 0 Then
-                m_db.iblinklongsec = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iblinklongsec = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -313,8 +332,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Short)
             If iUserId > 0 Then
-                m_db.iIconwindonHeight = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iIconwindonHeight = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -331,8 +352,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Short)
             If iUserId > 0 Then
-                m_db.iIconwindonWidth = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iIconwindonWidth = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -349,8 +372,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Short)
             If iUserId > 0 Then
-                m_db.iCallCenterMaxDiffer = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iCallCenterMaxDiffer = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -367,8 +392,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Boolean)
             If iUserId > 0 Then
-                m_db.bShowInactiveCards = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.bShowInactiveCards = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -385,8 +412,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As String)
             If iUserId > 0 Then
-                m_db.strCallInfoTable = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.strCallInfoTable = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -405,8 +434,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As String)
             If iUserId > 0 Then
-                m_db.strShowingElement = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.strShowingElement = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -423,8 +454,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As String)
             If iUserId > 0 Then
-                m_db.strColumnsWidth = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.strColumnsWidth = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -441,8 +474,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As String)
             If iUserId > 0 Then
-                m_db.strFont = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.strFont = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -459,8 +494,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As Boolean)
             If iUserId > 0 Then
-                m_db.bTopmostIconWindow = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.bTopmostIconWindow = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -477,8 +514,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As String)
             If iUserId > 0 Then
-                m_db.chAdvanced = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.chAdvanced = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -496,8 +535,10 @@ Public Property UserId() As Integer
         End Get
         Set(ByVal value As enmIconWindowMode)
             If iUserId > 0 Then
-                m_db.iIconwindonMode = value
-                m_db.Save(iUserId, sLastError)
+                SyncLock oSettingLock
+                    m_db.iIconwindonMode = value
+                    m_db.Save(iUserId, sLastError)
+                End SyncLock
             End If
         End Set
     End Property
@@ -523,8 +564,10 @@ Public Property UserId() As Integer
             If sConnectionstring.Length > 0 AndAlso iUserId > 0 Then
                 ' Language(False) is used only to force a reload of the whole record. Its returned
                 ' string merely signals that the work ran.
-                Dim objResult As Object = Me.Language(False)
-                e.Result = objResult
+                SyncLock oSettingLock
+                    Dim objResult As Object = Me.Language(False)
+                    e.Result = objResult
+                End SyncLock
             End If
         Catch ex As Exception
 
