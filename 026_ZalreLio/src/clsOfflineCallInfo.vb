@@ -7,6 +7,7 @@ Public Class clsOfflineCallInfo
     Private m_dsTotal As DataSet
     Private m_da As SqlDataAdapter
     Private m_cn As SqlConnection
+    Private ReadOnly m_dsLock As New Object
     Public Shared m_CallInfo As String = "OfflineCallInfo"
     Public Shared m_sServerName As String = ""
     Private m_Count As Long = 0
@@ -23,7 +24,7 @@ Public Class clsOfflineCallInfo
     ''' </summary>
     Public ReadOnly Property Ds() As DataSet
         Get
-            SyncLock m_dsTotal
+            SyncLock m_dsLock
                 Try
                     Dim dsTemp As DataSet = m_dsTotal
                     m_dsTotal = New DataSet
@@ -132,7 +133,7 @@ Public Class clsOfflineCallInfo
 
     Public Function IsUniqueCallerId(ByVal s As String) As Boolean
         Dim com As String = " select count(callerid)  from  " & m_CallInfo & " " & _
-        " group by callerid  having count(callerid) = 1 and callerid like '%' + @s + '%' "
+        " group by callerid  having count(callerid) > 1 and callerid like '%' + @s + '%' "
 
 
         Dim gc As SqlCommand
@@ -194,7 +195,7 @@ tobegin:
         Dim dr As SqlDataReader
         dr = Nothing
 
-        SyncLock m_dsTotal
+        SyncLock m_dsLock
             Try
                 bRetry = False
 
@@ -255,7 +256,7 @@ tobegin:
     End Function
 
     ''' <summary>
-    ''' Ds and All lock on m_dsTotal, so it has to exist before either is used.
+    ''' Ds and All use m_dsTotal, so it has to exist before either is used.
     ''' </summary>
     Public Sub New()
         m_da = New SqlDataAdapter
