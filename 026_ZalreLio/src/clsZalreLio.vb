@@ -70,8 +70,8 @@ Public Class clsZalreLio
 
         Dim mesData As New NorvivexCoDataBaseManagement.clsCallCenterMassage
         Dim CallCenterMessage As NorvivexCoDataBaseManagement.clsCallCenterMassage.TCallCenterMessage = mesData.GetMessageInfo(sConnectionString, m_strQuery)
-        ' If reading the settings fails, the remaining shared values keep their defaults (False,
-        ' Nothing or 0).
+        ' If reading the settings fails, the error is logged and the remaining shared values keep
+        ' their defaults (False, Nothing or 0).
         Try
             MapperForm.UcSettingManagement1.ConnectionString = sConnectionString
             MapperForm.UcSettingManagement1.UserId = iUserId
@@ -83,6 +83,7 @@ Public Class clsZalreLio
             m_iCallCenterShift = MapperForm.UcSettingManagement1.CallCenterMaxDiffer(True)
             m_strShowingColumn = MapperForm.UcSettingManagement1.ShowingElement(True)
         Catch ex As Exception
+            AddLog(ex.Message, "clsZalreLio.Init")
         End Try
         ' The search starts once the settings it reads are in place.
         MapperForm.Init(CallCenterMessage)
