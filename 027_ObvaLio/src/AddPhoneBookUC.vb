@@ -78,9 +78,12 @@ Public Class AddPhoneBookUC
                 cmbCompanies.Tag = 0
             ElseIf Not cmbCompanies.SelectedItem Is Nothing Then
                 ' cmbCompanyids is a hidden list that runs parallel to cmbCompanies, so the same
-                ' index gives the company id. If text was typed but no item is selected, Tag keeps
-                ' its value from the previous save.
+                ' index gives the company id. If text was typed but no item is selected, the typed
+                ' text is matched against the list, and 0 is used when it matches no company.
                 cmbCompanies.Tag = cmbCompanyids.Items.Item(cmbCompanies.SelectedIndex)
+            Else
+                Dim iIdx As Integer = cmbCompanies.FindStringExact(cmbCompanies.Text)
+                cmbCompanies.Tag = If(iIdx >= 0, cmbCompanyids.Items.Item(iIdx), 0)
             End If
 
             oCont.bDelete = False
@@ -134,13 +137,14 @@ Public Class AddPhoneBookUC
                 End If
             End If
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
     End Sub
 
     Private Sub bwLoad_DoWork(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwLoad.DoWork
         Try
             Dim oCp As New clsCompanyPerson
-            oCp.FillCompanyPerson()
+            e.Result = oCp.FillCompanyPerson()
         Catch ex As Exception
         End Try
     End Sub
@@ -151,6 +155,10 @@ Public Class AddPhoneBookUC
     ''' </summary>
     Private Sub bwLoad_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwLoad.RunWorkerCompleted
         Me.btnRefreshCompanies.Enabled = True
+        If Not CBool(e.Result) Then
+            MsgBox("Can not load the companies!")
+            Return
+        End If
         Try
             ' Both lists are cleared and filled in the same loop so their indexes stay aligned.
             ' Filling only one of them would break the id lookup at save time.
