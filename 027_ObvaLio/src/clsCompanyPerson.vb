@@ -62,8 +62,9 @@ Public Class clsCompanyPerson
             'Start Get New iId
             Dim iId As Integer
             cn = connect.SimpleConnectToDB(m_Connection)
-            sSQL = "select max(iId)  as M from  tblIMS_CompanyPerson"
-            cmd = New SqlCommand(sSQL, cn)
+            tr = cn.BeginTransaction
+            sSQL = "select max(iId)  as M from  tblIMS_CompanyPerson with (updlock, holdlock)"
+            cmd = New SqlCommand(sSQL, cn, tr)
             Dim ds As SqlDataReader = cmd.ExecuteReader()
             If ds.HasRows = True Then
                 Do While ds.Read()
@@ -79,8 +80,6 @@ Public Class clsCompanyPerson
             ds.Close()
             'End Get New iId
 
-            cn = connect.SimpleConnectToDB(m_Connection)
-            tr = cn.BeginTransaction
             sSQL = "select * from tblIMS_CompanyPerson where bDelete =0 "
             cmd = New SqlCommand(sSQL, cn, tr)
             Dim da As New SqlDataAdapter()
@@ -138,7 +137,7 @@ Public Class clsCompanyPerson
                 Exit Function
             End Try
         Catch ex As Exception
-            tr.Rollback()
+            If tr IsNot Nothing AndAlso tr.Connection IsNot Nothing Then tr.Rollback()
             Save = "Error|" & ex.Message
         Finally
             If cn.State = ConnectionState.Open Then cn.Close()
@@ -205,7 +204,7 @@ Public Class clsCompanyPerson
             Update = "Z|" & iId & "|" & chPFName & " " & chName
             Exit Function
         Catch ex As Exception
-            tr.Rollback()
+            If tr IsNot Nothing AndAlso tr.Connection IsNot Nothing Then tr.Rollback()
             Update = "Error|" & ex.Message
         Finally
             If cn.State = ConnectionState.Open Then cn.Close()
@@ -399,7 +398,7 @@ Public Class clsCompanyPerson
             Delete = "Z"
             Exit Function
         Catch ex As Exception
-            tr.Rollback()
+            If tr IsNot Nothing AndAlso tr.Connection IsNot Nothing Then tr.Rollback()
             Delete = ex.Message
         Finally
             If cn.State = ConnectionState.Open Then cn.Close()
@@ -419,6 +418,7 @@ Public Class clsCompanyPerson
             End If
 
             ds1.Close()
+            cn = connect.SimpleConnectToDB(m_Connection)
             tr = cn.BeginTransaction
             sSQL = "Delete from tblIMS_CompanyPerson where iId=" & iId
             cmd = New SqlCommand(sSQL, cn, tr)
@@ -427,7 +427,7 @@ Public Class clsCompanyPerson
             Delete_Physical = "Z"
             Exit Function
         Catch ex As Exception
-            tr.Rollback()
+            If tr IsNot Nothing AndAlso tr.Connection IsNot Nothing Then tr.Rollback()
             Delete_Physical = "Error"
         Finally
             If cn.State = ConnectionState.Open Then cn.Close()

@@ -500,7 +500,7 @@ namespace SqlServer
                         continue;
                     }
                     if (u == "COLLATE") { sb.Append("COLLATE NOCASE "); i += 2; continue; }
-                    if (u == "WITH" && i + 2 < iTo && t[i + 1].IsOp("(") && t[i + 2].Is("NOLOCK")) { i = Close(t, i + 1); continue; }
+                    if (u == "WITH" && i + 2 < iTo && t[i + 1].IsOp("(") && (t[i + 2].Is("NOLOCK") || t[i + 2].Is("UPDLOCK"))) { i = Close(t, i + 1); continue; }
                     if (u == "GETDATE" || u == "CURRENT_TIMESTAMP") { sb.Append(GETDATE).Append(' '); i++; continue; }
                 }
                 if ((k.m_eKind == eTok.Word && !bCall) || k.m_eKind == eTok.Name)
