@@ -28,6 +28,7 @@ Public Class clsFax
                 Return Nothing
             Finally
                 If Not (dt Is Nothing) AndAlso Not (dt.IsClosed) Then dt.Close()
+                If dt Is Nothing AndAlso Not (m_con Is Nothing) Then m_con.Close()
             End Try
             Return Me
         Catch ex As Exception
