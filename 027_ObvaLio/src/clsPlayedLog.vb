@@ -102,6 +102,7 @@ Public Class clsPlayedLog
 
             com.ExecuteNonQuery()
         End If
+        Return True
 
     End Function
 
