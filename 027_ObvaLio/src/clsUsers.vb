@@ -119,12 +119,15 @@ Public Class clsUsers
         cmd.Parameters.AddWithValue("@Id", iId)
 
         Try
+            Dim cmdOld As New SqlClient.SqlCommand("SELECT [NickName] FROM [dbo].[User] WHERE Id = @Id", m_cn)
+            cmdOld.Parameters.AddWithValue("@Id", iId)
+            cmd.Parameters.AddWithValue("@OldName", If(cmdOld.ExecuteScalar(), DBNull.Value))
             cmd.ExecuteNonQuery()
             If chUserName.Length > 0 Then
 
                 cmd.CommandText = "UPDATE [dbo].[tblIMS_Personnel] " & _
                                             "set [chUserName]=@NickName " + _
-                                            "where [chUserName]=@NickName"
+                                            "where [chUserName]=@OldName"
                 cmd.ExecuteNonQuery()
             End If
             Return iId & "|" & chUserName
@@ -484,11 +487,14 @@ Public Class clsUsers
         cmd.Parameters.AddWithValue("@NickName", chUserName)
         cmd.Parameters.AddWithValue("@Id", sId)
         Try
+            Dim cmdOld As New SqlClient.SqlCommand("SELECT [NickName] FROM [dbo].[User] WHERE Id = @Id", m_cn)
+            cmdOld.Parameters.AddWithValue("@Id", sId)
+            cmd.Parameters.AddWithValue("@OldName", If(cmdOld.ExecuteScalar(), DBNull.Value))
             cmd.ExecuteNonQuery()
 
             cmd.CommandText = "UPDATE [dbo].[tblIMS_Personnel] " & _
                             "set [chUserName]=@NickName " + _
-                            "where [chUserName]=@NickName"
+                            "where [chUserName]=@OldName"
             cmd.ExecuteNonQuery()
 
             Return ""
