@@ -15,8 +15,8 @@ Public Class clsFindUDPServer
             If value = True Then
                 m_bActive = True
                 Try
-                    ' One-shot timer: after 15000 ms it clears m_bActive, which the loop checks
-                    ' only between receives.
+                    ' One-shot timer: after 15000 ms it clears m_bActive and closes the client,
+                    ' so a blocked receive ends and the loop sees the cleared flag.
                     m_timer = New System.Threading.Timer(AddressOf timer_Tick, Nothing, 15000, System.Threading.Timeout.Infinite)
                 Catch ex As Exception
 
@@ -83,7 +83,9 @@ Public Class clsFindUDPServer
                     End If
                 End If
             Catch ex As Exception
-
+                If m_udpFinder Is Nothing Then
+                    m_bActive = False
+                End If
             End Try
             ' Closing and clearing the client after every datagram means a fresh UdpClient is
             ' bound on the next pass; closing it from Enable = False also makes a blocked Receive
@@ -101,6 +103,14 @@ Public Class clsFindUDPServer
     End Sub
     Private Sub timer_Tick(ByVal state As Object)
         m_bActive = False
+        Try
+            Dim finder As UdpClient = m_udpFinder
+            If finder IsNot Nothing Then
+                finder.Close()
+            End If
+        Catch ex As Exception
+
+        End Try
     End Sub
     Public Sub New(ByVal port As Integer)
         nPort = port
