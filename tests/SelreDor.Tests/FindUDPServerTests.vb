@@ -35,4 +35,16 @@ Public Class FindUDPServerTests
         t.Join(5000)
         Assert.Equal({"ab12", "cd34"}, found.ToArray())
     End Sub
+
+    <Fact>
+    Public Sub ASearchThatNoServerAnswersEndsAfterItsTimeOut()
+        Dim finder As New clsFindUDPServer(FreeUdpPort())
+        finder.Enable = True
+        Dim t As New Thread(Sub() finder.tr_finder(New BackgroundWorker With {.WorkerReportsProgress = True}))
+        t.Start()
+        ' The search times out after 15 s even while it is waiting for a datagram.
+        Dim bEnded As Boolean = t.Join(20000)
+        finder.Enable = False
+        Assert.True(bEnded)
+    End Sub
 End Class
