@@ -160,6 +160,8 @@ Public Class OfficeFormsTests
         row.Selected = True
         Run(frm, "CheckStoreToolStripMenuItem_Click", Nothing, EventArgs.Empty)
         Dim chk As DaldeVo.frmChackStore = Application.OpenForms.OfType(Of DaldeVo.frmChackStore).Single()
+        CType(Field(chk, "TxtBoxPack"), TextBox).Text = ""
+        Assert.Equal(1, ClosingDialogs(Sub() CType(Field(chk, "btnOk"), Button).PerformClick()).Count)
         CType(Field(chk, "txtBoxWithoutPack"), TextBox).Text = "1"
         CType(Field(chk, "TxtBoxPack"), TextBox).Text = "1"
         CType(Field(chk, "btnOk"), Button).PerformClick()
@@ -253,6 +255,7 @@ Public Class OfficeFormsTests
         Assert.False(chkQ.Checked)
         Assert.Equal(1, ClosingDialogs(Sub() chkQ.Checked = True).Count)
         Assert.Equal(1, CInt(m_Sql.Scalar("SELECT iQ FROM tblIMS_Quarantine WHERE iCPId = 8")))
+        Assert.False(chkQ.Checked)
 
         Run(frm, "Show_Contact", 7)
         Assert.True(chkQ.Checked)
