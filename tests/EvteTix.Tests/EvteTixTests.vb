@@ -165,6 +165,17 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
+    Public Sub AdministratorSaved_WithFullControl_StaysAdministrator()
+        AddUser(40, "BOSS40", "pw")
+        m_db.Execute("UPDATE [User] SET [iLevel] = 2 WHERE [Id] = 40")
+        Dim f As frmSetting = OpenSetting()
+        SelectUser(f, "BOSS40")
+        Assert.True(Checked(f, "chkFullControl"))
+        Click(Find(Of Button)(f, "btnSaveUser"))
+        Assert.Equal(2, CInt(m_db.Execute("SELECT [iLevel] FROM [User] WHERE [Id] = 40")))
+    End Sub
+
+    <Fact>
     Public Sub UserIsRenamedAndItsPasswordChanged()
         AddUser(30, "RENAMEME", "old", "Security", 0)
         Dim f As frmSetting = OpenSetting()
