@@ -133,4 +133,18 @@ Public Class ObvaLioTests
         Assert.Equal("ADMIN: Contact Manager", dt.Rows(0)("UserName"))
         Assert.Equal(True, m_db.Execute("SELECT [Played] FROM [OfflineCallInfo] WHERE [CallID] = @id", "@id", CALL_A))
     End Sub
+
+    <Fact>
+    Public Sub Rename_RenamesTheUsersPersonnelRow()
+        m_db.Execute("INSERT INTO [User] ([Id], [NickName], [iLevel]) VALUES (2, 'OPERATOR', 3)")
+        m_db.Execute("INSERT INTO [tblIMS_Personnel] ([iUserId], [chUserName], [bActive]) VALUES (2, 'OPERATOR', 1)")
+        Try
+            NorvivexSecurityManager.clsSQLConnection.sConnectionString = m_db.m_sConnectionString
+            Assert.Equal("", New NorvivexSecurityManager.clsUsers().Rename("Clerk", "2"))
+            Assert.Equal("CLERK", m_db.Execute("SELECT [chUserName] FROM [tblIMS_Personnel] WHERE [iUserId] = 2"))
+        Finally
+            m_db.Execute("DELETE FROM [tblIMS_Personnel] WHERE [iUserId] = 2")
+            m_db.Execute("DELETE FROM [User] WHERE [Id] = 2")
+        End Try
+    End Sub
 End Class
