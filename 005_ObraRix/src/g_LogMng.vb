@@ -44,6 +44,7 @@ Public Class g_LogMng
         m_strPath = GetTarget()
     End Sub
     Private Sub CheckLogName(ByVal state As Object)
+        If m_fileStream Is Nothing OrElse m_strName Is Nothing Then Return
         m_fileStream.Close()
         Dim strName As String()
         strName = m_strName.Split("_"c)
