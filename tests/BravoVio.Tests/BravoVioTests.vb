@@ -91,6 +91,15 @@ Public Class BravoVioTests
     End Sub
 
     <Fact>
+    Public Sub WorkMessage_WithoutAlarmDate_WritesTheBugLog()
+        m_Sql.Execute("INSERT INTO tblIMS_Work (iId, iRow, iPId, iUserId, iCPId, bSee, bDelete, bAlarmSee, chDay, chWorkDate, chDes, chAlarmDate, chAlarmTime) " &
+                      "VALUES (202, 0, 1, 2, 5, 0, 0, 0, N'شنبه', '1403/01/01', N'پیام', NULL, '')")
+        NewMain()
+        m_Sql.Execute("DELETE FROM tblIMS_Work WHERE iId = 202")
+        Assert.Equal(1, CInt(m_Sql.Scalar("SELECT COUNT(*) FROM tblIMS_Bug WHERE chWhere LIKE '%Show_Msg' AND chMsg LIKE '%DBNull%' AND iUserId = 1")))
+    End Sub
+
+    <Fact>
     Public Sub EachListedEvent_OpensItsWindow_OrTogglesItsBar()
         Dim frm As BravoVio.mdiMain = NewMain()
         Dim iBugs As Integer = BugCount()
