@@ -125,17 +125,19 @@ Public Class frmDC
 
     ''' <summary>
     ''' Each paint shows the current bitmap, then swaps in a blank one, so every frame starts empty.
-    ''' The wait is capped at 100 ms and its result is ignored, so painting goes on even without the
-    ''' mutex.
+    ''' The wait is capped at 100 ms; if it times out, this frame is skipped.
     ''' </summary>
     Private Sub frmDC_Paint(sender As Object, e As PaintEventArgs) Handles Me.Paint
         Try
-            m_mutex.WaitOne(100, True)
+            If Not m_mutex.WaitOne(100, True) Then Exit Sub
             Try
                 ShowChannels()
 
                 e.Graphics.DrawImage(m_bitmap, 0, 30, Me.Width, Me.Height - 30)
-                m_bitmap = New Bitmap(Me.Width, Me.Height - 30, PixelFormat.Format32bppRgb)
+                Dim bmp As New Bitmap(Me.Width, Me.Height - 30, PixelFormat.Format32bppRgb)
+                m_g.Dispose()
+                m_bitmap.Dispose()
+                m_bitmap = bmp
                 m_bitmap.MakeTransparent()
                 m_g = Graphics.FromImage(m_bitmap)
 
