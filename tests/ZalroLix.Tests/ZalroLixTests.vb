@@ -108,6 +108,21 @@ Public Class ZalroLixTests
     End Sub
 
     <Fact>
+    Public Sub ChannelsARefreshAddsFollowTheCardsChannelsInOrder()
+        Dim f As frmMain = OpenConsole()
+        Try
+            Dim card As Card = f.arRecorder("REC1").arCards("1")
+            ' Twelve channels where the card holds eight and its Channel Zero and Channel 16: two are added.
+            card.RefreshState(12)
+            Assert.Equal("Channel 8", Find(Of Label)(card.arChannels(7), "lblChannelName").Text)
+            Assert.EndsWith("Channel11", Find(Of Label)(card.arChannels(8), "lblChannelName").Text)
+            Assert.EndsWith("Channel12", Find(Of Label)(card.arChannels(9), "lblChannelName").Text)
+        Finally
+            CloseConsole(f)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AStartSaveEventLineChangesTheChannelsStateIcon()
         Dim f As frmMain = OpenConsole()
         Try
