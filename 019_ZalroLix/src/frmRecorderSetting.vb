@@ -124,7 +124,7 @@ Public Class frmRecorderSetting
             End If
             If Not picResetMSPTime.Image Is Nothing Then
                 sResult = ""
-                sResult = frmMain.UcZalreRio1.ResetMSPTime(m_sRecorderName, CStr(nudResetMSP.Value.ToString))
+                sResult = frmMain.UcZalreRio1.ResetMSPTime(m_sRecorderName, nudResetMSP.Value.ToString)
                 If sResult.ToUpper.Contains("SUCCESS") = True Then
                     picResetMSPTime.Image = My.Resources.Check_16x16
                     Refresh()
@@ -137,7 +137,7 @@ Public Class frmRecorderSetting
             End If
             If Not picReAlighnTime.Image Is Nothing Then
                 sResult = ""
-                sResult = frmMain.UcZalreRio1.REALIGHNTIME(m_sRecorderName, CStr(nudRealighnTime.Value.ToString))
+                sResult = frmMain.UcZalreRio1.REALIGHNTIME(m_sRecorderName, nudRealighnTime.Value.ToString)
                 If sResult.ToUpper.Contains("SUCCESS") = True Then
                     picReAlighnTime.Image = My.Resources.Check_16x16
                     Refresh()
@@ -150,7 +150,7 @@ Public Class frmRecorderSetting
             End If
             If Not picRingPatternCount.Image Is Nothing Then
                 sResult = ""
-                sResult = frmMain.UcZalreRio1.RINGPATTERNCOUNT(m_sRecorderName, CStr(nudRingPatternCount.Value.ToString))
+                sResult = frmMain.UcZalreRio1.RINGPATTERNCOUNT(m_sRecorderName, nudRingPatternCount.Value.ToString)
                 If sResult.ToUpper.Contains("SUCCESS") = True Then
                     picRingPatternCount.Image = My.Resources.Check_16x16
                     Refresh()
