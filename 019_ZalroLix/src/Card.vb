@@ -463,7 +463,7 @@ Public Class Card
             Dim chnnel As Channel = arChannels.Item(channelnum)
             Select Case state
                 ' This event adds the recording variant to the current hook state.
-                Case 5
+                Case EventType.StartSave
                     Select Case chnnel.State
                         Case enmTHWObjects.ChannelOffHookBig
                             chnnel.State = enmTHWObjects.ChannelOffHookBigRecording
@@ -474,7 +474,7 @@ Public Class Card
                     End Select
 
                 ' This event removes the recording variant and keeps the hook state.
-                Case 6
+                Case EventType.StopSave
                     Select Case chnnel.State
                         Case enmTHWObjects.ChannelOffHookBigRecording
                             chnnel.State = enmTHWObjects.ChannelOffHookBig
@@ -485,7 +485,7 @@ Public Class Card
                     End Select
 
                 ' This event moves to on hook and keeps any recording.
-                Case 2
+                Case EventType.OnHook
                     Select Case chnnel.State
                         Case enmTHWObjects.ChannelOffHookBigRecording
                             chnnel.State = enmTHWObjects.ChannelOnHookBigRecording
@@ -499,7 +499,7 @@ Public Class Card
                     End Select
                 ' This event moves to off hook and keeps any recording. A ringing recording
                 ' channel is left as it is.
-                Case 1
+                Case EventType.OffHook
                     Select Case chnnel.State
                         Case enmTHWObjects.ChannelOnHookBigRecording
                             chnnel.State = enmTHWObjects.ChannelOffHookBigRecording
@@ -514,7 +514,7 @@ Public Class Card
                     End Select
                 ' sInfo holds the save mode number. Unknown values show "None", and text that is
                 ' not a number leaves savemode unchanged.
-                Case 73
+                Case EventType.SaveModechanged
                     Try
                         Select Case CInt(sInfo)
                             Case enmSaveMode.SaveMode_DefHox
@@ -530,7 +530,7 @@ Public Class Card
                     Catch ex As Exception
 
                     End Try
-                Case 74
+                Case EventType.HookLevelChanged
                     Try
                         ' The hook level is also copied to ChannelClient when one is attached.
                         chnnel.hooklevel = CInt(sInfo)
@@ -541,11 +541,11 @@ Public Class Card
                     Catch ex As Exception
 
                     End Try
-                Case 43
+                Case EventType.StartOnlinePlay
                     chnnel._Onlineplay = True
 
 
-                Case 44
+                Case EventType.StopOnlinePlay
                     chnnel._Onlineplay = False
 
             End Select
