@@ -8,7 +8,7 @@ Public Class frmPlayer
         ' The timer stays off while a tick runs so a slow tick cannot overlap the next one. The
         ' Catch swallows errors, so the timer is turned back on after a failure too.
         Me.TimerOnlineplay.Enabled = False
-        Dim l As Integer
+        Dim iLead As Integer
         Try
             If ucOnlinePlayer.this.m_play Is Nothing Then Me.TimerOnlineplay.Enabled = True : Return
 
@@ -21,8 +21,8 @@ Public Class frmPlayer
                 Me.lblWP.Text = ucOnlinePlayer.this.m_play.m_Player.iStart.ToString
                 ' How far the write position is ahead of playback. For example, 30000 - 5000 =
                 ' 25000 is over 24000, so playback resumes at rate 8000.
-                l = ucOnlinePlayer.this.m_play.m_Player.iStart - ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.PlayPosition
-                If l > 24000 Then
+                iLead = ucOnlinePlayer.this.m_play.m_Player.iStart - ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.PlayPosition
+                If iLead > 24000 Then
                     Me.lblStatus.Text = "OK"
                     Me.lblStatus.ForeColor = System.Drawing.Color.Green
                     ucOnlinePlayer.this.m_play.ResumePlay()
@@ -35,35 +35,35 @@ Public Class frmPlayer
                             ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency = 8000
                         End If
                     End If
-                ElseIf l > 11000 Then
+                ElseIf iLead > 11000 Then
                     Me.lblStatus.Text = "Ok!"
                     Me.lblStatus.ForeColor = System.Drawing.Color.GreenYellow
                     ' Frequency is compared first so it is not set again on every tick.
                     If ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency <> 7980 Then ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency = 7980
-                ElseIf l > 10000 Then
+                ElseIf iLead > 10000 Then
                     Me.lblStatus.Text = "Ok!"
                     Me.lblStatus.ForeColor = System.Drawing.Color.GreenYellow
                     If ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency <> 7900 Then ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency = 7900
-                ElseIf l > 9500 Then
+                ElseIf iLead > 9500 Then
                     Me.lblStatus.Text = "Ok!"
                     Me.lblStatus.ForeColor = System.Drawing.Color.GreenYellow
                     If ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency <> 7850 Then ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency = 7850
-                ElseIf l > 9000 Then
+                ElseIf iLead > 9000 Then
                     Me.lblStatus.Text = "Ok!"
                     Me.lblStatus.ForeColor = System.Drawing.Color.GreenYellow
                     If ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency <> 7800 Then ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency = 7800
-                ElseIf l > 8500 Then
+                ElseIf iLead > 8500 Then
                     Me.lblStatus.Text = "Warning"
                     Me.lblStatus.ForeColor = System.Drawing.Color.GreenYellow
                     If ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency <> 7750 Then ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency = 7750
-                ElseIf l > 8000 Then
+                ElseIf iLead > 8000 Then
                     Me.lblStatus.Text = "Warning"
                     Me.lblStatus.ForeColor = System.Drawing.Color.GreenYellow
                     If ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency <> 7700 Then ucOnlinePlayer.this.m_play.m_Player.playbackBuffer.Frequency = 7700
-                ElseIf l > 0 Then
-                    ' Integer division against 40000. For example, l = 6000 shows "Buffering(
+                ElseIf iLead > 0 Then
+                    ' Integer division against 40000. For example, iLead = 6000 shows "Buffering(
                     ' 15%)".
-                    Me.lblStatus.Text = "Buffering( " & (l * 100 \ 40000) & "%)"
+                    Me.lblStatus.Text = "Buffering( " & (iLead * 100 \ 40000) & "%)"
                     ucOnlinePlayer.this.m_play.PausePlay()
                     Me.lblStatus.ForeColor = System.Drawing.Color.Red
                 Else
