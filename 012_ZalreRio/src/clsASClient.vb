@@ -515,9 +515,7 @@ Public Class clsASClient
                 Dim c As clsCommand = AddCommand(sServer & ":CARDSETTING(" & sCardid & ")?")
                 If Not c Is Nothing Then
                     c.WaitHandle.WaitOne(2000, True)
-                    Dim s As String = c.Answer
-
-                    Return s
+                    Return c.Answer
                 End If
             Catch ex As Exception
 
@@ -531,9 +529,7 @@ Public Class clsASClient
                 Dim c As clsCommand = AddCommand(sServer & ":CHANNELSETTING(" & sCardid & "," & sChannelId & ")?")
                 If Not c Is Nothing Then
                     c.WaitHandle.WaitOne(2000, True)
-                    Dim s As String = c.Answer
-
-                    Return s
+                    Return c.Answer
                 End If
             Catch ex As Exception
 
