@@ -1223,7 +1223,7 @@ Public Class clsASClient
                 ' carry an event after some leading text.
                 If s.StartsWith("**") Then
 
-2:                  s = s.Remove(0, 2)
+nvEvent:            s = s.Remove(0, 2)
 
                     s = s.Replace("***", "")
                     mt = enmMsgType.Event
@@ -1271,7 +1271,7 @@ Public Class clsASClient
                                 Dim nP0 As Integer
                                 nP0 = s.IndexOf("*")
                                 s = s.Remove(0, nP0)
-                                GoTo 2
+                                GoTo nvEvent
 
                             Else
                                 PackAnswer(sService, s)
