@@ -6,7 +6,7 @@ Partial Public Class frmPersonnelStrap
     Private bug As New BravoVioClass.clsBug
     Private msg As New BravoVioClass.clsConvertButton
     Public Declare Function LoadKeyboardLayout Lib "user32" Alias "LoadKeyboardLayoutA" (ByVal pwszKLID As String, ByVal Flags As Integer) As Integer
-    Private a As New BravoVioClass.clsIMS_Module
+    Private imsModule As New BravoVioClass.clsIMS_Module
 
     Public Sub New(ByVal ConnectionString As String, ByVal UserId As Integer, ByVal UserAccess As String)
         iUserId = UserId
@@ -16,7 +16,7 @@ Partial Public Class frmPersonnelStrap
     End Sub
 
     Private Sub frmPersonnelStrap_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Me.KeyPress
-        a.Check_Text(e)
+        imsModule.Check_Text(e)
     End Sub
 
     Private Sub frmPersonnelStrap_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load

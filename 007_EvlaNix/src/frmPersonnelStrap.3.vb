@@ -24,7 +24,7 @@ Partial Public Class frmPersonnelStrap
     ''' </summary>
     Private Sub Fill_User(ByVal iSelect As Integer)
         Try
-            a.Fill_User(iUserId, sConnect, iSelect, cmbU, cmbUCd)
+            imsModule.Fill_User(iUserId, sConnect, iSelect, cmbU, cmbUCd)
         Catch ex As Exception
             bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\Fill_User", "iSelect:" & iSelect, "", 7, 0, ex.Message, True, 0)
         End Try
