@@ -17,7 +17,7 @@ Public Class clsAlarm
             cmd = New SqlCommand(sSQL & " AND W.chAlarmDate= @AlarmDate order by W.chAlarmDate desc ", cn)
             cmd.Parameters.AddWithValue("@AlarmDate", If(sAlarmDate, ""))
             Dim dr As SqlDataReader = cmd.ExecuteReader
-            Dim sDate As Object = ""
+            Dim sRecord As Object = ""
             Dim sAlarmTime As String = ""
             If dr.HasRows() Then
                 While dr.Read()
@@ -25,11 +25,11 @@ Public Class clsAlarm
                     ' A blank contact name is replaced by underline padding, so the record
                     ' keeps the same number of fields.
                     If LTrim(RTrim(dr("Name"))) = "" Then
-                        sDate = dr("d") & "_____________________________|" & LTrim(RTrim(dr("chDes"))) & "|" & IIf(dr("chAlarmDate") = "", "", " تاریخ یادآوری : " & dr("chAlarmDate") & "  " & sAlarmTime) & "_____________________________~"
+                        sRecord = dr("d") & "_____________________________|" & LTrim(RTrim(dr("chDes"))) & "|" & IIf(dr("chAlarmDate") = "", "", " تاریخ یادآوری : " & dr("chAlarmDate") & "  " & sAlarmTime) & "_____________________________~"
                     Else
-                        sDate = dr("d") & " ** " & LTrim(RTrim(dr("Name"))) & "|" & LTrim(RTrim(dr("chDes"))) & "|" & IIf(dr("chAlarmDate") = "", "", " تاریخ یادآوری : " & dr("chAlarmDate") & "  " & sAlarmTime) & "~"
+                        sRecord = dr("d") & " ** " & LTrim(RTrim(dr("Name"))) & "|" & LTrim(RTrim(dr("chDes"))) & "|" & IIf(dr("chAlarmDate") = "", "", " تاریخ یادآوری : " & dr("chAlarmDate") & "  " & sAlarmTime) & "~"
                     End If
-                    sResult = sResult & sDate
+                    sResult = sResult & sRecord
                 End While
             End If
             dr.Close()
@@ -41,16 +41,16 @@ Public Class clsAlarm
             dr = cmd.ExecuteReader
             If dr.HasRows() Then
                 ' Header row is added only when earlier unseen reminders exist.
-                sDate = "_______________________________________________________________|_______________________  یادآوری های قبلی    _______________________|_______________________________________________________________~"
-                sResult = sResult & sDate
+                sRecord = "_______________________________________________________________|_______________________  یادآوری های قبلی    _______________________|_______________________________________________________________~"
+                sResult = sResult & sRecord
                 While dr.Read()
                     sAlarmTime = dr("chAlarmTime")
                     If LTrim(RTrim(dr("Name"))) = "" Then
-                        sDate = dr("d") & "_____________________________|" & LTrim(RTrim(dr("chDes"))) & "|" & IIf(dr("chAlarmDate") = "", "", " تاریخ یادآوری : " & dr("chAlarmDate") & "  " & sAlarmTime) & "_____________________________~"
+                        sRecord = dr("d") & "_____________________________|" & LTrim(RTrim(dr("chDes"))) & "|" & IIf(dr("chAlarmDate") = "", "", " تاریخ یادآوری : " & dr("chAlarmDate") & "  " & sAlarmTime) & "_____________________________~"
                     Else
-                        sDate = dr("d") & " ******* " & LTrim(RTrim(dr("Name"))) & "|" & LTrim(RTrim(dr("chDes"))) & "|" & IIf(dr("chAlarmDate") = "", "", " تاریخ یادآوری : " & dr("chAlarmDate") & "  " & sAlarmTime) & "~"
+                        sRecord = dr("d") & " ******* " & LTrim(RTrim(dr("Name"))) & "|" & LTrim(RTrim(dr("chDes"))) & "|" & IIf(dr("chAlarmDate") = "", "", " تاریخ یادآوری : " & dr("chAlarmDate") & "  " & sAlarmTime) & "~"
                     End If
-                    sResult = sResult & sDate
+                    sResult = sResult & sRecord
                 End While
             End If
             Return sResult
@@ -77,17 +77,17 @@ Public Class clsAlarm
             cmd.Parameters.AddWithValue("@AlarmDate", If(sAlarmDate, ""))
             cmd.Parameters.AddWithValue("@AlarmTime", If(chAlarmTime, ""))
             Dim dr As SqlDataReader = cmd.ExecuteReader
-            Dim sDate As Object = ""
+            Dim sRecord As Object = ""
             Dim sTitr As String = ""
             If dr.HasRows() Then
                 Dim cls As New BravoVioClass.clsGenaral
                 While dr.Read()
                     sTitr = dr("Name")
-                    sDate = sTitr & "|" & LTrim(RTrim(dr("chDes"))) & "|" & dr("chAlarmTime") & "~"
-                    sResult = sResult & sDate
+                    sRecord = sTitr & "|" & LTrim(RTrim(dr("chDes"))) & "|" & dr("chAlarmTime") & "~"
+                    sResult = sResult & sRecord
                     ' Each row is marked seen as soon as it is read, keyed by iId and iRow, so
                     ' later calls do not return it again.
-                    sDate = cls.ExecuteQuery(iUId, sConnect, "update tblIMS_Work set bAlarmSee=1 where iId=" & dr("iId") & " and iRow=" & dr("iRow"))
+                    sRecord = cls.ExecuteQuery(iUId, sConnect, "update tblIMS_Work set bAlarmSee=1 where iId=" & dr("iId") & " and iRow=" & dr("iRow"))
                 End While
             Else
                 sResult = "Z1"
