@@ -11,8 +11,7 @@ Partial Public Class mdiMain
         Dim dr As SqlClient.SqlDataReader = Nothing
         Dim SQLConnect As New SqlClient.SqlConnection
         Try
-            Dim sSelect, chSel As String
-            sSelect = ""
+            Dim chSel As String
             chSel = ""
             SQLConnect = New SqlClient.SqlConnection(sConnect)
             Try
