@@ -12,7 +12,7 @@ Partial Public Class frmSetting
 
         If chkCCPlay.Checked Or chkCCEdit.Checked Or chkCcDelete.Checked Then
             If chkCCRead.Checked = False Then
-                If UcSettingManagement1.m_db.iLanguage.Contains("English") Then
+                If UcSettingManagement1.m_db.iLanguage.Contains(English) Then
                     MsgBox("Please change other accessibility ,first.")
                 Else
                     MsgBox("لطفا ابتدا سایر دسترسی ها را حذف نمایید")
@@ -35,7 +35,7 @@ Partial Public Class frmSetting
 
         If chkFaxPlay.Checked Or chkFaxEdit.Checked Or chkFaxDelete.Checked Then
             If chkFaxRead.Checked = False Then
-                If UcSettingManagement1.m_db.iLanguage.Contains("English") Then
+                If UcSettingManagement1.m_db.iLanguage.Contains(English) Then
                     MsgBox("Please change other accessibility ,first.")
                 Else
                     MsgBox("لطفا ابتدا سایر دسترسی ها را حذف نمایید")
@@ -120,7 +120,7 @@ Partial Public Class frmSetting
     ''' </summary>
     Private Function CheckSchedulerChange() As Boolean
         If btnAddSchedule.Enabled Then
-            If UcSettingManagement1.m_db.iLanguage.Contains("English") Then
+            If UcSettingManagement1.m_db.iLanguage.Contains(English) Then
                 If (MsgBox("your changes not saved.do you want to save them now?", MsgBoxStyle.YesNo) <> MsgBoxResult.Yes) Then
                     Return False
                 End If
@@ -151,7 +151,7 @@ Partial Public Class frmSetting
         btnAddSchedule.Enabled = False
         gbNewScheduler.Tag = Nothing
         btnSchedulerRemove.Enabled = False
-        If UcSettingManagement1.m_db.iLanguage.Contains("English") Then btnAddSchedule.Text = "Add scheduler" Else btnAddSchedule.Text = "اضافه کردن"
+        If UcSettingManagement1.m_db.iLanguage.Contains(English) Then btnAddSchedule.Text = "Add scheduler" Else btnAddSchedule.Text = "اضافه کردن"
         lblSchedulerCreator.Text = ""
         lblSchedulerEditor.Text = ""
     End Sub
@@ -167,7 +167,7 @@ Partial Public Class frmSetting
         ' Equal start and stop times pass this check. Both pickers are compared as full dates, so
         ' they must carry the same day, as UpdateTime and btnSchedulerNew_Click ensure.
         If dtpScheduleStartTime.Value > dtpScheduleStopTime.Value Then
-            If UcSettingManagement1.m_db.iLanguage.Contains("English") Then
+            If UcSettingManagement1.m_db.iLanguage.Contains(English) Then
                 MsgBox("Stop time must after start time!")
             Else
                 MsgBox("زمان پایان باید بعد از زمان شروع تعیین شود")
@@ -188,7 +188,7 @@ Partial Public Class frmSetting
                 sWeekDay += IIf(chkSchedulerFriday.Checked, "1", "0")
             End If
             If Not sWeekDay.Contains("1") Then
-                If UcSettingManagement1.m_db.iLanguage.Contains("English") Then
+                If UcSettingManagement1.m_db.iLanguage.Contains(English) Then
                     MsgBox("no weekday specified!")
                 Else
                     MsgBox("لطفا روز هفته را مشخص کنید")
@@ -250,7 +250,7 @@ Partial Public Class frmSetting
             Try
                 Dim iSchedulerId As Integer = dgvOfflineServiceSchedluer.SelectedRows(0).Cells(0).Value
                 gbNewScheduler.Tag = iSchedulerId
-                If UcSettingManagement1.m_db.iLanguage.Contains("English") Then btnAddSchedule.Text = "Update" Else btnAddSchedule.Text = "ذخیره"
+                If UcSettingManagement1.m_db.iLanguage.Contains(English) Then btnAddSchedule.Text = "Update" Else btnAddSchedule.Text = "ذخیره"
                 btnSchedulerRemove.Enabled = True
 
 
@@ -376,7 +376,7 @@ Partial Public Class frmSetting
                     ChkAdvanced.Enabled = True
                     ' Each user node's Tag is a DataRow whose "ID" column identifies the user.
                     dr = CType(tvUser.SelectedNode.Tag, DataRow)
-                    If UcSettingManagement1.m_db.iLanguage.Contains("English") Then
+                    If UcSettingManagement1.m_db.iLanguage.Contains(English) Then
                         gbPermissions.Text = "Permissions for " & tvUser.SelectedNode.Text
                     Else
                         gbPermissions.Text = tvUser.SelectedNode.Text & "دسترسی های "
