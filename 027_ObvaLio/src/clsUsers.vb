@@ -215,7 +215,6 @@ Public Class clsUsers
         End If
         cmd.CommandText &= " Order by NickName "
 
-        Dim chRes As String = ""
         Dim da As New SqlClient.SqlDataAdapter
         da.SelectCommand = cmd
         If tb Is Nothing Then
@@ -266,7 +265,6 @@ Public Class clsUsers
         End If
         cmd.CommandText &= " Order by NickName "
 
-        Dim chRes As String = ""
         Dim da As New SqlClient.SqlDataAdapter
         da.SelectCommand = cmd
         If tb Is Nothing Then
@@ -297,7 +295,6 @@ Public Class clsUsers
                                                 " FROM [User] " +
                                                 " Order by [NickName] "), m_cn)
 
-        Dim chRes As String = ""
         Dim da As New SqlClient.SqlDataAdapter
         da.SelectCommand = cmd
         If tb Is Nothing Then
