@@ -106,9 +106,6 @@ Public Class clsOfflineCallInfo
         gc.CommandTimeout = 5000
         gc.Parameters.AddWithValue("@s", If(s, ""))
 
-        Dim bRetry As Boolean
-        bRetry = False
-
         Dim NorvivexSQLConnection As New NorvivexSecurityManager.clsSQLConnection
         ' SimpleConnectToDB receives the current m_cn and returns the connection to use. A Nothing
         ' result makes the check return False.
@@ -140,9 +137,6 @@ Public Class clsOfflineCallInfo
         gc = New SqlCommand(com)
         gc.CommandTimeout = 5000
         gc.Parameters.AddWithValue("@s", If(s, ""))
-
-        Dim bRetry As Boolean
-        bRetry = False
 
         Dim NorvivexSQLConnection As New NorvivexSecurityManager.clsSQLConnection
         m_cn = NorvivexSQLConnection.SimpleConnectToDB(m_cn)
