@@ -38,7 +38,6 @@ Public Class clsFindUDPServer
     End Property
     Sub tr_finder(ByRef bw As System.ComponentModel.BackgroundWorker)
         Dim rmp As IPEndPoint = New IPEndPoint(IPAddress.Any, nPort)
-        Dim msgRet As Boolean = False
         Dim dataRet As Byte() = Nothing
         Dim msg As String = ""
         Dim msgParts As String() = Nothing
@@ -60,7 +59,6 @@ Public Class clsFindUDPServer
                     m_udpFinder = New UdpClient(nPort)
                 End If
                 dataRet = m_udpFinder.Receive(rmp)
-                msg = ""
                 msg = System.Text.Encoding.GetEncoding(1256).GetString(dataRet)
                 If msg.Contains(":") AndAlso msg.Contains("Ph") Then
                     ' Splits at the first colon only. "Ph:ab.12" gives "ab12" after dot removal,
