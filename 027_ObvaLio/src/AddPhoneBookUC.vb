@@ -60,7 +60,6 @@ Public Class AddPhoneBookUC
             iDate += m_oDC.GetDayOfMonth(Now())
         Catch ex As Exception
         End Try
-        Dim iCIdSigned As Integer = 0
         If txtchName.Text.Length = 0 Then
             MsgBox("Please Insert Contact Name!")
             Me.txtchName.Focus()
