@@ -52,12 +52,12 @@ Public Class AddPhoneBookUC
     Private Sub btnEdit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnEdit.Click
         Dim iDate As Integer = 0
         Try
-            Dim m_oDC As New PersianCalendar()
+            Dim oCalendar As New PersianCalendar()
             ' The date is built as yyyymmdd in the Persian calendar, e.g. 1402/7/15 gives
             ' 14020715. If this fails, it stays 0.
-            iDate = (m_oDC.GetYear(Now()) * 10000)
-            iDate += (m_oDC.GetMonth(Now()) * 100)
-            iDate += m_oDC.GetDayOfMonth(Now())
+            iDate = (oCalendar.GetYear(Now()) * 10000)
+            iDate += (oCalendar.GetMonth(Now()) * 100)
+            iDate += oCalendar.GetDayOfMonth(Now())
         Catch ex As Exception
         End Try
         If txtchName.Text.Length = 0 Then
