@@ -34,70 +34,70 @@ Public Class clsPlayedLog
         com.ExecuteNonQuery()
         If bAll = False Then Return True
 
-        Dim bWhere As String = ""
+        Dim sWhere As String = ""
         If chTel1.Length > 0 Then
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel1 " & "or CallerID = @Tel1 or OfflineTone = @Tel1 or OfflineCid = @Tel1 ) "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel1 " & "or CallerID = @Tel1 or OfflineTone = @Tel1 or OfflineCid = @Tel1 ) "
             com.Parameters.AddWithValue("@Tel1", chTel1)
         End If
         If chTel2.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel2 " & "or CallerID = @Tel2 or OfflineTone = @Tel2 or OfflineCid = @Tel2 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel2 " & "or CallerID = @Tel2 or OfflineTone = @Tel2 or OfflineCid = @Tel2 ) "
             com.Parameters.AddWithValue("@Tel2", chTel2)
         End If
         If chTel3.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel3 " & "or CallerID = @Tel3 or OfflineTone = @Tel3 or OfflineCid = @Tel3 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel3 " & "or CallerID = @Tel3 or OfflineTone = @Tel3 or OfflineCid = @Tel3 ) "
             com.Parameters.AddWithValue("@Tel3", chTel3)
         End If
         If chTel4.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel4 " & "or CallerID = @Tel4 or OfflineTone = @Tel4 or OfflineCid = @Tel4 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel4 " & "or CallerID = @Tel4 or OfflineTone = @Tel4 or OfflineCid = @Tel4 ) "
             com.Parameters.AddWithValue("@Tel4", chTel4)
         End If
         If chTel5.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel5 " & "or CallerID = @Tel5 or OfflineTone = @Tel5 or OfflineCid = @Tel5 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel5 " & "or CallerID = @Tel5 or OfflineTone = @Tel5 or OfflineCid = @Tel5 ) "
             com.Parameters.AddWithValue("@Tel5", chTel5)
         End If
         If chTel6.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel6 " & "or CallerID = @Tel6 or OfflineTone = @Tel6 or OfflineCid = @Tel6 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel6 " & "or CallerID = @Tel6 or OfflineTone = @Tel6 or OfflineCid = @Tel6 ) "
             com.Parameters.AddWithValue("@Tel6", chTel6)
         End If
         If chTel7.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel7 " & "or CallerID = @Tel7 or OfflineTone = @Tel7 or OfflineCid = @Tel7 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel7 " & "or CallerID = @Tel7 or OfflineTone = @Tel7 or OfflineCid = @Tel7 ) "
             com.Parameters.AddWithValue("@Tel7", chTel7)
         End If
         If chTel8.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel8 " & "or CallerID = @Tel8 or OfflineTone = @Tel8 or OfflineCid = @Tel8 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel8 " & "or CallerID = @Tel8 or OfflineTone = @Tel8 or OfflineCid = @Tel8 ) "
             com.Parameters.AddWithValue("@Tel8", chTel8)
         End If
         If chTel9.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel9 " & "or CallerID = @Tel9 or OfflineTone = @Tel9 or OfflineCid = @Tel9 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel9 " & "or CallerID = @Tel9 or OfflineTone = @Tel9 or OfflineCid = @Tel9 ) "
             com.Parameters.AddWithValue("@Tel9", chTel9)
         End If
         If chTel10.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Tel10 " & "or CallerID = @Tel10 or OfflineTone = @Tel10 or OfflineCid = @Tel10 ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Tel10 " & "or CallerID = @Tel10 or OfflineTone = @Tel10 or OfflineCid = @Tel10 ) "
             com.Parameters.AddWithValue("@Tel10", chTel10)
         End If
         If chMobile.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Mobile " & "or CallerID = @Mobile or OfflineTone = @Mobile or OfflineCid = @Mobile ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Mobile " & "or CallerID = @Mobile or OfflineTone = @Mobile or OfflineCid = @Mobile ) "
             com.Parameters.AddWithValue("@Mobile", chMobile)
         End If
         If chFax.Length > 0 Then
-            If bWhere.Length > 0 Then bWhere = bWhere & " or "
-            bWhere = bWhere & " ( " & "CallNumbers = @Fax " & "or CallerID = @Fax or OfflineTone = @Fax or OfflineCid = @Fax ) "
+            If sWhere.Length > 0 Then sWhere = sWhere & " or "
+            sWhere = sWhere & " ( " & "CallNumbers = @Fax " & "or CallerID = @Fax or OfflineTone = @Fax or OfflineCid = @Fax ) "
             com.Parameters.AddWithValue("@Fax", chFax)
         End If
 
-        If bWhere.Length > 0 Then
+        If sWhere.Length > 0 Then
 
-            chSelect = chSelect & " Where " & bWhere
+            chSelect = chSelect & " Where " & sWhere
             com.CommandText = chSelect
 
             com.ExecuteNonQuery()
@@ -163,18 +163,18 @@ Public Class clsPlayedLog
 
             au.AllAccessibleUsers(m_iUserId)
             Dim da As New SqlClient.SqlDataAdapter
-            Dim bUsers As String = ""
+            Dim sUsers As String = ""
             For i As Integer = 0 To au.m_Users.Count - 1
-                If bUsers.Length > 0 Then bUsers = bUsers & " Or "
-                bUsers = bUsers & " p.[iUserId] = " & au.m_Users.Item(i).iId.ToString
+                If sUsers.Length > 0 Then sUsers = sUsers & " Or "
+                sUsers = sUsers & " p.[iUserId] = " & au.m_Users.Item(i).iId.ToString
             Next
-            If bUsers.Length = 0 Then
-                bUsers = bUsers & " p.iUserid = " & m_iUserId.ToString
+            If sUsers.Length = 0 Then
+                sUsers = sUsers & " p.iUserid = " & m_iUserId.ToString
             End If
 
             Dim chSelect As String = "Select p.[chSystemUserName] as SystemUserName,s.[NickName] , s.[NickName] + ': ' + CASE p.[iProjectCd] WHEN 1 THEN 'Contact Manager' WHEN 1000 THEN 'Cartables' ELSE 'IMS' END  as UserName , p.[chDateP] as Date,p.[chTime] as Time,p.[iProjectCd] as iProjectCd, p.[iType] As iType , CASE p.[bProfPlay] WHEN 1 THEN 'Professional play' ELSE 'Simple Play' END as PlayType, p.[chIP] as IP,p.[chDateG] as GregorianDate ,p.[chComment] as chComment" & _
   " From  tblPlayLog p inner join [User] s on s.Id = p.iUserId" & _
-  " where p.iProjectCd = 1  and CallId = @CallId " & stypes & IIf(bUsers.Length > 0, " And ( " & bUsers & " ) ", "") & _
+  " where p.iProjectCd = 1  and CallId = @CallId " & stypes & IIf(sUsers.Length > 0, " And ( " & sUsers & " ) ", "") & _
   " order by p.[chDateP] DESC,p.[chTime] DESC"
             m_con = sql.SimpleConnectToDB(m_con)
             Dim com As New SqlClient.SqlCommand(chSelect, m_con)
@@ -187,7 +187,7 @@ Public Class clsPlayedLog
 
             chSelect = "Select p.[chSystemUserName] as SystemUserName, s.[NickName] + ': ' + CASE p.[iProjectCd] WHEN 1 THEN 'Contact Manager' ELSE 'IMS' END  as UserName , p.[chDateP] as Date,p.[chTime] as Time,p.[iProjectCd],   p.[iType] As iType , CASE p.[bProfPlay] WHEN 1 THEN 'Professional play' ELSE 'Simple Play' END as PlayType,p.[chIP] as IP,p.[chDateG] as GregorianDate  ,p.[chComment] as chComment" & _
   " From  tblPlayLog p inner join [User] s on s.Id = p.iUserId " & _
-  " where p.iProjectCd <> 1 and CallId = @CallId " & stypes & IIf(bUsers.Length > 0, " And ( " & bUsers & " ) ", "") & _
+  " where p.iProjectCd <> 1 and CallId = @CallId " & stypes & IIf(sUsers.Length > 0, " And ( " & sUsers & " ) ", "") & _
   " order by p.[chDateP] DESC,p.[chTime] DESC"
             com.CommandText = chSelect
             da.SelectCommand = com
@@ -201,7 +201,7 @@ Public Class clsPlayedLog
             End If
 
             chSelect = "Select p.[chSystemUserName] as SystemUserName, 'NorvivexOfflineProcess' as UserName , p.[chDateP] as Date,p.[chTime] as Time,p.[iProjectCd],   p.[iType] As iType , 'AutoCartable' as PlayType,p.[chIP] as IP,p.[chDateG] as GregorianDate  ,p.[chComment] as chComment " & _
-                       " From  tblPlayLog p where p.iProjectCd = 5 and p.CallId = @CallId " & stypes & IIf(bUsers.Length > 0, " And ( " & bUsers & " ) ", "") & _
+                       " From  tblPlayLog p where p.iProjectCd = 5 and p.CallId = @CallId " & stypes & IIf(sUsers.Length > 0, " And ( " & sUsers & " ) ", "") & _
                        " order by p.[chDateP] DESC,p.[chTime] DESC"
             com.CommandText = chSelect
             da.SelectCommand = com
