@@ -145,9 +145,7 @@ Partial Public Class frmSetting
     Private Sub EditSelectedUser(ByVal username As String, ByVal id As String)
         Dim u As New clsUsers
         Dim UserID As String = "", Nodes() As String
-        Dim UserLevel As ucSettingManagement.enmSecurityUserLevel = ucSettingManagement.enmSecurityUserLevel.Custom
         Dim TemperrStr As String = "", sec As New clsSecurityObjects
-        Dim Authorize As String = ""
         UserID = id
         ' RecordsList, Fax and CC pass "0" instead of an empty string when their read box is
         ' unchecked.

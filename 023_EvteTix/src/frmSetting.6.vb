@@ -47,10 +47,7 @@ Partial Public Class frmSetting
             Dim dsChId() As DataRow = Nothing
 
             Dim iMainCount As Integer = -1
-            Dim imidCount As Integer = -1
             Dim ichCount As Integer = -1
-            Dim iaftercardcount As Integer = -1
-            Dim iafterchacount As Integer = -1
             Dim iafterChid As Integer = -1
             Dim al As New ArrayList
             For i = 0 To dsBankCards.Length - 1
