@@ -7,7 +7,6 @@ Partial Public Class frmCompanyPerson
     Inherits System.Windows.Forms.Form
 
     Private Sub chkQ_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkQ.CheckedChanged
-        Dim bSaveQ As Boolean = True
         Try
             If lblId.Text = "" Then
                 Return
