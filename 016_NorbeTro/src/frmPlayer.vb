@@ -6,11 +6,11 @@ Public Class frmPlayer
 
     Private Sub TimerOnlineplay_Tick(ByVal sender As Object, ByVal e As System.EventArgs) Handles TimerOnlineplay.Tick
         ' The timer stays off while a tick runs so a slow tick cannot overlap the next one. The
-        ' Catch swallows errors, so the timer is turned back on after a failure too.
+        ' Finally turns it back on after every tick, one that returns early or fails too.
         Me.TimerOnlineplay.Enabled = False
         Dim iLead As Integer
         Try
-            If ucOnlinePlayer.this.m_play Is Nothing Then Me.TimerOnlineplay.Enabled = True : Return
+            If ucOnlinePlayer.this.m_play Is Nothing Then Return
 
             If Me.pnlOnlinePlay.Enabled Then
                 ' TrackBar.Value throws when set outside Minimum..Maximum, so the range is widened
@@ -79,8 +79,9 @@ Public Class frmPlayer
             End If
         Catch ex As Exception
             RaiseEvent OnError(ex.Message & "TimerOnlineplay_Tick")
+        Finally
+            Me.TimerOnlineplay.Enabled = True
         End Try
-        Me.TimerOnlineplay.Enabled = True
     End Sub
 
     Private Sub TrackBar1_Scroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles tb.Scroll
