@@ -120,7 +120,6 @@ Partial Public Class mdiMain
                     End If
                 End With
             End If
-            SQLConnect.Close()
         Catch ex As Exception
             bug.Save(iUserId, sConnect, My.User.Name, Me.Text & "\Show_Msg", "", "", 7, 0, ex.Message, True, 0)
         Finally
