@@ -93,12 +93,12 @@ Public Class clsOfflineCallInfo
 
 
     ''' <summary>
-    ''' Only counts (callnumbers, callerid) groups that occur exactly once and whose number contains
-    ''' s. A Nothing s is sent as "", which matches every number.
+    ''' Only counts (callnumbers, callerid) groups that occur more than once and whose number
+    ''' contains s. A Nothing s is sent as "", which matches every number.
     ''' </summary>
     Public Function IsUniqueCallNumbers(ByVal s As String) As Boolean
         Dim com As String = " select count(callnumbers)  from " & m_CallInfo & "  " & _
-        " group by callnumbers,callerid  having count(callnumbers) = 1 and callnumbers like '%' + @s + '%' "
+        " group by callnumbers,callerid  having count(callnumbers) > 1 and callnumbers like '%' + @s + '%' "
 
 
         Dim gc As SqlCommand

@@ -45,14 +45,14 @@ Public Class ZalreLioTests
     End Function
 
     <Fact>
-    Public Sub Main_MapsTheMessageToItsOneCallThroughGetCCStopAndSavesTheCo()
+    Public Sub Main_MapsTheMessageToItsOneCallThroughGetCCStopAndOffersNoCoForACallerIdOfTwoCalls()
         Dim iRows As Integer = -1
         Dim sPath As String = ""
         Dim m As New clsZalreLio
         Using ans As New clsAnswerer(DialogResult.Yes)
             Dim t As New System.Windows.Forms.Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
-                                   If ans.m_iAsked = 0 Then Exit Sub
+                                   If Not Find(Of DataGridView)(m.MapperForm, "dgv").Visible Then Exit Sub
                                    t.Stop()
                                    iRows = Find(Of DataGridView)(m.MapperForm, "dgv").RowCount
                                    sPath = Cell(m.MapperForm, 0, "colPath")
@@ -64,8 +64,17 @@ Public Class ZalreLioTests
         End Using
 
         ' B (09:00, same number, starting before the window's end) is left out by its end through dbo.GetCCStop, C by its type.
+        ' A and B share the caller ID and the (empty) number, so the one match is not sure: nothing is offered or stored.
         Assert.Equal(1, iRows)
         Assert.EndsWith("\card1channel3\a.WAV", sPath)
+        Assert.IsType(Of DBNull)(m_db.Execute("SELECT [CallCenterCo] FROM [OfflineChannel] WHERE [ChannelID] = 7"))
+        Assert.Equal(0, m_db.Execute("SELECT count(*) FROM [tblCZ_CCTimeShift]"))
+    End Sub
+
+    <Fact>
+    Public Sub Search_OffersTheCoAndTheTimeShiftForTheOneCallOfACallerIdCalledOnce()
+        m_db.Execute("DELETE FROM [OfflineCallInfo] WHERE [CallID] = @id", "@id", CALL_B)
+        OpenMapper(DialogResult.Yes)
         Assert.Equal("12", m_db.Execute("SELECT [CallCenterCo] FROM [OfflineChannel] WHERE [ChannelID] = 7"))
         Assert.Equal("10:30:00|10:30:20", m_db.Execute("SELECT [chCCTime] + '|' + [chTVSTime] FROM [tblCZ_CCTimeShift]"))
     End Sub
