@@ -473,7 +473,7 @@ Public Class frmMapper
                     If m_ar.Length = 1 Then
                         ' A single unambiguous match is offered as a chance to learn the mapping
                         ' from channel to Co. e.Result stays empty for any other row count.
-                        Dim sMessage As String = AddCoToChannel(m_ar(0)("ChId").ToString, m_ar(0).Item("CardId").ToString, m_ar(0).Item("ChannelId").ToString, m_ar(0).Item("SaveTime").ToString, m_TCallCenterMassages.m_sCo, m_TCallCenterMassages.m_sCallNumber, m_TCallCenterMassages.m_sCid)
+                        Dim sMessage As String = AddCoToChannel(m_ar(0)("ChId").ToString, m_ar(0).Item("CardId").ToString, m_ar(0).Item("ChannelId").ToString, CInt(m_ar(0).Item("SaveTime")).ToString("000000"), m_TCallCenterMassages.m_sCo, m_TCallCenterMassages.m_sCallNumber, m_TCallCenterMassages.m_sCid)
                         If sMessage.Length > 0 Then
                             e.Result = sMessage
                         Else
@@ -937,10 +937,10 @@ Public Class frmMapper
                 Exit Sub
             End If
             Dim index As Integer = dgv.SelectedRows(0).Index
-            If MsgBox(" زمان آرشیو سرور : " & m_TCallCenterMassages.m_sStartTime.Insert(2, ":").Insert(5, ":") & " و زمان سانترال : " & m_ar(index).Item("SaveTime").ToString.Insert(2, ":").Insert(5, ":") & " می باشد " & vbCr & "آيا ميخواهيد اين اطلاعات ذخيره و در تخمينهاي بعدي مورد استفاده قرار گيرد؟", MsgBoxStyle.YesNo + MsgBoxStyle.MsgBoxRight) = MsgBoxResult.Yes Then
+            If MsgBox(" زمان آرشیو سرور : " & m_TCallCenterMassages.m_sStartTime.Insert(2, ":").Insert(5, ":") & " و زمان سانترال : " & CInt(m_ar(index).Item("SaveTime")).ToString("000000").Insert(2, ":").Insert(5, ":") & " می باشد " & vbCr & "آيا ميخواهيد اين اطلاعات ذخيره و در تخمينهاي بعدي مورد استفاده قرار گيرد؟", MsgBoxStyle.YesNo + MsgBoxStyle.MsgBoxRight) = MsgBoxResult.Yes Then
                 ' The saved pair becomes the newest row, so GetLastTimeShifting uses it in the
                 ' next search.
-                AddSubToTimeShiftting(m_TCallCenterMassages.m_sStartTime, m_ar(index).Item("SaveTime").ToString)
+                AddSubToTimeShiftting(m_TCallCenterMassages.m_sStartTime, CInt(m_ar(index).Item("SaveTime")).ToString("000000"))
             End If
         Catch ex As Exception
 

@@ -156,6 +156,21 @@ Public Class ZalreLioTests
     End Sub
 
     <Fact>
+    Public Sub Menu_StoresTheTimeShiftOfAMorningCallAsTheOffsetTheNextSearchReads()
+        Dim f As frmMapper = OpenMapper(DialogResult.No)
+        SearchByNumber(f)
+        Dim dgv As DataGridView = Find(Of DataGridView)(f, "dgv")
+        dgv.ClearSelection()
+        dgv.Rows(If(Cell(f, 0, "colPath").EndsWith("b.WAV"), 0, 1)).Selected = True
+        Using New clsAnswerer(DialogResult.Yes)
+            Member(Of ToolStripMenuItem)(f, "UpdateTimeShiftingToolStripMenuItem").PerformClick()
+        End Using
+        ' B started at 09:00:00 (the integer 90000).
+        Assert.Equal("10:30:00|09:00:00", m_db.Execute("SELECT [chCCTime] + '|' + [chTVSTime] FROM [tblCZ_CCTimeShift]"))
+        Assert.Equal(5400, f.GetType().GetMethod("GetLastTimeShifting", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(f, Nothing))
+    End Sub
+
+    <Fact>
     Public Sub ViewMenu_HidesAndShowsAColumnForAUserWithoutAStoredLayout()
         Dim f As frmMapper = OpenMapper(DialogResult.No)
         Dim item As ToolStripMenuItem = Member(Of ToolStripMenuItem)(f, "tsmiCardID")
