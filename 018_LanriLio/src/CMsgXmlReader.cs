@@ -22,15 +22,15 @@ namespace LanriLio
             if (File.Exists(path))
             {
                 XmlSerializer xmlSerializer;
-                using (StreamReader reader = new StreamReader(path))
-                {
-                    xmlSerializer = new XmlSerializer(typeof(CXmlStructure.SubjectXmlDoc), new XmlRootAttribute() { ElementName = strFileName });
-                    // This runs outside the try, so malformed XML throws to the caller instead of
-                    // returning false.
-                    Groubs = (CXmlStructure.SubjectXmlDoc)xmlSerializer.Deserialize(reader);
-                }
                 try
                 {
+                    // Malformed XML or another root element is caught below like any other
+                    // failure.
+                    using (StreamReader reader = new StreamReader(path))
+                    {
+                        xmlSerializer = new XmlSerializer(typeof(CXmlStructure.SubjectXmlDoc), new XmlRootAttribute() { ElementName = strFileName });
+                        Groubs = (CXmlStructure.SubjectXmlDoc)xmlSerializer.Deserialize(reader);
+                    }
                     foreach (CXmlStructure.GroupModel g in Groubs.GroupList)
                     {
                         if (g.Name == CTFConst.m_GroupName_TelsaRecorder)

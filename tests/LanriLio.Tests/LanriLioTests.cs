@@ -92,6 +92,24 @@ namespace LanriLio.Tests
             Assert.True(CXmlShortcut.Read(ref strLog, ref back), strLog);
             Assert.Equal("Debug", back.GroupList.Single().Name);
         }
+
+        [Fact]
+        public void MessageXml_WithAnotherRoot_ReadsAsFalseWithItsLog()
+        {
+            string strPath = Path.Combine(CGeneral.GetTarget(), "Xml", "OtherRootMessage.xml");
+            File.WriteAllText(strPath, "<THW64Message></THW64Message>");
+            try
+            {
+                string strLog = "";
+                CXmlStructure.SubjectXmlDoc doc = new CXmlStructure.SubjectXmlDoc();
+                Assert.False(CMsgXmlReader.Read(ref strLog, ref doc, "OtherRootMessage"));
+                Assert.StartsWith("Error in Read xml file : ", strLog);
+            }
+            finally
+            {
+                File.Delete(strPath);
+            }
+        }
     }
 
     [CollectionDefinition("Sql")]
