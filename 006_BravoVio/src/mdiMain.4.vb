@@ -333,9 +333,9 @@ Partial Public Class mdiMain
                 Dim k As Integer = Me.Tag
                 m.Tag = Me.Tag
                 ' Counters 1 to 6 use the default left position. The groups 7–12, 13–18, 19–24 and
-                ' 25–30 each move to another column, and k restarts at 1 in each group. Counters
-                ' 31 to 37 match no case, so k stays equal to the counter. Above 37 the counter
-                ' goes back to 1 for the next reminder, but this window still uses the old k.
+                ' 25–30 each move to another column, and k restarts at 1 in each group. Counter
+                ' 31 takes the first row of the default column and sets the counter back to 1, so
+                ' the next reminder takes the second row.
                 Select Case Me.Tag
                     Case Is < 7
                     Case Is < 13
@@ -350,7 +350,8 @@ Partial Public Class mdiMain
                     Case Is < 31
                         k = Me.Tag - 24
                         m.Left = 500
-                    Case Is > 37
+                    Case Is > 30
+                        k = 1
                         Me.Tag = 1
                 End Select
                 m.Text = m.lblNo.Text & " _ " & m.lblTime1.Text

@@ -77,6 +77,20 @@ Public Class BravoVioTests
     End Sub
 
     <Fact>
+    Public Sub ThirtyFirstReminder_StartsTheWindowsOverAtTheFirstRow()
+        For i As Integer = 1 To 31
+            m_Sql.Execute("INSERT INTO tblIMS_Work (iId, iRow, iPId, iUserId, iCPId, bSee, bDelete, bAlarmSee, chDay, chWorkDate, chDes, chAlarmDate, chAlarmTime) " &
+                          "VALUES (" & (300 + i) & ", 0, 0, 1, 5, 1, 0, 0, N'شنبه', '" & Today() & "', N'یادآوری " & i & "', '" & Today() & "', '00:00')")
+        Next
+        Dim frm As BravoVio.mdiMain = NewMain()
+        frm.GetType().GetMethod("Timer2_Tick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {frm, EventArgs.Empty})
+        m_Sql.Execute("DELETE FROM tblIMS_Work WHERE iId BETWEEN 301 AND 331")
+        Dim windows As List(Of Form) = Application.OpenForms.Cast(Of Form)().Where(Function(f) f.GetType().Name = "frmAlarmTime").ToList()
+        Assert.Equal(31, windows.Count)
+        Assert.Equal(windows.Single(Function(f) CInt(f.Tag) = 1).Location, windows.Single(Function(f) CInt(f.Tag) = 31).Location)
+    End Sub
+
+    <Fact>
     Public Sub WorkMessage_AppearsInFrmMsg_AndIsMarkedSeen()
         m_Sql.Execute("INSERT INTO tblIMS_Work (iId, iRow, iPId, iUserId, iCPId, bSee, bDelete, bAlarmSee, chDay, chWorkDate, chDes, chAlarmDate, chAlarmTime) " &
                       "VALUES (201, 0, 1, 2, 5, 0, 0, 0, N'شنبه', '1403/01/01', N'لطفا پیگیری شود', '', '')")
