@@ -70,8 +70,10 @@ Reget:
                 End If
                 If status = ucSettingManagement.enmServiceTargetStatus.Stop Then
                     ' ServiceController.Stop and Start return without waiting for the service to
-                    ' reach the new state.
+                    ' reach the new state, so a stop waits here until the service has stopped and a
+                    ' Start that follows (as in Restart) finds it stopped.
                     svc.Stop()
+                    svc.WaitForStatus(ServiceProcess.ServiceControllerStatus.Stopped)
                 Else
                     svc.Start()
                 End If
@@ -131,8 +133,8 @@ Reget:
                 ' Errors are shown only when the user has not ticked "don't show" on the confirm
                 ' form.
                 StartService(SqlServerName, sServiceName, Not m_RestartConfirmForm.chkFDontShow.Checked, ucSettingManagement.enmServiceTargetStatus.Stop)
-                ' This gives the service a second to stop, because Stop does not wait for the
-                ' stopped state.
+                ' A second's pause after the stop, which waits for the stopped state, before the
+                ' start.
                 Thread.Sleep(1000)
 
                 If StartService(SqlServerName, sServiceName, Not m_RestartConfirmForm.chkFDontShow.Checked, ucSettingManagement.enmServiceTargetStatus.Start) = 0 Then
