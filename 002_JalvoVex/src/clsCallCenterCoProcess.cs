@@ -113,10 +113,10 @@ namespace JalvoVex
                         {
                             int iDiffMin = 0;
                             // A very recent record may not yet have its row in the call-info
-                            // table, so the worker sleeps for iDiffMin minutes. Example: a record
-                            // 3 minutes old sleeps 3 minutes. A record dated in the future gives a
-                            // negative iDiffMin, Thread.Sleep throws, and the catch below drops
-                            // the record.
+                            // table, so the worker sleeps for iDiffMin minutes, until the record
+                            // is five minutes old. Example: a record 3 minutes old sleeps 2
+                            // minutes; a record dated in the future also waits out the time
+                            // until then.
                             if (IsEarlierThan5Minut(dmsg.m_dmsg.m_iStartDate, dmsg.m_dmsg.m_iStartTime, out iDiffMin))
                             {
                                 cntrWaitInLastMsg++;
@@ -244,8 +244,9 @@ namespace JalvoVex
         }
 
         /// <summary>
-        /// iDiff receives the age in whole minutes, rounded by Convert.ToInt32 (4.6 becomes 5). It
-        /// stays 0 when parsing fails; in that case the method returns false.
+        /// iDiff receives the minutes left until the record is five minutes old, rounded up (an age
+        /// of 3.4 minutes gives 2). It stays 0 when parsing fails; in that case the method returns
+        /// false.
         /// </summary>
         private bool IsEarlierThan5Minut(int iDate, int iTime, out int iDiff)
         {
@@ -260,7 +261,7 @@ namespace JalvoVex
                                                Convert.ToInt32(strTime.Substring(0, 2)), Convert.ToInt32(strTime.Substring(2, 2)), Convert.ToInt32(strTime.Substring(4, 2)));
                     
                     var iMin = (DateTime.Now - dt).TotalMinutes;
-                    iDiff = Convert.ToInt32(iMin);
+                    iDiff = Convert.ToInt32(Math.Ceiling(5 - iMin));
                     if (iMin < 5)
                     {
                         return true;

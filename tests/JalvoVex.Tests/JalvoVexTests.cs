@@ -6,6 +6,7 @@ using System.IO.Ports;
 using System.Linq;
 using System.Net.Sockets;
 using System.Reflection;
+using System.Runtime.Serialization;
 using System.Threading;
 using System.Windows.Forms;
 using JalvoVex;
@@ -107,7 +108,8 @@ namespace JalvoVex.Tests
         [Fact]
         public void CoMatcher_WritesTheLineCo_ToTheChannelThatRecordedTheCall()
         {
-            DateTime now = DateTime.Now;
+            // Six minutes old, so the matcher takes it at once (a fresher one waits until it is five minutes old).
+            DateTime now = DateTime.Now.AddMinutes(-6);
             PersianCalendar pc = new PersianCalendar();
             string strTable = "OfflineCallInfo_" + pc.GetYear(now).ToString("0000") + pc.GetMonth(now).ToString("00");
             m_Fx.m_Sql.Execute(m_Fx.m_strCs, "INSERT INTO " + strTable + " (RecordServerID, CardID, ChannelID, GregorianStartSaveDateTime, CallType, CallerID) VALUES (1, 2, 3, @t, 'Incoming_Call', '09350001111')",
@@ -116,6 +118,17 @@ namespace JalvoVex.Tests
             Assert.Equal(0, m.m_iStatus);
             svrTelsaCallCenterPhsicalLayer.SendDecodedMessage(m_Fx.m_strSerialId, "test", m);
             Assert.True(clsJalvoVexFixture.WaitFor(() => "05".Equals(m_Fx.Scalar("SELECT CallCenterCo FROM OfflineChannel WHERE ChannelID = 3")), 20000));
+        }
+
+        [Fact]
+        public void CoMatcher_ARecordAMinuteOld_WaitsOnlyUntilItIsFiveMinutesOld()
+        {
+            Type t = typeof(svrTelsaCallCenterPhsicalLayer).Assembly.GetType("JalvoVex.clsCallCenterCoProcess");
+            object co = FormatterServices.GetUninitializedObject(t);
+            DateTime dt = DateTime.Now.AddSeconds(-70);
+            object[] args = { int.Parse(dt.ToString("yyyyMMdd", CultureInfo.InvariantCulture)), int.Parse(dt.ToString("HHmmss", CultureInfo.InvariantCulture)), 0 };
+            Assert.True((bool)t.GetMethod("IsEarlierThan5Minut", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(co, args));
+            Assert.Equal(4, args[2]);
         }
 
         [Fact]
