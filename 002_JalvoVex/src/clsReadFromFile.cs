@@ -227,8 +227,8 @@ namespace JalvoVex
                 int iDate = Convert.ToInt32(strDate);
                 svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog(String.Format("Date : {0}", iDate), (int)clsLog.level.normal, (int)clsLog.type.file);
                 StreamReader receiveStream = new StreamReader(strFileName);
-                // If Close is called while reading, the loop stops early, but the code below still
-                // closes and deletes the file, so its unread lines are lost.
+                // If Close is called while reading, the loop stops early and the file is kept; the
+                // next reader reads it again from the start, so the lines read before Close come twice.
                 while (!receiveStream.EndOfStream && m_bContinu)
                 {
                     string strValue = receiveStream.ReadLine();
@@ -260,11 +260,12 @@ namespace JalvoVex
                         svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Incorrect format in line", (int)clsLog.level.normal, (int)clsLog.type.file);
                     }
                 }
+                bool bReadToEnd = receiveStream.EndOfStream;
                 receiveStream.Close();
                 // The file is deleted only once all its lines are handled. An exception on any
                 // line leaves the file in place, and the next pass reads it again from the start,
                 // so rows already inserted are inserted a second time.
-                File.Delete(strFileName);
+                if (bReadToEnd) File.Delete(strFileName);
             }
             catch (Exception ex)
             {

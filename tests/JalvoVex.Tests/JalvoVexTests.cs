@@ -132,6 +132,18 @@ namespace JalvoVex.Tests
         }
 
         [Fact]
+        public void FileReader_ClosedBeforeAFileIsReadToItsEnd_KeepsTheFile()
+        {
+            Type t = typeof(svrTelsaCallCenterPhsicalLayer).Assembly.GetType("JalvoVex.clsReadFromFile");
+            object reader = FormatterServices.GetUninitializedObject(t);
+            t.GetMethod("Close").Invoke(reader, null);
+            string strFile = Path.Combine(m_Fx.m_strDir, "record.txt");
+            File.WriteAllText(strFile, "x>>25/06/02 11:00AM  202 04 09125551111                00:01'00\r\n");
+            t.GetMethod("DecodeV7", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(reader, new object[] { "14040312", strFile });
+            Assert.True(File.Exists(strFile));
+        }
+
+        [Fact]
         public void Console_AnswersGetPortsAndRereadsTheSettings_OnlyForAnAuthenticatedClient()
         {
             using (clsConsole stranger = new clsConsole(2023, "wrong"))
