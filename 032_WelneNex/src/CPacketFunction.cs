@@ -357,7 +357,7 @@ namespace WelneNex
                     {
                         bool bResult = true;
                         listTempPacket.Add(CreatePacketListForAllIndex(packet));
-                        for (int i = 0; i < listPacket.Count; i++)
+                        for (int i = 0; i < listTempPacket[0].Count; i++)
                         {
                             List<CMsgPacket> listFirstListPacket = new List<CMsgPacket>();
                             for (int j = 0; j < listTempPacket.Count; j++)

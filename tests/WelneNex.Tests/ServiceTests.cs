@@ -245,6 +245,20 @@ namespace WelneNex.Tests
         }
 
         [Fact]
+        public void PacketListForAllIndexes_ReachesEveryIndexOfTheCard()
+        {
+            using (CClient client = Client())
+            {
+                CMsgPacket packet = new CMsgPacket(null, CMsgPacket.eTypeProject.Crystal, CMsgPacket.eTypeProject.Crystal,
+                    CMainControl.Mc._XmlGroupSubject.GroupList, m_cCard + " | RdBuffer:All | TelsaRecorder | RdBuffStruct | ?", true);
+                Assert.True(packet.m_bValid);
+                // One packet in the list, ten read buffers on the card: each buffer is asked and answers.
+                CPacketFunction.SendToCard(m_Fixture.m_Device, new List<CMsgPacket> { packet });
+                Assert.NotNull(client.WaitFor(s => s.Contains(m_cCard + " | RdBuffer:9 | TelsaRecorder | RdBuffStruct | ")));
+            }
+        }
+
+        [Fact]
         public void FeatureCode_RunsWithThePasswordSetByFeatureCodePass()
         {
             using (CClient client = Client())
