@@ -31,7 +31,7 @@ Public Class frmChackStore
             ' 1-based display number.
             DGViewCheckStoreDetails.Rows(i).Tag = ds.Tables(0).Rows(i)("ID")
             DGViewCheckStoreDetails.Rows(i).Cells("ColID").Value = i + 1
-            DGViewCheckStoreDetails.Rows(i).Cells("ColLoginName").Value = g_User.strName
+            DGViewCheckStoreDetails.Rows(i).Cells("ColLoginName").Value = ds.Tables(0).Rows(i)("UserName")
             DGViewCheckStoreDetails.Rows(i).Cells("ColDate").Value = ds.Tables(0).Rows(i)("CheckDate")
             DGViewCheckStoreDetails.Rows(i).Cells("ColCountWithoutPack").Value = ds.Tables(0).Rows(i)("CountWithoutPack")
             DGViewCheckStoreDetails.Rows(i).Cells("ColCountPack").Value = ds.Tables(0).Rows(i)("CountPack")

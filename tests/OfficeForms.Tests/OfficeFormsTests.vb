@@ -179,6 +179,16 @@ Public Class OfficeFormsTests
     End Sub
 
     <Fact>
+    Public Sub CheckStore_ListsAStoredCountUnderTheUserWhoMadeIt()
+        m_Sql.Execute("INSERT INTO tblSTORE_CheckStore (IsDeleted, UserID, UserName, StuffID, StuffName, CheckDate, CountWithoutPack, CountPack, ECountWithoutPack, ECountPack) " &
+                      "VALUES (0, 2, N'سارا', 48, N'قطعه', '1403/1/5 10:0:0', 3, 0, 3, 0)")
+        Dim frm As New DaldeVo.frmProductMng(m_Sql.Connect, 1, "pw")
+        Dim chk As New DaldeVo.frmChackStore With {.m_lStuffID = 48, .m_strStuffName = "قطعه"}
+        chk.Show()
+        Assert.Equal("سارا", CType(Field(chk, "DGViewCheckStoreDetails"), DataGridView).Rows(0).Cells("ColLoginName").Value)
+    End Sub
+
+    <Fact>
     Public Sub CompanyPerson_FindsAContactByHalfAName_ShowsIt_AndSavesAnEdit()
         m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Tables WHERE iId = 1) INSERT INTO tblIMS_Tables (iId, chEFormName) VALUES (1, 'bFullAccess')")
         m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_PersonnelAccess WHERE iUserId = 1) INSERT INTO tblIMS_PersonnelAccess (iUserId, iFormId, iAccess) VALUES (1, 1, 3)")
