@@ -104,6 +104,7 @@ Public Class frmProductHistory
                 End If
                 If HistoryItem.bIsPre = True Then
                     HistoryItem.strTransactType = "پیش فاکتور خرید شماره : " + ds.Tables(0).Rows(i).Item("FactureNO").ToString
+                    AddRowsToGridView(HistoryItem)
                 Else
                     If ChBoxBuy.Checked = False Then
                         Continue For
@@ -172,6 +173,7 @@ Public Class frmProductHistory
                         Continue For
                     End If
                     HistoryItem.strTransactType = "پیش فاکتور فروش شماره : " + ds.Tables(0).Rows(i).Item("FactureNO").ToString
+                    AddRowsToGridView(HistoryItem)
 
                 Else
                     If ChBoxSell.Checked = False Then

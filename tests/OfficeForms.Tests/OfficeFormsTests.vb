@@ -178,6 +178,37 @@ Public Class OfficeFormsTests
         Assert.Equal("A1", CType(sns.Controls.Find("dgInPack", True)(0), DataGridView).Rows(0).Cells("StuffSerialNO").Value)
     End Sub
 
+    ''' <summary>
+    ''' Sell-invoice table rows (a title with خر is a purchase) for one stuff, each "FactureNO, FormDate, Title, IsPre,
+    ''' IsDeleted, StuffCount", then that stuff's history window as frmProductMng opens it.
+    ''' </summary>
+    Private Function History(ByVal lStuffID As Long, ByVal ParamArray rows() As String) As DaldeVo.frmProductHistory
+        For Each s As String In rows
+            Dim v() As String = s.Split(","c)
+            m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, Title, IsPre, IsDeleted, IsDone, PurchaserCPID) VALUES (" & String.Join(",", v, 0, 5) & ", 1, 1)")
+            m_Sql.Execute("INSERT INTO tblSTORE_SellFacturesDetails (ParentFactureID, StuffID, StuffName, StuffCount, StuffRetCount, StuffSerialNO, IsDone, IsDeleted) " &
+                          "SELECT MAX(FormID), " & lStuffID & ", N'قطعه', " & v(5) & ", 0, '', 0, 0 FROM tblSTORE_SellFacture")
+        Next
+        Dim frm As New DaldeVo.frmProductMng(m_Sql.Connect, 1, "pw")
+        Dim h As New DaldeVo.frmProductHistory
+        h.m_NTPI.lStuffID = lStuffID
+        h.Show()
+        Return h
+    End Function
+
+    Private Shared Function TypesAndTotals(ByVal h As DaldeVo.frmProductHistory) As IEnumerable(Of String)
+        Return CType(Field(h, "dgViewHistory"), DataGridView).Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("ColTransactType").Value & ":" & r.Cells("ColTotalCount").Value)).ToList()
+    End Function
+
+    <Fact>
+    Public Sub ProductHistory_ListsThePreInvoices_AndUntickingPreSellHidesTheSaleOnes()
+        Dim h As DaldeVo.frmProductHistory = History(40, "41, '2024-04-01', N'فروش', 0, 0, 2", "42, '2024-04-02', N'فروش', 1, 0, 3", "43, '2024-04-03', N'خرید', 1, 0, 4")
+        Assert.Equal({"فاکتور فروش:-2", "پیش فاکتور فروش شماره : 42:-2", "پیش فاکتور خرید شماره : 43:-2"}, TypesAndTotals(h))
+        CType(Field(h, "ChBoxPreSell"), CheckBox).Checked = False
+        Run(h, "btnComputeHistory_Click", Nothing, EventArgs.Empty)
+        Assert.Equal({"فاکتور فروش:-2", "پیش فاکتور خرید شماره : 43:-2"}, TypesAndTotals(h))
+    End Sub
+
     <Fact>
     Public Sub CheckStore_ListsAStoredCountUnderTheUserWhoMadeIt()
         m_Sql.Execute("INSERT INTO tblSTORE_CheckStore (IsDeleted, UserID, UserName, StuffID, StuffName, CheckDate, CountWithoutPack, CountPack, ECountWithoutPack, ECountPack) " &
