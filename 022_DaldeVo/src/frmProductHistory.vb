@@ -501,6 +501,11 @@ Public Class frmProductHistory
             Else
                 dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColDelete").Value = ImageList1.Images.Item(1)
             End If
+            ' A deleted IO or produce line is tagged True so PutSortedID leaves it out of the figures. An
+            ' open row's flag only tells that its pack form was unpacked, and it counts.
+            If NPHI.bIsDeleted = True And NPHI.iAction <> TAction.open Then
+                dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Tag = True
+            End If
 
             ' Parsed with the current culture. A null FormDate becomes an empty string, and Parse
             ' then throws.
@@ -596,8 +601,9 @@ Public Class frmProductHistory
             ' Check-store rows (tag 1000) keep their counted figures and stay out of the running
             ' totals. Untagged rows compare as zero and are counted.
             If dgViewHistory.Rows(iRowIndex).Tag <> 1000 Then
-                ' Pre-invoice rows leave the figures unchanged but still show the running values.
-                If Not dgViewHistory.Rows(iRowIndex).Cells("ColIsPre").Value Then
+                ' Pre-invoice and deleted rows leave the figures unchanged but still show the running
+                ' values.
+                If Not dgViewHistory.Rows(iRowIndex).Cells("ColIsPre").Value And dgViewHistory.Rows(iRowIndex).Tag <> True Then
                     If dgViewHistory.Rows(iRowIndex).Cells("ColAction").Value = TAction.IO Then
                         lCountOfWithoutPack += dgViewHistory.Rows(iRowIndex).Cells("ColCount").Value
                     ElseIf dgViewHistory.Rows(iRowIndex).Cells("ColAction").Value = TAction.open Then

@@ -210,6 +210,13 @@ Public Class OfficeFormsTests
     End Sub
 
     <Fact>
+    Public Sub ProductHistory_ADeletedInvoiceIsListed_ButLeftOutOfTheRunningAndFinalTotals()
+        Dim h As DaldeVo.frmProductHistory = History(44, "45, '2024-04-05', N'خرید', 0, 0, 5", "46, '2024-04-06', N'فروش', 0, 1, 2", "47, '2024-04-07', N'فروش', 0, 0, 1")
+        Assert.Equal({"فاکتور خرید:5", "فاکتور فروش:5", "فاکتور فروش:4"}, TypesAndTotals(h))
+        Assert.Equal("4", CType(Field(h, "lblTotalCount"), Label).Text)
+    End Sub
+
+    <Fact>
     Public Sub CheckStore_ListsAStoredCountUnderTheUserWhoMadeIt()
         m_Sql.Execute("INSERT INTO tblSTORE_CheckStore (IsDeleted, UserID, UserName, StuffID, StuffName, CheckDate, CountWithoutPack, CountPack, ECountWithoutPack, ECountPack) " &
                       "VALUES (0, 2, N'سارا', 48, N'قطعه', '1403/1/5 10:0:0', 3, 0, 3, 0)")
