@@ -86,7 +86,8 @@ namespace JalvoVex
         {
             svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Start file reader : " + m_strDirectory, (int)clsLog.level.normal, (int)clsLog.type.file);
             // Three levels are expected below the root, year, month and day, with record files in
-            // the day folders. A folder found empty is removed after a 10 second pause.
+            // the day folders. A folder found empty is removed after a 10 second pause; one that
+            // something reached during the pause stays, and the next pass reads it.
             while (m_bContinu)
             {
                 // Any exception here escapes the loop and ends the thread with nothing logged, for
@@ -111,8 +112,9 @@ namespace JalvoVex
                         {
                             Thread.Sleep(10000);
                             // Directory.Delete without recursion throws if anything was written
-                            // into the folder during the pause, which also ends this thread.
-                            Directory.Delete(strState);
+                            // into the folder during the pause; that is logged and the folder kept.
+                            try { Directory.Delete(strState); }
+                            catch (Exception ex) { svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Delete Directory : " + strState + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file); }
                         }
                         else
                         {
@@ -126,7 +128,8 @@ namespace JalvoVex
                                 if (astrFolders2.Count() == 0)
                                 {
                                     Thread.Sleep(10000);
-                                    Directory.Delete(strFolder);
+                                    try { Directory.Delete(strFolder); }
+                                    catch (Exception ex) { svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Delete Directory : " + strFolder + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file); }
                                 }
                                 else
                                 {
@@ -140,7 +143,8 @@ namespace JalvoVex
                                         if (astrFiles.Count() == 0)
                                         {
                                             Thread.Sleep(10000);
-                                            Directory.Delete(strFolder2);
+                                            try { Directory.Delete(strFolder2); }
+                                            catch (Exception ex) { svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Delete Directory : " + strFolder2 + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file); }
                                         }
                                         else
                                         {

@@ -144,6 +144,24 @@ namespace JalvoVex.Tests
         }
 
         [Fact]
+        public void FileReader_AFolderLandingInAnEmptyYearFolderDuringThePause_DoesNotEndTheReader()
+        {
+            Type t = typeof(svrTelsaCallCenterPhsicalLayer).Assembly.GetType("JalvoVex.clsReadFromFile");
+            object reader = FormatterServices.GetUninitializedObject(t);
+            string strRoot = Path.Combine(m_Fx.m_strDir, "replay");
+            Directory.CreateDirectory(Path.Combine(strRoot, "1404"));
+            t.GetField("m_strDirectory", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(reader, strRoot);
+            t.GetField("m_bContinu", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(reader, true);
+            Exception error = null;
+            Thread thr = new Thread(() => { try { t.GetMethod("CheckExistanceOfFile", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(reader, null); } catch (Exception ex) { error = ex; } }) { IsBackground = true };
+            thr.Start();
+            Thread.Sleep(1000);
+            Directory.CreateDirectory(Path.Combine(strRoot, "1404", "03"));
+            try { Assert.False(thr.Join(12000), error?.ToString()); }
+            finally { t.GetMethod("Close").Invoke(reader, null); }
+        }
+
+        [Fact]
         public void Console_AnswersGetPortsAndRereadsTheSettings_OnlyForAnAuthenticatedClient()
         {
             using (clsConsole stranger = new clsConsole(2023, "wrong"))
