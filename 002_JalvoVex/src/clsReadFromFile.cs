@@ -226,11 +226,12 @@ namespace JalvoVex
         /// </summary>
         private void DecodeV7(string strDate, string strFileName) // version 7
         {
+            StreamReader receiveStream = null;
             try
             {
                 int iDate = Convert.ToInt32(strDate);
                 svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog(String.Format("Date : {0}", iDate), (int)clsLog.level.normal, (int)clsLog.type.file);
-                StreamReader receiveStream = new StreamReader(strFileName);
+                receiveStream = new StreamReader(strFileName);
                 // If Close is called while reading, the loop stops early and the file is kept; the
                 // next reader reads it again from the start, so the lines read before Close come twice.
                 while (!receiveStream.EndOfStream && m_bContinu)
@@ -274,6 +275,10 @@ namespace JalvoVex
             catch (Exception ex)
             {
                 svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Read File : " + strFileName + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file);
+            }
+            finally
+            {
+                if (receiveStream != null) receiveStream.Close();
             }
         }   
         /// <summary>

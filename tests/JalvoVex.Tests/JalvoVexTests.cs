@@ -144,6 +144,19 @@ namespace JalvoVex.Tests
         }
 
         [Fact]
+        public void FileReader_ALineThatFails_LeavesTheFileClosed()
+        {
+            Type t = typeof(svrTelsaCallCenterPhsicalLayer).Assembly.GetType("JalvoVex.clsReadFromFile");
+            object reader = FormatterServices.GetUninitializedObject(t);
+            t.GetField("m_bContinu", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(reader, true);
+            string strFile = Path.Combine(m_Fx.m_strDir, "failing.txt");
+            File.WriteAllText(strFile, "x>>25/06/02 11:00AM  202 04 09125551111                00:01'00\r\n");
+            // This reader has no decoder, so handling the line throws.
+            t.GetMethod("DecodeV7", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(reader, new object[] { "14040312", strFile });
+            using (File.Open(strFile, FileMode.Open, FileAccess.ReadWrite, FileShare.None)) { }
+        }
+
+        [Fact]
         public void FileReader_AFolderLandingInAnEmptyYearFolderDuringThePause_DoesNotEndTheReader()
         {
             Type t = typeof(svrTelsaCallCenterPhsicalLayer).Assembly.GetType("JalvoVex.clsReadFromFile");
