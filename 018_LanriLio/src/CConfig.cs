@@ -459,7 +459,8 @@ namespace LanriLio
                             if (dt2.Rows.Count == 0)
                             {
                                 // An insert trims every field, so values are stored without
-                                // leading or trailing spaces.
+                                // leading or trailing spaces. A null value or value name is
+                                // stored as an empty string.
                                 string strSQL3 = " insert into [dbo].[tblHW64Config] " +
                                                  " (RecorderServerPointer, SubjectName, CardJumper, IndexNum, DataName, DataValue, DataValueName) " +
                                                  " values " +
@@ -470,8 +471,8 @@ namespace LanriLio
                                               new SqlParameter("@CardJumper", strCard.Trim()),
                                               new SqlParameter("@IndexNum", strIndex.Trim()),
                                               new SqlParameter("@DataName", strDataName.Trim()),
-                                              new SqlParameter("@DataValue", strDataValue.Trim()),
-                                              new SqlParameter("@DataValueName", strDataValueName.Trim()));
+                                              new SqlParameter("@DataValue", (strDataValue ?? "").Trim()),
+                                              new SqlParameter("@DataValueName", (strDataValueName ?? "").Trim()));
                             }
                             else
                             {

@@ -167,6 +167,28 @@ namespace LanriLio.Tests
         }
 
         [Fact]
+        public void Config_FromAFileWithoutValueName_IsMirroredToSql()
+        {
+            string strDir = Path.Combine(CGeneral.GetTarget(), "Config", "THW64");
+            Directory.CreateDirectory(strDir);
+            File.WriteAllText(Path.Combine(strDir, "THW64MessageConfig.xml"),
+                "<THW64MessageConfig><subject name=\"Save\"><Data name=\"Action\"><Value>1</Value></Data><Index>3</Index><Card>6699</Card></subject></THW64MessageConfig>");
+            CConfig.m_Xml = null;
+            CConfig config = new CConfig();
+            try
+            {
+                // The file's Data has no ValueName: the row is inserted with an empty one.
+                Assert.True(config.LoadXml2Sql());
+                Assert.Equal("", m_Sql.Scalar(m_strCs, "SELECT DataValueName FROM [dbo].[tblHW64Config] WHERE SubjectName = N'Save' AND CardJumper = N'6699' AND IndexNum = N'3'"));
+            }
+            finally
+            {
+                config.ClearSql();
+                config.Close();
+            }
+        }
+
+        [Fact]
         public void ProjectStart_IsLoggedToTblHW64Log_WithItsHeartbeatRow()
         {
             CProjectPresentation presentation = new CProjectPresentation();
