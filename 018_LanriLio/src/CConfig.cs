@@ -853,11 +853,12 @@ namespace LanriLio
                             if (ReadFromXml(strSubjectName, iCard, iIndex, ref dataList))
                             {
                                 bool isSame = true;
-                                for (int i = 0; i < dataList.Count; i++)
+                                for (int i = 0; i < dataList.Count && i < listData.Count; i++)
                                 {
-                                    // Only entries whose names line up at the same position are
-                                    // compared. A value that changed under a different position or
-                                    // name does not mark the subject as changed.
+                                    // Only entries whose names line up at the same position, up to
+                                    // the shorter of the two lists, are compared. A value that changed
+                                    // under a different position or name does not mark the subject
+                                    // as changed.
                                     if ((dataList[i].m_strName == listData[i].m_strName) &&
                                         (dataList[i].m_strValue != listData[i].m_strValue))
                                     {

@@ -167,6 +167,27 @@ namespace LanriLio.Tests
         }
 
         [Fact]
+        public void Config_TakesAMessageWithFewerEntriesThanTheStoredOne()
+        {
+            CConfig.m_File.ClearFile();
+            CConfig.m_Xml = null;
+            CConfig config = new CConfig();
+            try
+            {
+                Assert.True(config.WriteToXml("Save", 0x1A2B, 4, new List<CDataStructure> { new CDataStructure("Action", "1", "Start"), new CDataStructure("Extra", "5") }, false));
+                Assert.True(config.WriteToXml("Save", 0x1A2B, 4, new List<CDataStructure> { new CDataStructure("Action", "0", "Stop") }, false));
+                var back = new List<CDataStructure>();
+                Assert.True(config.ReadFromXml("Save", 0x1A2B, 4, ref back));
+                Assert.Equal("Stop", back.Single().m_strValueName);
+            }
+            finally
+            {
+                config.ClearSql();
+                config.Close();
+            }
+        }
+
+        [Fact]
         public void Config_FromAFileWithoutValueName_IsMirroredToSql()
         {
             string strDir = Path.Combine(CGeneral.GetTarget(), "Config", "THW64");
