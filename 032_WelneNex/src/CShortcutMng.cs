@@ -264,8 +264,7 @@ namespace WelneNex
                         {
                             m_listShortcut.Add(sh);
                         }
-                        // The first group that holds the id is used; the shortcut stays in the
-                        // list even when no group holds it.
+                        // The first group that holds the id is used.
                         foreach (var group in CMainControl.Mc._XmlShortcut.GroupList)
                         {
                             var short1 = group.ShortcutList.FirstOrDefault(d => d.Id == iShortcutId);
@@ -290,6 +289,12 @@ namespace WelneNex
                                 }
                                 break;
                             }
+                        }
+                        // A stop or skip for a shortcut that is not running, or an id that no group
+                        // holds, starts no thread: its entry is taken out again.
+                        if (sh.m_thExecute == null)
+                        {
+                            m_listShortcut.Remove(sh);
                         }
                     }
                     else

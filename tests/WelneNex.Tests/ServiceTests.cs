@@ -288,6 +288,20 @@ namespace WelneNex.Tests
         }
 
         [Fact]
+        public void RunShortcut_StopOfAShortcutNotRunning_LeavesItFreeToStart()
+        {
+            using (CClient client = Client())
+            {
+                // A stop of shortcut 1 where it is not running, then a start of it there.
+                client.Send("Card:- | Service:- | TelsaRecorder | RunShortcut | Index: 1 | Type: 3 | Card: 0x1A2B3C4D | RdVoiceChannel: 6 | WrVoiceChannel: 0 | RdDataChannel: 0 | WrDataChannel: 0 | RdBuffer: 0 | WrBuffer: 0");
+                client.Send("Card:- | Service:- | TelsaRecorder | RunShortcut | Index: 1 | Type: 2 | Card: 0x1A2B3C4D | RdVoiceChannel: 6 | WrVoiceChannel: 0 | RdDataChannel: 0 | WrDataChannel: 0 | RdBuffer: 0 | WrBuffer: 0");
+                RecordingFileName(client, 7);
+                client.Send(m_cCard + " | Channel:7 | TelsaRecorder | Save | Action: Stop");
+                Assert.True(TestUtil.WaitFor(() => !m_Fixture.m_Device.DeviceInfo.ReadVoiceChannelList[6].IsRecording));
+            }
+        }
+
+        [Fact]
         public void Dtmf_IsPlayedIntoTheWriteChannel_WithTheSettingOfTheConfig()
         {
             using (CClient client = Client())
