@@ -167,13 +167,14 @@ namespace WelneNex
                         var packet = new CMsgPacket(CMainControl.m_bStopLog ? null : CMainControl.m_logGeneral, CMsgPacket.eTypeProject.Crystal, CMsgPacket.eTypeProject.Crystal, CMainControl.Mc._XmlGroupSubject.GroupList, st, true);
                         if (packet.m_bValid)
                         {
-                            if (m_device == null)
+                            CDevice device = m_device;
+                            if (device == null)
                             {
-                                // With no device given, the device is looked up by card jumper on
-                                // first use, and the result is kept for later packets.
-                                m_device = CMainControl.Mc._deviceController._deviceList.FirstOrDefault(d => d.DeviceInfo.CardJumper_UInt64 == m_iCardJumper);
+                                // With no device given, the device is looked up by card jumper for
+                                // each packet; m_device stays as given, as the shortcut is found by it.
+                                device = CMainControl.Mc._deviceController._deviceList.FirstOrDefault(d => d.DeviceInfo.CardJumper_UInt64 == m_iCardJumper);
                             }
-                            CPacketFunction.ReceiveFromClient(m_device, m_client, packet);
+                            CPacketFunction.ReceiveFromClient(device, m_client, packet);
                             // One second between packets gives the card time to answer before the
                             // next command is sent.
                             Thread.Sleep(1000); // we must await for responses

@@ -302,6 +302,29 @@ namespace WelneNex.Tests
         }
 
         [Fact]
+        public void RunShortcut_StopWithoutCard_StopsTheShortcutStartedWithoutCard()
+        {
+            // Shortcut 91 records, waits a second, then stops recording.
+            CXmlShortcut.ShortcutModel shortcut = new CXmlShortcut.ShortcutModel { Id = 91, type = CXmlShortcut.EType.Simple };
+            foreach (string strPacket in new[] { "Card:xxx | Channel:xxx | TelsaRecorder | Save | Action: Start", "DELAY(1000)", "Card:xxx | Channel:xxx | TelsaRecorder | Save | Action: Stop" })
+                shortcut.SimplePacketList.Add(new CXmlShortcut.PacketModel { Packet = strPacket });
+            CXmlShortcut.GroupModel group = new CXmlShortcut.GroupModel { Name = "Test" };
+            group.ShortcutList.Add(shortcut);
+            m_Fixture.m_Service._XmlShortcut.GroupList.Add(group);
+            using (CClient client = Client())
+            {
+                client.Send("Card:- | Service:- | TelsaRecorder | RunShortcut | Index: 91 | Type: 2 | Card: 0x1A2B3C4D | RdVoiceChannel: 7 | WrVoiceChannel: 0 | RdDataChannel: 0 | WrDataChannel: 0 | RdBuffer: 0 | WrBuffer: 0");
+                RecordingFileName(client, 8);
+                client.Send("Card:- | Service:- | TelsaRecorder | RunShortcut | Index: 91 | Type: 3 | Card: 0x1A2B3C4D | RdVoiceChannel: 7 | WrVoiceChannel: 0 | RdDataChannel: 0 | WrDataChannel: 0 | RdBuffer: 0 | WrBuffer: 0");
+                // Stopped before its delay, the shortcut never sends its Save Stop.
+                Thread.Sleep(3000);
+                Assert.True(m_Fixture.m_Device.DeviceInfo.ReadVoiceChannelList[7].IsRecording);
+                client.Send(m_cCard + " | Channel:8 | TelsaRecorder | Save | Action: Stop");
+                Assert.True(TestUtil.WaitFor(() => !m_Fixture.m_Device.DeviceInfo.ReadVoiceChannelList[7].IsRecording));
+            }
+        }
+
+        [Fact]
         public void Dtmf_IsPlayedIntoTheWriteChannel_WithTheSettingOfTheConfig()
         {
             using (CClient client = Client())
