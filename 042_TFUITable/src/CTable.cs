@@ -58,12 +58,13 @@ namespace TFUITable
             SqlDataAdapter apt = new SqlDataAdapter(strsql, m_strConnectionString);
             try
             {
-                // Any failure while filling the table leaves m_dt empty or only partly filled,
-                // with no error passed to the caller.
+                // Any failure while filling the table leaves m_dt empty or only partly filled;
+                // the error is written to the log.
                 apt.Fill(m_dt);
             }
-            catch
+            catch (System.Exception ex)
             {
+                m_logger.AddReportLog("ReadData Error: " + ex.Message, 1, 3);
             }
         }
         string CreateQuery()

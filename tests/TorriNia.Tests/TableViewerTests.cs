@@ -123,5 +123,28 @@ namespace TorriNia.Tests
             }
             finally { m_Sql.Execute("DROP TABLE TF_VIPSupport_1402"); }
         }
+
+        [Fact]
+        public void AnArchiveGoneBeforeItIsPicked_LogsTheFailedRead()
+        {
+            string strArchive = "TF_VIPSupport_" + Guid.NewGuid().ToString("N").Substring(0, 8);
+            m_Sql.Execute("CREATE TABLE " + strArchive + " (TF_Id uniqueidentifier NOT NULL DEFAULT (newid()), CompanyPersonPointer uniqueidentifier NULL, StartDate datetime NULL, EndDate datetime NULL, Description nvarchar(max) NULL)");
+            ucTableManager uc = Open(m_Sql.Connect, new clsInput(VIP, ""));
+            m_Sql.Execute("DROP TABLE " + strArchive);
+            clsReflect.Field<ComboBox>(uc, "comboBox1").SelectedIndex = 1;
+            Application.DoEvents();
+            string strDir = Path.Combine(Path.GetDirectoryName(typeof(BriraTix.clsLog).Assembly.Location), "Log", "TFUITable", DateTime.Now.ToString("yyyy.MM.dd"));
+            bool bLogged = false;
+            for (int i = 0; i < 50 && !bLogged; i++)
+            {
+                System.Threading.Thread.Sleep(200);
+                bLogged = Directory.GetFiles(strDir, "*.log").Any(f =>
+                {
+                    using (StreamReader r = new StreamReader(new FileStream(f, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)))
+                        return r.ReadToEnd().Contains("ReadData Error: Invalid object name '" + strArchive + "'");
+                });
+            }
+            Assert.True(bLogged);
+        }
     }
 }
