@@ -115,12 +115,12 @@ namespace GarveRen
                                 if (rows.Cells["ColumnIO"].Value == null)
                                     IO = false;
                                 else
-                                        IO = true;
+                                        IO = (bool)rows.Cells["ColumnIO"].Value;
 
                                 if (rows.Cells["ColumnIsRelated"].Value == null)
                                     IsRelated = false;
                                 else
-                                        IsRelated = true;
+                                        IsRelated = (bool)rows.Cells["ColumnIsRelated"].Value;
 
                                 // A failed insert is recorded and the loop moves on.
                                 try
