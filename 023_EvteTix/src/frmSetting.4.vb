@@ -140,31 +140,34 @@ Partial Public Class frmSetting
 #End Region
     ''' <summary>
     ''' Saves every permission object for the user, then the level, password and name, in that
-    ''' order. A password or rename failure leaves the permissions already written.
+    ''' order. A failed permission save is shown and stops before the level. A password or rename
+    ''' failure leaves the permissions already written.
     ''' </summary>
     Private Sub EditSelectedUser(ByVal username As String, ByVal id As String)
         Dim u As New clsUsers
         Dim UserID As String = "", Nodes() As String
         Dim TemperrStr As String = "", sec As New clsSecurityObjects
         UserID = id
+        ' A save that fails returns its error text, which is kept for the check after the last one.
+        Dim KeepError As Action(Of String) = Sub(sRet) If sRet <> "Z" Then TemperrStr = sRet
         ' RecordsList, Fax and CC pass "0" instead of an empty string when their read box is
         ' unchecked.
-        sec.Save("RecordsList", (GetAccessLevel("RecordsList")), UserID, IIf(chkRLRead.Checked, "", "0"), 0, "TelsacontactManager", 0)
-        sec.Save("Fax", (GetAccessLevel("Fax")), UserID, IIf(chkFaxRead.Checked, "", "0"), 0, "TelsacontactManager", 0)
-        sec.Save("CC", (GetAccessLevel("CC")), UserID, IIf(chkCCRead.Checked, "", "0"), 0, "TelsacontactManager", 0)
-        sec.Save("PhoneBook", (GetAccessLevel("PhoneBook")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("Security", (GetAccessLevel("Security")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("Setting", (GetAccessLevel("Setting")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("Onlineplay", (GetAccessLevel("Onlineplay")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("HardwareMaintenance", (GetAccessLevel("HardwareMaintenance")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("RLStatus", (GetAccessLevel("RLStatus")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("ProgramFolder", (GetAccessLevel("ProgramFolder")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("WebSetting", (GetAccessLevel("WebSetting")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("LogFile", (GetAccessLevel("LogFile")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("ServiceMonitoring", (GetAccessLevel("ServiceMonitoring")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("ChangePassword", (GetAccessLevel("ChangePassword")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("AddCartable", (GetAccessLevel("AddCartable")), UserID, "", 0, "TelsacontactManager", 0)
-        sec.Save("IconWindow", (GetAccessLevel("IconWindow")), UserID, "", 0, "TelsacontactManager", 0)
+        KeepError(sec.Save("RecordsList", (GetAccessLevel("RecordsList")), UserID, IIf(chkRLRead.Checked, "", "0"), 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("Fax", (GetAccessLevel("Fax")), UserID, IIf(chkFaxRead.Checked, "", "0"), 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("CC", (GetAccessLevel("CC")), UserID, IIf(chkCCRead.Checked, "", "0"), 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("PhoneBook", (GetAccessLevel("PhoneBook")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("Security", (GetAccessLevel("Security")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("Setting", (GetAccessLevel("Setting")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("Onlineplay", (GetAccessLevel("Onlineplay")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("HardwareMaintenance", (GetAccessLevel("HardwareMaintenance")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("RLStatus", (GetAccessLevel("RLStatus")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("ProgramFolder", (GetAccessLevel("ProgramFolder")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("WebSetting", (GetAccessLevel("WebSetting")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("LogFile", (GetAccessLevel("LogFile")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("ServiceMonitoring", (GetAccessLevel("ServiceMonitoring")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("ChangePassword", (GetAccessLevel("ChangePassword")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("AddCartable", (GetAccessLevel("AddCartable")), UserID, "", 0, "TelsacontactManager", 0))
+        KeepError(sec.Save("IconWindow", (GetAccessLevel("IconWindow")), UserID, "", 0, "TelsacontactManager", 0))
 
 
         'check access to channels
@@ -182,7 +185,7 @@ Partial Public Class frmSetting
                 s = Nodes(j).ToString.Split("~")
                 ' s(1), the 1/0 flag, goes in as the access level, and s(0), the channel tag, goes
                 ' in the last argument.
-                sec.Save("CHANNELID", s(1), UserID, "", 0, "TelsacontactManager", s(0))
+                KeepError(sec.Save("CHANNELID", s(1), UserID, "", 0, "TelsacontactManager", s(0)))
 
             Next
         End If
@@ -190,10 +193,9 @@ Partial Public Class frmSetting
         Temp = ""
         GetCartabldAccess(Temp)
         ' Cartable access is saved as one joined string under a fixed level of 4.
-        sec.Save("CARTABLS", 4, UserID, Temp, 0, "TelsacontactManager", 0)
+        KeepError(sec.Save("CARTABLS", 4, UserID, Temp, 0, "TelsacontactManager", 0))
 
         If TemperrStr <> "Z" AndAlso TemperrStr.Contains("~") = False Then
-        Else
             If TemperrStr.Length > 0 Then
                 MsgBox(TemperrStr)
                 Exit Sub

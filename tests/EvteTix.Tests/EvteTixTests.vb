@@ -176,6 +176,23 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
+    Public Sub UserSaved_WhileTheDatabaseCannotBeReached_ShowsTheErrorAndKeepsSaveEnabled()
+        AddUser(35, "OPER35", "pw", "Security", 0)
+        Dim f As frmSetting = OpenSetting()
+        SelectUser(f, "OPER35")
+        Click(Find(Of CheckBox)(f, "chkWebSetting"))
+        Dim iDialogs As Integer = m_iDialogs
+        clsSQLConnection.sConnectionString = m_sCs.Replace("NorvivexCo", "NoSuchCatalog") & ";Connect Timeout=1"
+        Try
+            Click(Find(Of Button)(f, "btnSaveUser"))
+        Finally
+            clsSQLConnection.sConnectionString = m_sCs
+        End Try
+        Assert.True(m_iDialogs > iDialogs)
+        Assert.True(Find(Of Button)(f, "btnSaveUser").Enabled)
+    End Sub
+
+    <Fact>
     Public Sub UserIsRenamedAndItsPasswordChanged()
         AddUser(30, "RENAMEME", "old", "Security", 0)
         Dim f As frmSetting = OpenSetting()
