@@ -307,10 +307,14 @@ Reget:
     ''' service for restart.
     ''' </summary>
     Private Sub dgvOfflineRecordServer_UserDeletedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles dgvOfflineRecordServer.UserDeletedRow
-        Dim dt As DataTable = m_ArchiveServerHelper.dtOfflineRecordServer.Tables(0)
-        Me.dgvOfflineRecordServer.BindingContext(dt).EndCurrentEdit()
-        m_ArchiveServerHelper.daOfflineRecordServer.Update(dt)
-        m_bRestartArchiveServer = True
+        Try
+            Dim dt As DataTable = m_ArchiveServerHelper.dtOfflineRecordServer.Tables(0)
+            Me.dgvOfflineRecordServer.BindingContext(dt).EndCurrentEdit()
+            m_ArchiveServerHelper.daOfflineRecordServer.Update(dt)
+            m_bRestartArchiveServer = True
+        Catch ex As Exception
+
+        End Try
     End Sub
 
     Private Sub dgvOfflineRecordServer_UserAddedRow(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewRowEventArgs) Handles dgvOfflineRecordServer.UserAddedRow

@@ -314,6 +314,25 @@ Public Class EvteTixTests
     End Sub
 
     <Fact>
+    Public Sub RecorderServer_DeletedInTheGrid_AfterAnotherStationDeletedIt_RaisesNoError()
+        m_db.Execute("INSERT INTO [OfflineRecordServers] ([ServerID], [ServerName], [ServerIP], [IsActive]) VALUES (61, 'RGONE', '127.0.0.1', 1)")
+        Dim f As frmSetting = OpenSetting()
+        Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpEnterprise")
+        Dim dgv As DataGridView = Find(Of DataGridView)(f, "dgvOfflineRecordServer")
+        Assert.True(WaitFor(Function() dgv.DataSource IsNot Nothing AndAlso Not Busy(f)))
+        m_db.Execute("DELETE FROM [OfflineRecordServers] WHERE [ServerID] = 61")
+        Dim row As DataGridViewRow = dgv.Rows.Cast(Of DataGridViewRow).First(Function(r) Not r.IsNewRow AndAlso r.Cells("ServerName").Value.ToString = "RGONE")
+        dgv.CurrentCell = row.Cells("ServerName")
+        row.Selected = True
+        ' Mono's Delete key takes the row out of the table but raises no UserDeletedRow; it is raised here as the framework
+        ' raises it after the key.
+        Dim Invoke As Action(Of String, Object) = Sub(sMethod, arg) GetType(DataGridView).GetMethod(sMethod, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(dgv, {arg})
+        Invoke("ProcessDataGridViewKey", New KeyEventArgs(Keys.Delete))
+        Invoke("OnUserDeletedRow", New DataGridViewRowEventArgs(row))
+        Assert.False(dgv.Rows.Cast(Of DataGridViewRow).Any(Function(r) Not r.IsNewRow AndAlso r.Cells("ServerName").Value.ToString = "RGONE"))
+    End Sub
+
+    <Fact>
     Public Sub RecorderServers_AStatePickedFirstOnTheNewRowLine_OfAGridScrolledRight()
         Dim f As frmSetting = OpenSetting()
         Find(Of TabControl)(f, "tcMainSetting").SelectedTab = Find(Of TabPage)(f, "tpEnterprise")
