@@ -52,10 +52,11 @@ Partial Public Class frmSetting
 
     ''' <summary>
     ''' Returns 0 on success, 1 when reconnecting to the server fails after an access or login
-    ''' error, and 2 for any other failure. A target of Restart is done as a Stop followed by a
-    ''' Start, and the result of the Stop is ignored.
+    ''' error, or the error comes again after a reconnect, and 2 for any other failure. A target of
+    ''' Restart is done as a Stop followed by a Start, and the result of the Stop is ignored.
     ''' </summary>
     Public Shared Function StartService(ByVal sServerName As String, ByVal sServiceName As String, Optional ByVal bShowError As Boolean = False, Optional ByVal status As ucSettingManagement.enmServiceTargetStatus = ucSettingManagement.enmServiceTargetStatus.Restart) As Integer
+        Dim bReconnected As Boolean = False
 ' The retries jump back here, so a new ServiceController is built on each attempt.
 Reget:
         Dim svc As ServiceProcess.ServiceController = Nothing
@@ -92,9 +93,10 @@ Reget:
                 If sRet.Contains("ACCESS") OrElse sRet.Replace(" ", "").Contains("LOGIN") OrElse sRet.Replace(" ", "").Contains("PRIVILAGE") Then
                     Dim lnet As New NorvivexSecurityManager.NorvivexNetUtils.clsNorvivexNetUtils
 
-                    ' Each successful reconnect retries the whole operation, so the retries
-                    ' continue for as long as the error repeats and ConnectToServer returns 0.
-                    If lnet.ConnectToServer(0, sServerName) = 0 Then
+                    ' A successful reconnect retries the whole operation once; an access error
+                    ' again after it returns 1.
+                    If Not bReconnected AndAlso lnet.ConnectToServer(0, sServerName) = 0 Then
+                        bReconnected = True
                         GoTo Reget
                     Else
                         Return 1
