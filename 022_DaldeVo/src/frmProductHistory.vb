@@ -118,14 +118,14 @@ Public Class frmProductHistory
                         HistoryItem.iAction = TAction.IO
                         HistoryItem.iStatus = TStatus.input
                     End If
-                    ' If a line has both counts, this branch runs second, so the row is recorded
-                    ' as a return only.
+                    ' If a line has both counts, this branch runs second and takes the returned
+                    ' count off the bought one, so bought 10 and returned 3 count 7.
                     If Not IsDBNull(ds.Tables(0).Rows(i).Item("StuffRetCount")) AndAlso ds.Tables(0).Rows(i).Item("StuffRetCount") <> 0 Then
                         HistoryItem.strTransactType = "فاکتور خرید"
                         HistoryItem.numberTransactType = ds.Tables(0).Rows(i).Item("FactureNO").ToString
                         HistoryItem.exprPay = "مرجوعی"
                         HistoryItem.strIOType = "خروجی"
-                        HistoryItem.lCount = ds.Tables(0).Rows(i).Item("StuffRetCount")
+                        HistoryItem.lCount = ds.Tables(0).Rows(i).Item("StuffRetCount") - HistoryItem.lCount
                         HistoryItem.lCount = -HistoryItem.lCount
                         HistoryItem.iAction = TAction.IO
                         HistoryItem.iStatus = TStatus.output
