@@ -188,11 +188,12 @@ Public Class frmProductHistory
                         HistoryItem.iStatus = TStatus.output
                     End If
 
-                    ' If both counts are set, the return wins, as in LoadBuyFacture.
+                    ' If both counts are set, the return is added back to the sold count, as in
+                    ' LoadBuyFacture: sold 4 and returned 3 count -1.
                     If Not IsDBNull(ds.Tables(0).Rows(i).Item("StuffRetCount")) AndAlso ds.Tables(0).Rows(i).Item("StuffRetCount") <> 0 Then
                         HistoryItem.numberTransactType = ds.Tables(0).Rows(i).Item("FactureNO").ToString
                         HistoryItem.strIOType = "ورودی"
-                        HistoryItem.lCount = ds.Tables(0).Rows(i).Item("StuffRetCount")
+                        HistoryItem.lCount += ds.Tables(0).Rows(i).Item("StuffRetCount")
                         HistoryItem.iStatus = TStatus.input
                         HistoryItem.exprPay = "مرجوعی"
                         HistoryItem.stuffRetCount = True

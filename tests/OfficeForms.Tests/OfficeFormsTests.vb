@@ -225,6 +225,14 @@ Public Class OfficeFormsTests
     End Sub
 
     <Fact>
+    Public Sub ProductHistory_ASaleLineWithAReturnedCount_CountsTheSoldLessTheReturned()
+        Dim h As DaldeVo.frmProductHistory = History(56, "57, '2024-05-01', N'فروش', 0, 0, 4")
+        m_Sql.Execute("UPDATE tblSTORE_SellFacturesDetails SET StuffRetCount = 3 WHERE StuffID = 56")
+        Run(h, "btnComputeHistory_Click", Nothing, EventArgs.Empty)
+        Assert.Equal({"فاکتور فروش:-1"}, TypesAndTotals(h))
+    End Sub
+
+    <Fact>
     Public Sub CheckStore_ListsAStoredCountUnderTheUserWhoMadeIt()
         m_Sql.Execute("INSERT INTO tblSTORE_CheckStore (IsDeleted, UserID, UserName, StuffID, StuffName, CheckDate, CountWithoutPack, CountPack, ECountWithoutPack, ECountPack) " &
                       "VALUES (0, 2, N'سارا', 48, N'قطعه', '1403/1/5 10:0:0', 3, 0, 3, 0)")
