@@ -442,8 +442,8 @@ Public Class frmProductHistory
     End Sub
 
     ''' <summary>
-    ''' Tag 1000 marks the row so PutSortedID skips it. The check date is shown as stored, without
-    ''' the Persian conversion.
+    ''' Tag 1000 marks the row so PutSortedID skips it. The check date is stored as Persian text; its
+    ''' one-digit fields are zero-padded so that it sorts among the other rows' dates.
     ''' </summary>
     Private Sub AddRowsToGridView(ByVal NCSI As TNeededCheckStoreItems)
         dgViewHistory.Rows.Add()
@@ -457,7 +457,7 @@ Public Class frmProductHistory
 
         dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColDelete").Value = ImageList1.Images.Item(1)
 
-        dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColDate").Value = NCSI.strCheckDate
+        dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColDate").Value = System.Text.RegularExpressions.Regex.Replace(NCSI.strCheckDate, "\b(\d)\b", "0$1")
 
         dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColCust").Value = NCSI.strUserName
         dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColTransactType").Value = "انبار گردانی"
@@ -511,9 +511,9 @@ Public Class frmProductHistory
             ' Parsed with the current culture. A null FormDate becomes an empty string, and Parse
             ' then throws.
             dateJalali = DateTime.Parse(NPHI.strDate)
-            ' Fields are not zero-padded, so month 1 shows as 1 rather than 01. ColDate and the
-            ' sort in Process use this text.
-            NPHI.strDate = perC.GetYear(dateJalali) & "/" & perC.GetMonth(dateJalali) & "/" & perC.GetDayOfMonth(dateJalali) & " " & perC.GetHour(dateJalali) & ":" & perC.GetMinute(dateJalali) & ":" & perC.GetSecond(dateJalali)
+            ' Fields are zero-padded, so month 1 shows as 01: the sort in Process compares this
+            ' ColDate text, and month 9 must come before month 10.
+            NPHI.strDate = perC.GetYear(dateJalali) & "/" & perC.GetMonth(dateJalali).ToString("00") & "/" & perC.GetDayOfMonth(dateJalali).ToString("00") & " " & perC.GetHour(dateJalali).ToString("00") & ":" & perC.GetMinute(dateJalali).ToString("00") & ":" & perC.GetSecond(dateJalali).ToString("00")
             dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColDate").Value = NPHI.strDate
             dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColCust").Value = NPHI.strCust
             dgViewHistory.Rows(dgViewHistory.Rows.Count - 1).Cells("ColTransactType").Value = NPHI.strTransactType

@@ -233,6 +233,15 @@ Public Class OfficeFormsTests
     End Sub
 
     <Fact>
+    Public Sub ProductHistory_SortsDaysAndMonthsNineAndTenInDateOrder_StockCountsIncluded()
+        m_Sql.Execute("INSERT INTO tblSTORE_CheckStore (IsDeleted, UserID, UserName, StuffID, StuffName, CheckDate, CountWithoutPack, CountPack, ECountWithoutPack, ECountPack) " &
+                      "VALUES (0, 1, N'ADMIN', 58, N'قطعه', '1402/9/20 10:0:0', 3, 0, 3, 0)")
+        ' Persian 1402/9/9, 1402/9/10 and 1402/10/1.
+        Dim h As DaldeVo.frmProductHistory = History(58, "59, '2023-11-30', N'خرید', 0, 0, 5", "60, '2023-12-01', N'فروش', 0, 0, 2", "61, '2023-12-22', N'فروش', 0, 0, 1")
+        Assert.Equal({"فاکتور خرید:5", "فاکتور فروش:3", "انبار گردانی:", "فاکتور فروش:2"}, TypesAndTotals(h))
+    End Sub
+
+    <Fact>
     Public Sub CheckStore_ListsAStoredCountUnderTheUserWhoMadeIt()
         m_Sql.Execute("INSERT INTO tblSTORE_CheckStore (IsDeleted, UserID, UserName, StuffID, StuffName, CheckDate, CountWithoutPack, CountPack, ECountWithoutPack, ECountPack) " &
                       "VALUES (0, 2, N'سارا', 48, N'قطعه', '1403/1/5 10:0:0', 3, 0, 3, 0)")
