@@ -669,7 +669,7 @@ Public Class frmProductHistory
         da1.Fill(ds, "tblStuffId")
 
 
-        While i < ds.Tables("tblStuffId").Rows.Count - 1
+        While i < ds.Tables("tblStuffId").Rows.Count
 
             sqlquery = "select * from tblSTORE_StoreIOFactureDetails where ParentFormId=@ParentFormId"
             Dim da As New SqlClient.SqlDataAdapter(sqlquery, m_NorvivexCoConnection)
