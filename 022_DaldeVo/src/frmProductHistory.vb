@@ -751,7 +751,6 @@ Public Class frmProductHistory
                         ds.Tables("tblSearch").Rows.Clear()
                     End If
                     ds.Tables("MastertblFacture").Rows.Clear()
-                    i = i + 1
 
                 Next
                 ds.Tables("DetailtblFacture").Rows.Clear()
@@ -823,6 +822,7 @@ Public Class frmProductHistory
                 ds.Tables("DetailtblFacture").Rows.Clear()
             End If
             loacl = True
+            i = i + 1
         End While
 
         ContextMenuStrip1.Close()
