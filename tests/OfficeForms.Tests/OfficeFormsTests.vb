@@ -242,6 +242,24 @@ Public Class OfficeFormsTests
     End Sub
 
     <Fact>
+    Public Sub ProductHistory_LinksTheOutAndInVouchersOfTheSameStuffAndSerial()
+        ' Modem 62 came in on voucher 80 (serial M-0, with a cable line), went out on 81 and came back on 82 (serial M-1).
+        For Each s As String In {"80, 0", "81, 1", "82, 0"}
+            m_Sql.Execute("INSERT INTO tblSTORE_StoreIOFacture (FactureNO, FormDate, IsDone, IsDeleted, IsPre, IO) VALUES (" & s.Split(","c)(0) & ", '2024-06-01', 0, 0, 0, " & s.Split(","c)(1) & ")")
+        Next
+        For Each s As String In {"80, 62, N'مودم', 'M-0'", "80, 63, N'کابل', 'C-0'", "81, 62, N'مودم', 'M-1'", "82, 62, N'مودم', 'M-1'"}
+            Dim v() As String = s.Split(","c)
+            m_Sql.Execute("INSERT INTO tblSTORE_StoreIOFactureDetails (ParentFormID, StuffID, StuffName, StuffCount, StuffSerialNO) " &
+                          "SELECT FormID, " & v(1) & ", " & v(2) & ", 1, " & v(3) & " FROM tblSTORE_StoreIOFacture WHERE FactureNO = " & v(0))
+        Next
+        History(62)
+        ' The number of the linked voucher, 0 for none.
+        Dim Related As Func(Of String, Double) = Function(sLine) Val(m_Sql.Scalar("SELECT ISNULL(D.RelatedManualFacture, '') FROM tblSTORE_StoreIOFactureDetails D " &
+            "JOIN tblSTORE_StoreIOFacture F ON F.FormID = D.ParentFormID WHERE F.FactureNO = " & sLine.Split(":"c)(0) & " AND D.StuffSerialNO = '" & sLine.Split(":"c)(1) & "'"))
+        Assert.Equal({0, 0, 82, 81}, {"80:M-0", "80:C-0", "81:M-1", "82:M-1"}.Select(Related))
+    End Sub
+
+    <Fact>
     Public Sub CheckStore_ListsAStoredCountUnderTheUserWhoMadeIt()
         m_Sql.Execute("INSERT INTO tblSTORE_CheckStore (IsDeleted, UserID, UserName, StuffID, StuffName, CheckDate, CountWithoutPack, CountPack, ECountWithoutPack, ECountPack) " &
                       "VALUES (0, 2, N'سارا', 48, N'قطعه', '1403/1/5 10:0:0', 3, 0, 3, 0)")

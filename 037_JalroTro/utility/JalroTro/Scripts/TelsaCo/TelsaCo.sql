@@ -1975,36 +1975,38 @@ CREATE TABLE [dbo].[tblSTORE_SellFacturesDetails] (
 )
 GO
 
+-- tblSTORE_StoreIOFacture: 022 frmProductHistory reads FactureNO as column 3 and IO as column 6 (and 022 frmProductMng IO as column 6 of its join).
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblSTORE_StoreIOFacture')
 CREATE TABLE [dbo].[tblSTORE_StoreIOFacture] (
 	[FormID] decimal(18, 0) IDENTITY(1,1) NOT NULL,
-	[FactureNO] decimal(18, 0) NULL,
 	[FormDate] datetime NULL,
 	[Title] nvarchar(255) NULL,
+	[FactureNO] decimal(18, 0) NULL,
 	[IsDone] bit NULL,
 	[IsDeleted] bit NULL,
+	[IO] bit NULL,
 	[IsPre] bit NULL,
 	[CreatorName] nvarchar(50) NULL,
 	[CreationDate] datetime NULL,
 	[LastEditorName] nvarchar(50) NULL,
 	[LastEditDate] datetime NULL,
 	[Comments] nvarchar(max) NULL,
-	[IO] bit NULL,
 	[IOTypeID] int NULL,
 	[CompanyPersonName] nvarchar(255) NULL,
 	CONSTRAINT [PK_tblSTORE_StoreIOFacture] PRIMARY KEY ([FormID])
 )
 GO
 
+-- tblSTORE_StoreIOFactureDetails: 022 frmProductHistory reads ParentFormID as column 1, StuffSerialNO as 4 and StuffName as 5.
 IF NOT EXISTS (SELECT * FROM sys.tables WHERE name = N'tblSTORE_StoreIOFactureDetails')
 CREATE TABLE [dbo].[tblSTORE_StoreIOFactureDetails] (
 	[ID] decimal(18, 0) IDENTITY(1,1) NOT NULL,
 	[ParentFormID] decimal(18, 0) NULL,
-	[StuffID] int NULL,
-	[StuffName] nvarchar(255) NULL,
 	[StuffCount] int NULL,
 	[StuffRetCount] int NULL,
 	[StuffSerialNO] nvarchar(50) NULL,
+	[StuffName] nvarchar(255) NULL,
+	[StuffID] int NULL,
 	[HasSerial] bit NULL,
 	[StuffComments] nvarchar(max) NULL,
 	[StuffDamaged] bit NULL,
