@@ -400,14 +400,14 @@ Public Class frmProductMng
 
                     End If
 
-                    ' Both blocks write the same fields. When both counts are non-zero, the return
-                    ' values are the ones sent.
+                    ' When both counts are non-zero, the return block takes the returned count off the
+                    ' bought one, so bought 10 and returned 3 count 7.
                     If Not IsDBNull(dsTemp.Tables(0).Rows(i).Item("StuffRetCount")) And dsTemp.Tables(0).Rows(i).Item("StuffRetCount") <> 0 Then
-                        NeededTotalProductItems.lCountOfWithoutPack = dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
+                        NeededTotalProductItems.lCountOfWithoutPack = dsTemp.Tables(0).Rows(i).Item("StuffRetCount") - NeededTotalProductItems.lCountOfWithoutPack
                         NeededTotalProductItems.lCountOfWithoutPack = -NeededTotalProductItems.lCountOfWithoutPack
                         NeededTotalProductItems.lCountOfPack = 0
                         NeededTotalProductItems.lCountOfTotalInPack = 0
-                        NeededTotalProductItems.lTotalCount = dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
+                        NeededTotalProductItems.lTotalCount = dsTemp.Tables(0).Rows(i).Item("StuffRetCount") - NeededTotalProductItems.lTotalCount
                         NeededTotalProductItems.lTotalCount = -NeededTotalProductItems.lTotalCount
                         ' A purchase return subtracts and is logged as outgoing (iIO 1).
                         NeededSNHistoryItems.iIO = 1
@@ -489,10 +489,10 @@ Public Class frmProductMng
 
                         iID = dsTemp.Tables(0).Rows(i).Item("ID")
 
-                        NeededTotalProductItems.lCountOfWithoutPack = dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
+                        NeededTotalProductItems.lCountOfWithoutPack += dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
                         NeededTotalProductItems.lCountOfPack = 0
                         NeededTotalProductItems.lCountOfTotalInPack = 0
-                        NeededTotalProductItems.lTotalCount = dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
+                        NeededTotalProductItems.lTotalCount += dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
                         NeededSNHistoryItems.iIO = 0
                         NeededSNHistoryItems.iIOType = TIOType.Facture
                         NeededSNHistoryItems.iStuffRetCount = 1
@@ -838,12 +838,12 @@ Public Class frmProductMng
                     End If
 
                     If Not IsDBNull(dsTemp.Tables(0).Rows(i).Item("StuffRetCount")) And dsTemp.Tables(0).Rows(i).Item("StuffRetCount") <> 0 Then
-                        NeededTotalProductItems.lCountOfWithoutPack = dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
+                        NeededTotalProductItems.lCountOfWithoutPack = dsTemp.Tables(0).Rows(i).Item("StuffRetCount") - NeededTotalProductItems.lCountOfWithoutPack
                         NeededTotalProductItems.lCountOfWithoutPack = -NeededTotalProductItems.lCountOfWithoutPack
                         NeededTotalProductItems.lCountOfPack = 0
                         NeededTotalProductItems.lCountOfTotalInPack = 0
 
-                        NeededTotalProductItems.lTotalCount = dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
+                        NeededTotalProductItems.lTotalCount = dsTemp.Tables(0).Rows(i).Item("StuffRetCount") - NeededTotalProductItems.lTotalCount
                         NeededTotalProductItems.lTotalCount = -NeededTotalProductItems.lTotalCount
 
                         NeededSNHistoryItems.iIO = 1
@@ -917,10 +917,10 @@ Public Class frmProductMng
                     End If
 
                     If Not IsDBNull(dsTemp.Tables(0).Rows(i).Item("StuffRetCount")) And dsTemp.Tables(0).Rows(i).Item("StuffRetCount") <> 0 Then
-                        NeededTotalProductItems.lCountOfWithoutPack = dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
+                        NeededTotalProductItems.lCountOfWithoutPack += dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
                         NeededTotalProductItems.lCountOfPack = 0
                         NeededTotalProductItems.lCountOfTotalInPack = 0
-                        NeededTotalProductItems.lTotalCount = dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
+                        NeededTotalProductItems.lTotalCount += dsTemp.Tables(0).Rows(i).Item("StuffRetCount")
 
                         NeededSNHistoryItems.iIO = 0
                         NeededSNHistoryItems.iIOType = TIOType.Facture

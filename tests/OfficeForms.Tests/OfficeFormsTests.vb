@@ -178,6 +178,24 @@ Public Class OfficeFormsTests
         Assert.Equal("A1", CType(sns.Controls.Find("dgInPack", True)(0), DataGridView).Rows(0).Cells("StuffSerialNO").Value)
     End Sub
 
+    <Fact>
+    Public Sub ProductMng_Rebuild_CountsALineWithAReturnedCount_AsTheCountLessOrPlusTheReturn()
+        m_Sql.Execute("INSERT INTO tblIMS_GroupComponentProduct (iId, iType, chName) VALUES (11, 3, N'دستگاه')")
+        ' Bought 10 and returned 3, sold 4 and returned 1: 7 - 3 = 4.
+        For Each s As String In {"N'خرید', 10, 3", "N'فروش', 4, 1"}
+            m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, Title, IsDone, IsDeleted, IsPre, PurchaserCPID) VALUES (34, '2024-03-01', " & s.Split(","c)(0) & ", 1, 0, 0, 1)")
+            m_Sql.Execute("INSERT INTO tblSTORE_SellFacturesDetails (ParentFactureID, StuffID, StuffName, StuffCount, StuffRetCount, StuffSerialNO, IsDone, IsDeleted) " &
+                          "SELECT MAX(FormID), 11, N'دستگاه'," & s.Split(","c)(1) & ", " & s.Split(","c)(2) & ", 'B1', 0, 0 FROM tblSTORE_SellFacture")
+        Next
+        Dim frm As New DaldeVo.frmProductMng(m_Sql.Connect, 1, "pw")
+        Dim dg As DataGridView = Shown(CType(Field(frm, "dGViewTotalProduct"), DataGridView))
+        CType(Field(frm, "ChBoxComponent"), CheckBox).Checked = True
+        CType(Field(frm, "ChBoxProduct"), CheckBox).Checked = True
+        Run(frm, "GetStuffIdOftblTotalProduct")
+        Dim row As DataGridViewRow = dg.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("ColStuffID").Value) = 11)
+        Assert.Equal({4, 4}, {"ColTotalCount", "ColCountOFWithoutPack"}.Select(Function(c) CInt(row.Cells(c).Value)))
+    End Sub
+
     ''' <summary>
     ''' Sell-invoice table rows (a title with خر is a purchase) for one stuff, each "FactureNO, FormDate, Title, IsPre,
     ''' IsDeleted, StuffCount", then that stuff's history window as frmProductMng opens it.
