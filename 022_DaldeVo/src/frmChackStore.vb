@@ -101,14 +101,15 @@ Public Class frmChackStore
     Private Function PersianDateNow() As String
         Dim strDate As String
         Dim PC As New System.Globalization.PersianCalendar()
-        ' The date comes from the picker and the time from the clock. Parts are not zero-padded,
-        ' so month 5 is written "5". FillLastCheckStore splits this text on " " and "/".
+        ' The date comes from the picker and the time from the clock. Parts are zero-padded, so
+        ' month 5 is written "05" and Get_LastCheckStore's MAX over the text finds the latest
+        ' check. FillLastCheckStore splits this text on " " and "/".
         strDate = PC.GetYear(FaDatePicker1.Value.Value).ToString() & "/" & _
-                PC.GetMonth(FaDatePicker1.Value.Value).ToString() & "/" & _
-                PC.GetDayOfMonth(FaDatePicker1.Value.Value).ToString() & " " & _
-                PC.GetHour(Now).ToString() & ":" & _
-                PC.GetMinute(Now).ToString() & ":" & _
-                PC.GetSecond(Now).ToString()
+                PC.GetMonth(FaDatePicker1.Value.Value).ToString("00") & "/" & _
+                PC.GetDayOfMonth(FaDatePicker1.Value.Value).ToString("00") & " " & _
+                PC.GetHour(Now).ToString("00") & ":" & _
+                PC.GetMinute(Now).ToString("00") & ":" & _
+                PC.GetSecond(Now).ToString("00")
 
         Return strDate
     End Function

@@ -288,6 +288,31 @@ Public Class OfficeFormsTests
     End Sub
 
     <Fact>
+    Public Sub CheckStore_CountsInMonthsNineAndTen_ShowTheLaterAsTheLastCheck()
+        m_Sql.Execute("INSERT INTO tblIMS_GroupComponentProduct (iId, iType, chName) VALUES (12, 3, N'دستگاه')")
+        m_Sql.Execute("INSERT INTO tblSTORE_SellFacture (FactureNO, FormDate, Title, IsDone, IsDeleted, IsPre, PurchaserCPID) VALUES (35, '2023-12-01', N'خرید', 1, 0, 0, 1)")
+        m_Sql.Execute("INSERT INTO tblSTORE_SellFacturesDetails (ParentFactureID, StuffID, StuffName, StuffCount, StuffRetCount, StuffSerialNO, IsDone, IsDeleted) " &
+                      "SELECT MAX(FormID), 12, N'دستگاه', 1, 0, 'C1', 0, 0 FROM tblSTORE_SellFacture")
+        Dim frm As New DaldeVo.frmProductMng(m_Sql.Connect, 1, "pw")
+        Dim dg As DataGridView = Shown(CType(Field(frm, "dGViewTotalProduct"), DataGridView))
+        CType(Field(frm, "ChBoxComponent"), CheckBox).Checked = True
+        CType(Field(frm, "ChBoxProduct"), CheckBox).Checked = True
+        Run(frm, "GetStuffIdOftblTotalProduct")
+        Dim row As DataGridViewRow = dg.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("ColStuffID").Value) = 12)
+        row.Selected = True
+        Run(frm, "CheckStoreToolStripMenuItem_Click", Nothing, EventArgs.Empty)
+        Dim chk As DaldeVo.frmChackStore = Application.OpenForms.OfType(Of DaldeVo.frmChackStore).Single()
+        ' Persian 1402/9/25, then 1402/10/5.
+        For Each d As Date In {#12/16/2023#, #12/26/2023#}
+            CType(Field(chk, "FaDatePicker1"), Atf.UI.DateTimeSelector).Value = d
+            CType(Field(chk, "txtBoxWithoutPack"), TextBox).Text = "1"
+            CType(Field(chk, "TxtBoxPack"), TextBox).Text = "0"
+            CType(Field(chk, "btnOk"), Button).PerformClick()
+        Next
+        Assert.StartsWith("1402/10/05 ", CStr(row.Cells("ColLastCheckStore").Value))
+    End Sub
+
+    <Fact>
     Public Sub CompanyPerson_FindsAContactByHalfAName_ShowsIt_AndSavesAnEdit()
         m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_Tables WHERE iId = 1) INSERT INTO tblIMS_Tables (iId, chEFormName) VALUES (1, 'bFullAccess')")
         m_Sql.Execute("IF NOT EXISTS (SELECT * FROM tblIMS_PersonnelAccess WHERE iUserId = 1) INSERT INTO tblIMS_PersonnelAccess (iUserId, iFormId, iAccess) VALUES (1, 1, 3)")
