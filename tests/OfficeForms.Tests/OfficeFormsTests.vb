@@ -149,11 +149,7 @@ Public Class OfficeFormsTests
         m_Sql.Execute("INSERT INTO tblSTORE_PackForm (FactureNO, FormDate, IsDone, IsDeleted, PackSerialNO) VALUES (33, '2024-03-02', 0, 0, '700')")
         m_Sql.Execute("INSERT INTO tblSTORE_PackFormDetails (ParentFormID, StuffID, StuffName, StuffCount, StuffSerialNO) SELECT MAX(FormID), 10, N'دستگاه', 2, 'A1' FROM tblSTORE_PackForm")
         Dim frm As New DaldeVo.frmProductMng(m_Sql.Connect, 1, "pw")
-        Dim dg As DataGridView = Shown(CType(Field(frm, "dGViewTotalProduct"), DataGridView))
-        CType(Field(frm, "ChBoxComponent"), CheckBox).Checked = True
-        CType(Field(frm, "ChBoxProduct"), CheckBox).Checked = True
-        Run(frm, "GetStuffIdOftblTotalProduct")
-        Dim row As DataGridViewRow = dg.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("ColStuffID").Value) = 10)
+        Dim row As DataGridViewRow = TotalRow(frm, 10)
         Assert.Equal({3, 1, 2, 1}, {"ColTotalCount", "ColCountOfPack", "ColCountOfTotalInPack", "ColCountOFWithoutPack"}.Select(Function(c) CInt(row.Cells(c).Value)))
         Assert.Equal(Color.LightSalmon, row.DefaultCellStyle.BackColor)
 
@@ -188,13 +184,20 @@ Public Class OfficeFormsTests
                           "SELECT MAX(FormID), 11, N'دستگاه'," & s.Split(","c)(1) & ", " & s.Split(","c)(2) & ", 'B1', 0, 0 FROM tblSTORE_SellFacture")
         Next
         Dim frm As New DaldeVo.frmProductMng(m_Sql.Connect, 1, "pw")
+        Dim row As DataGridViewRow = TotalRow(frm, 11)
+        Assert.Equal({4, 4}, {"ColTotalCount", "ColCountOFWithoutPack"}.Select(Function(c) CInt(row.Cells(c).Value)))
+    End Sub
+
+    ''' <summary>
+    ''' The product list rebuilt with both boxes ticked, and the stuff's row in it.
+    ''' </summary>
+    Private Shared Function TotalRow(ByVal frm As DaldeVo.frmProductMng, ByVal lStuffID As Long) As DataGridViewRow
         Dim dg As DataGridView = Shown(CType(Field(frm, "dGViewTotalProduct"), DataGridView))
         CType(Field(frm, "ChBoxComponent"), CheckBox).Checked = True
         CType(Field(frm, "ChBoxProduct"), CheckBox).Checked = True
         Run(frm, "GetStuffIdOftblTotalProduct")
-        Dim row As DataGridViewRow = dg.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("ColStuffID").Value) = 11)
-        Assert.Equal({4, 4}, {"ColTotalCount", "ColCountOFWithoutPack"}.Select(Function(c) CInt(row.Cells(c).Value)))
-    End Sub
+        Return dg.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("ColStuffID").Value) = lStuffID)
+    End Function
 
     ''' <summary>
     ''' Sell-invoice table rows (a title with خر is a purchase) for one stuff, each "FactureNO, FormDate, Title, IsPre,
@@ -235,19 +238,12 @@ Public Class OfficeFormsTests
     End Sub
 
     <Fact>
-    Public Sub ProductHistory_ABuyLineWithAReturnedCount_CountsTheBoughtLessTheReturned()
-        Dim h As DaldeVo.frmProductHistory = History(53, "54, '2024-05-01', N'خرید', 0, 0, 10")
+    Public Sub ProductHistory_ALineWithAReturnedCount_CountsTheBoughtLessAndTheSoldPlusTheReturned()
+        ' Bought 10 and returned 3 (7), then sold 4 and returned 3 (-1).
+        Dim h As DaldeVo.frmProductHistory = History(53, "54, '2024-05-01', N'خرید', 0, 0, 10", "57, '2024-05-02', N'فروش', 0, 0, 4")
         m_Sql.Execute("UPDATE tblSTORE_SellFacturesDetails SET StuffRetCount = 3 WHERE StuffID = 53")
         Run(h, "btnComputeHistory_Click", Nothing, EventArgs.Empty)
-        Assert.Equal({"فاکتور خرید:7"}, TypesAndTotals(h))
-    End Sub
-
-    <Fact>
-    Public Sub ProductHistory_ASaleLineWithAReturnedCount_CountsTheSoldLessTheReturned()
-        Dim h As DaldeVo.frmProductHistory = History(56, "57, '2024-05-01', N'فروش', 0, 0, 4")
-        m_Sql.Execute("UPDATE tblSTORE_SellFacturesDetails SET StuffRetCount = 3 WHERE StuffID = 56")
-        Run(h, "btnComputeHistory_Click", Nothing, EventArgs.Empty)
-        Assert.Equal({"فاکتور فروش:-1"}, TypesAndTotals(h))
+        Assert.Equal({"فاکتور خرید:7", "فاکتور فروش:6"}, TypesAndTotals(h))
     End Sub
 
     <Fact>
@@ -294,11 +290,7 @@ Public Class OfficeFormsTests
         m_Sql.Execute("INSERT INTO tblSTORE_SellFacturesDetails (ParentFactureID, StuffID, StuffName, StuffCount, StuffRetCount, StuffSerialNO, IsDone, IsDeleted) " &
                       "SELECT MAX(FormID), 12, N'دستگاه', 1, 0, 'C1', 0, 0 FROM tblSTORE_SellFacture")
         Dim frm As New DaldeVo.frmProductMng(m_Sql.Connect, 1, "pw")
-        Dim dg As DataGridView = Shown(CType(Field(frm, "dGViewTotalProduct"), DataGridView))
-        CType(Field(frm, "ChBoxComponent"), CheckBox).Checked = True
-        CType(Field(frm, "ChBoxProduct"), CheckBox).Checked = True
-        Run(frm, "GetStuffIdOftblTotalProduct")
-        Dim row As DataGridViewRow = dg.Rows.Cast(Of DataGridViewRow).Single(Function(r) CInt(r.Cells("ColStuffID").Value) = 12)
+        Dim row As DataGridViewRow = TotalRow(frm, 12)
         row.Selected = True
         Run(frm, "CheckStoreToolStripMenuItem_Click", Nothing, EventArgs.Empty)
         Dim chk As DaldeVo.frmChackStore = Application.OpenForms.OfType(Of DaldeVo.frmChackStore).Single()
