@@ -82,6 +82,16 @@ namespace JalvoVex
             }
         }
 
+        /// <summary>
+        /// Directory.Delete without recursion throws if anything was written into the folder
+        /// during the pause; that is logged and the folder kept for the next pass.
+        /// </summary>
+        private void DeleteEmptyFolder(string strFolder)
+        {
+            try { Directory.Delete(strFolder); }
+            catch (Exception ex) { svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Delete Directory : " + strFolder + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file); }
+        }
+
         private void CheckExistanceOfFile()
         {
             svrTelsaCallCenterPhsicalLayer.m_Log.AddReportLog("Start file reader : " + m_strDirectory, (int)clsLog.level.normal, (int)clsLog.type.file);
@@ -111,10 +121,7 @@ namespace JalvoVex
                         if (astrFolders.Count() == 0)
                         {
                             Thread.Sleep(10000);
-                            // Directory.Delete without recursion throws if anything was written
-                            // into the folder during the pause; that is logged and the folder kept.
-                            try { Directory.Delete(strState); }
-                            catch (Exception ex) { svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Delete Directory : " + strState + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file); }
+                            DeleteEmptyFolder(strState);
                         }
                         else
                         {
@@ -128,8 +135,7 @@ namespace JalvoVex
                                 if (astrFolders2.Count() == 0)
                                 {
                                     Thread.Sleep(10000);
-                                    try { Directory.Delete(strFolder); }
-                                    catch (Exception ex) { svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Delete Directory : " + strFolder + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file); }
+                                    DeleteEmptyFolder(strFolder);
                                 }
                                 else
                                 {
@@ -143,8 +149,7 @@ namespace JalvoVex
                                         if (astrFiles.Count() == 0)
                                         {
                                             Thread.Sleep(10000);
-                                            try { Directory.Delete(strFolder2); }
-                                            catch (Exception ex) { svrTelsaCallCenterPhsicalLayer.m_Log.AddExceptionLog("Delete Directory : " + strFolder2 + ". ex: " + ex.Message, (int)clsLog.level.normal, (int)clsLog.type.file); }
+                                            DeleteEmptyFolder(strFolder2);
                                         }
                                         else
                                         {
